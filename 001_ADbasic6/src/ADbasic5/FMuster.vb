@@ -1,0 +1,5 @@
+Namespace ADbasic5
+Public Class FMuster
+
+End Class
+End Namespace

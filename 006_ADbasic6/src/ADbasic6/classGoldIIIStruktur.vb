@@ -1,0 +1,35 @@
+Namespace ADbasic6
+''' <summary>
+''' ADwin-Gold III registers no functions directly. Its only entry is the include file
+''' ADwinGoldIII.inc.
+''' </summary>
+Public Class classGoldIIIStruktur
+    Private Shared _Struktur As ClassStruktur
+
+    Public Shared ReadOnly Property Struktur() As ClassStruktur
+        Get
+            If _Struktur Is Nothing Then
+                ' Constructing the instance assigns _Struktur; the instance itself is dropped.
+                Dim [myclass] As New classGoldIIIStruktur
+
+            End If
+            Return _Struktur
+        End Get
+    End Property
+
+    Public Sub New()
+        _Struktur = New ClassStruktur
+
+        _Struktur.Filename = "#ADwin-Gold III"
+        ClassStruktur.ClassStrukturEintrag.SharedFuerDiesenProzessor = True
+        _Struktur.isSystemInclude = True
+        '---------------------- Funktionen hinzufügen -------------------------------
+        '---------------------- Includes hinzufügen -------------------------------
+        _Struktur.Include_eintragen("ADwinGoldIII.inc")
+
+        '----------------------- Done -------------------------------
+    End Sub
+
+
+End Class
+End Namespace
