@@ -45,6 +45,8 @@ Namespace Driver
     Enum FeedBackEnum
       System_Not_Initialized
       System_Has_No_Bootloader
+      ' Asks the handler to confirm booting the bootloader (raised as System_Not_Initialized).
+      confirmBTL = System_Not_Initialized
     End Enum
 #End Region
   End Interface

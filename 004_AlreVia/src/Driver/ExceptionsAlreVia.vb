@@ -7,7 +7,7 @@ Namespace Driver
     ''' constructors is used.
     ''' </summary>
     <Serializable()> _
-    Public Class AlreViaSystemException
+    Public Class ADwinSystemException
         Inherits Exception
 
         Private _errorNumber As Integer

@@ -265,6 +265,13 @@ Namespace Driver
             OtherRequestPending
             TimeoutExpired
             ProcessNeverStarted
+            ' The same states under the names the IDE uses: a request that is sent and still
+            ' waited for is InUse, another request still pending is Pending.
+            ProcessNotDefined = ProcessNeverStarted
+            CompiledProgramHasNoStackSizeInfo = ProcessHasNoStackSizeInfo
+            ProcessNoLoaded = ProcessNotLoaded
+            InUse = TimeoutExpired
+            Pending = OtherRequestPending
         End Enum
 
 #End Region

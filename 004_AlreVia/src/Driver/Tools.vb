@@ -1,0 +1,178 @@
+Imports System.ComponentModel
+Imports System.Globalization
+Imports Microsoft.Win32
+
+Namespace Driver
+
+    ''' <summary>
+    ''' Shared helpers of the driver classes: argument checks (they return the exception instead of
+    ''' throwing it, so the caller decides when to throw), file and registry lookups, number
+    ''' formatting and the process number of a process file name.
+    ''' </summary>
+    Public NotInheritable Class Tools
+
+        Private Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' The registry hives that GetRegistryValue searches. Both tries the current user first,
+        ''' then the local machine.
+        ''' </summary>
+        Public Enum RegistryRegions
+            AllUsers
+            LocalMachine
+            Both
+        End Enum
+
+        ''' <summary>
+        ''' The characters that end the extension of a process file, at the index of their process
+        ''' number: ".T91" is process 1, ".TB0" process 10, ".TC1D" process 14.
+        ''' </summary>
+        Private Const ProcessNumberCharacters As String = " 1234567890ABCDE"
+
+        Friend Shared Function CheckEnum(ByVal enumType As Type, ByVal value As Object, ByVal parameterName As String) As Exception
+            If Not [Enum].IsDefined(enumType, value) Then
+                Return New InvalidEnumArgumentException(parameterName, Convert.ToInt32(value, CultureInfo.InvariantCulture), enumType)
+            End If
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' pcArrayIndex must not be negative, count must be at least 1, and the count elements
+        ''' from pcArrayIndex on must fit into the array.
+        ''' </summary>
+        Friend Shared Function CheckArrayParameters(ByVal pcArrayIndex As Integer, ByVal count As Integer, ByVal pcArrayLength As Integer) As Exception
+            If pcArrayIndex < 0 Then
+                Return New ArgumentOutOfRangeException("pcArrayIndex", pcArrayIndex, "pcArrayIndex must not be negative.")
+            End If
+            If count < 1 Then
+                Return New ArgumentOutOfRangeException("count", count, "count must be positive.")
+            End If
+            If CLng(pcArrayIndex) + count > pcArrayLength Then
+                Return New ArgumentException("pcArrayIndex + count is greater than the length of the array.", "count")
+            End If
+            Return Nothing
+        End Function
+
+        Friend Shared Function CheckParameterNumber(ByVal parameterNumber As Integer) As Exception
+            If parameterNumber < 1 Or parameterNumber > Parameter.MaxIndex Then
+                Return New ArgumentOutOfRangeException("parameterNumber", parameterNumber, _
+                    String.Format(CultureInfo.InvariantCulture, "The parameter number must be between 1 and {0}.", Parameter.MaxIndex))
+            End If
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' The count parameters from startParameter on must end at Parameter.MaxIndex at the latest.
+        ''' </summary>
+        Friend Shared Function CheckParameterLimit(ByVal startParameter As Integer, ByVal count As Integer) As Exception
+            If count < 1 Then
+                Return New ArgumentOutOfRangeException("count", count, "count must be positive.")
+            End If
+            If CLng(startParameter) + count - 1 > Parameter.MaxIndex Then
+                Return New ArgumentOutOfRangeException("count", count, _
+                    String.Format(CultureInfo.InvariantCulture, "startParameter + count - 1 must not be greater than {0}.", Parameter.MaxIndex))
+            End If
+            Return Nothing
+        End Function
+
+        Friend Shared Function CheckDataNumber(ByVal dataNumber As Integer) As Exception
+            If dataNumber < 1 Or dataNumber > Data.MaxIndexExtended Then
+                Return New ArgumentOutOfRangeException("dataNumber", dataNumber, _
+                    String.Format(CultureInfo.InvariantCulture, "The data number must be between 1 and {0}.", Data.MaxIndexExtended))
+            End If
+            Return Nothing
+        End Function
+
+        Friend Shared Function CheckProcessNumber(ByVal processNumber As Integer) As Exception
+            If processNumber < 1 Or processNumber > Process.MaxIndex Then
+                Return New ArgumentOutOfRangeException("processNumber", processNumber, _
+                    String.Format(CultureInfo.InvariantCulture, "The process number must be between 1 and {0}.", Process.MaxIndex))
+            End If
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' If the candidate file exists, fileName is set to it and True is returned; otherwise
+        ''' fileName stays unchanged.
+        ''' </summary>
+        Friend Shared Function TestFile(ByVal candidate As String, ByRef fileName As String) As Boolean
+            If Not String.IsNullOrEmpty(candidate) AndAlso System.IO.File.Exists(candidate) Then
+                fileName = candidate
+                Return True
+            End If
+            Return False
+        End Function
+
+        ''' <summary>
+        ''' Gets the process number from the extension of a process file: ".T" + processor +
+        ''' the process character, e.g. "test.T91" is process 1, "test.TC1D" process 14.
+        ''' </summary>
+        ''' <exception cref="ArgumentException">The name is no process file name.</exception>
+        Public Shared Function ProcessFilenameToProcessNumber(ByVal fileName As String) As Integer
+            Dim extension As String = System.IO.Path.GetExtension(fileName).ToUpperInvariant()
+            If extension.Length >= 4 AndAlso extension.StartsWith(".T", StringComparison.Ordinal) Then
+                Dim processNumber As Integer = ProcessNumberCharacters.IndexOf(extension.Chars(extension.Length - 1))
+                If processNumber > 0 Then Return processNumber
+            End If
+            Throw New ArgumentException("The file name '" & fileName & "' has no process file extension (.T<processor><process number>).", "fileName")
+        End Function
+
+        ''' <summary>
+        ''' Reads a string value from the registry; a missing key or value gives "" (never Nothing).
+        ''' AllUsers and LocalMachine read HKEY_LOCAL_MACHINE, Both reads HKEY_CURRENT_USER first
+        ''' and then HKEY_LOCAL_MACHINE.
+        ''' </summary>
+        Friend Shared Function GetRegistryValue(ByVal path As String, ByVal name As String, ByVal regions As RegistryRegions) As String
+            Dim value As String = Nothing
+            If regions = RegistryRegions.Both Then
+                value = ReadRegistryValue(Registry.CurrentUser, path, name)
+            End If
+            If String.IsNullOrEmpty(value) Then
+                value = ReadRegistryValue(Registry.LocalMachine, path, name)
+            End If
+            If value Is Nothing Then Return String.Empty
+            Return value
+        End Function
+
+        Private Shared Function ReadRegistryValue(ByVal hive As RegistryKey, ByVal path As String, ByVal name As String) As String
+            Try
+                Using key As RegistryKey = hive.OpenSubKey(path)
+                    If key Is Nothing Then Return Nothing
+                    Dim value As Object = key.GetValue(name)
+                    If value Is Nothing Then Return Nothing
+                    Return value.ToString()
+                End Using
+            Catch ex As System.Security.SecurityException
+                Return Nothing
+            Catch ex As UnauthorizedAccessException
+                Return Nothing
+            Catch ex As System.IO.IOException
+                Return Nothing
+            End Try
+        End Function
+
+        Friend Shared Function NumberToString(ByVal value As Double, Optional ByVal format As String = "G") As String
+            Return value.ToString(format, CultureInfo.CurrentCulture)
+        End Function
+
+        Private Shared _ExtendedDebugPattern As String = String.Empty
+
+        ''' <summary>
+        ''' Sets the pattern that selects the extended debug output of the driver classes
+        ''' (e.g. "AdWiN_All"); "" switches it off.
+        ''' </summary>
+        Public Shared Sub SetExtendedDebugPattern(ByVal pattern As String)
+            If pattern Is Nothing Then pattern = String.Empty
+            _ExtendedDebugPattern = pattern
+        End Sub
+
+        Public Shared ReadOnly Property ExtendedDebugPattern() As String
+            Get
+                Return _ExtendedDebugPattern
+            End Get
+        End Property
+
+    End Class
+
+End Namespace
