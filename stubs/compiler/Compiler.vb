@@ -5,7 +5,7 @@
 ' unknown sections, data declarations) and writes the process file that the device stand-in
 ' (stubs/adwin) loads. It translates no code.
 ' Messages: "Error: No: n <text> line: <source line> file: <file> line no.: <n>" on stderr and in
-' <target>.ERR (exit code 2); on success <target>.WRN holds the warnings (also on stdout).
+' <target>.ERR (exit code 1; 3 for a bad command line); on success <target>.WRN holds the warnings (also on stdout).
 <Assembly: Reflection.AssemblyVersion("1.0.0.0")>
 
 Module Compiler
@@ -116,7 +116,7 @@ Module Compiler
 
         If Errors.Count > 0 Then
             WriteMessages(errFile, Errors, source, "Error", Console.Error)
-            Return 2
+            Return 1
         End If
         WriteMessages(wrnFile, Warnings, source, "Warning", Console.Out)
 
