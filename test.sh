@@ -4,6 +4,8 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# A folder of its own for temporary files: the IDE's IPC channel puts its socket there.
+export TMPDIR=$(mktemp -d)
 set -e
 for s in stubs/*/build.sh; do [ -f "$s" ] && bash "$s"; done
 dotnet build ADwin.sln -c Debug -nologo -v q

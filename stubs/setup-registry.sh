@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Points the settings that the project's code reads from the (Mono) registry at this checkout:
-# the boot-file folder (ADwin\Directory BTL), the compiler's include and library folders
+# the boot-file folder (ADwin\Directory BTL, read by the library and by the IDE's settings), the compiler's include and library folders
 # (AlreVia\Directory INCLUDE, LIB) and the compiler program (ADwin "ADbasic"), all in the program
 # folder bin/ (or the folder given as first argument), where stubs/adwin/build.sh puts the boot
 # files and stubs/compiler puts ADbasicCompiler.exe and ADbasic_C.exe.
@@ -19,6 +19,7 @@ static class SetReg {
         Registry.SetValue(c + @"AlreVia\Directory", "INCLUDE", a[0]);
         Registry.SetValue(c + @"AlreVia\Directory", "LIB", a[0]);
         Registry.SetValue(c + "ADwin", "ADbasic", a[0] + "/ADbasicCompiler.exe");
+        Registry.SetValue(@"HKEY_LOCAL_MACHINE\Software\GaltaTor GmbH\ADwin\Directory", "BTL", a[0]);
     }
 }
 CS

@@ -9,6 +9,9 @@ Public Class ClassDateiInfo
         ADbasic4
         [LIB]
         Unbekannt
+        ''' <summary>Other names of BAS (a process source file) used by the build and process options.</summary>
+        ABP = BAS
+        ADbasic2_Bas = BAS
     End Enum
 
     Private _Dateiname As String = ""

@@ -110,9 +110,9 @@ Friend Class ClassReg
 
 	Public Function getValue(ByVal name As String, _
 			 ByVal Defaultvalue As System.Drawing.Rectangle) As System.Drawing.Rectangle
-		' Reads through ModulGlobal.Reg, not this instance, so the key open there is the one
+		' Reads through the global Reg, not this instance, so the key open there is the one
 		' consulted.
-		Dim temp As String() = ModulGlobal.Reg.getValue(name, "").Split(" "c)
+		Dim temp As String() = Reg.getValue(name, "").Split(" "c)
 		' Requires exactly four space-separated integers. Any parse failure returns the default.
 		If temp.GetLength(0) = 4 Then
 			Dim tempint(0 To 3) As Integer

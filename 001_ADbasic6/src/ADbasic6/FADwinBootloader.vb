@@ -431,7 +431,7 @@ Public Class FADwinBootloader
                 End Try
             Next
             If cSaved > 0 Then
-                Process.Start("Explorer.Exe", FBD.SelectedPath)
+                System.Diagnostics.Process.Start("Explorer.Exe", FBD.SelectedPath)
             End If
         Finally
             Progressbar(0, If(Abbruch, "canceled", "done"))

@@ -3,7 +3,20 @@ Imports Microsoft.Win32
 Namespace ADbasic6
 Public Class FCompilerOptions
 
+    ''' <summary>Processor types as numbers of intProcessor (T121 is stored as 121).</summary>
+    Public Enum eProcessor
+        T9 = 9
+        T10 = 10
+        T11 = 11
+        T12 = 12
+        T121 = 121
+    End Enum
+
 #Region "Felder"
+    ' TiCo module address and TiCo processor, kept by the project settings (TiCoBasic itself runs as
+    ' its own program).
+    Public intModulAddress As Integer = 1
+    Public ComboBoxTiCo As New ComboBox With {.Text = "TiCo1"}
     Public intADwinSystem As Integer = 3000
     Public intProcessor As Integer = 9
     Public intSpeicher As Integer = 0

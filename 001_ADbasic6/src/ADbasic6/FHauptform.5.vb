@@ -14,38 +14,6 @@ Namespace ADbasic6
 Partial Public Class FHauptform
     Inherits System.Windows.Forms.Form
 
-#Region " Deklarationen "
-
-    Friend WithEvents UcAusgaben As UCAusgaben
-
-    Public clADwinTimer As ClassADwinTimer  'Die Klasse zum Ansteuern des ADwin
-
-    Public LetzterPfad As String    'Das letzte Verzeichnis, aus dem heraus eine Datei geladen wurde.
-
-    Public Sprungliste As cSprungliste
-
-    'Aktions
-    Public ActionFileAddToProject As ClassAction
-    Public ActionFileNewProject As ClassAction
-    Public ActionFileOpenProject As ClassAction
-    Public ActionFileCloseProject As ClassAction
-    Public ActionFileSaveProject As ClassAction
-    Public ActionFileSaveProjectAs As ClassAction
-    Public ActionFileSaveAllFilesOfProject As ClassAction
-    Public ActionFileProjectMakeBinAll As ClassAction
-    Public ActionProjectProgramBootloader As ClassAction
-    Public ActionCompileFile As ClassAction
-    Public ActionMakeFile As ClassAction
-    Public ActionLoadFile As ClassAction
-    Public ActionOptionsProjectSettings As ClassAction
-    Public ActionADsimAddBeginProject As ClassAction
-
-
-    'Für die Meldung im UCAusgaben
-    Private Const OutputMakeAllBinMeldung As String = "Make All Bin Files ..."
-    Private Const OutputMakeAllSelectedBinMeldung As String = "Make Bin Files from selected Files..."
-
-#End Region
 
 #Region " Methoden "
 
@@ -185,7 +153,7 @@ Partial Public Class FHauptform
                         ' Processor 12 selects T12; any other value selects T121.
                         cSL.getModelDeclarations(ProjektEintrag, FCompilerOptions.ADwinSystem, If(FCompilerOptions.intProcessor = 12, cCompileSimulink.eProzessor.T12, cCompileSimulink.eProzessor.T121), cCompileSimulink.eBasAction.Demo, FE.SyntaxEdit, RelativerPfad)
                         ActionFileAddToProject.Execute()
-                        Dim F = ActiveMdiEditorFenster(Me)
+                        Dim F = Me.ActiveMdiEditorFenster
                         If F IsNot Nothing Then
                             If F.DateiInfo.Pfad = "" Then
                                 ' The generated window is discarded if it is still active without
@@ -548,7 +516,7 @@ Partial Public Class FHauptform
         End Try
     End Sub
 
-    Public Sub doCompile(P As Process, Meldung As String, ByRef OK As Boolean)
+    Public Sub doCompile(P As System.Diagnostics.Process, Meldung As String, ByRef OK As Boolean)
         Dim KompilierAusgabe = New List(Of String)
         ' OK is passed back to the caller by reference.
         OK = FCompiler.T12_Compiler_Aufrufen_Simulink(P, KompilierAusgabe, Meldung)

@@ -65,16 +65,16 @@ Partial Public Class FHauptform
             End If
 
             Select Case Child.DateiInfo.DateiTyp
-                Case eDateityp.BAS
+                Case ClassDateiInfo.eDateityp.BAS
                     SaveFileDialog1.FilterIndex = 1
-                Case eDateityp.INC
+                Case ClassDateiInfo.eDateityp.INC
                     SaveFileDialog1.FilterIndex = 2
-                Case eDateityp.LIB
+                Case ClassDateiInfo.eDateityp.LIB
                     SaveFileDialog1.FilterIndex = 3
                 ' There is no ADbasic4 entry to preselect, so an ADbasic4 file opens the dialog on
                 ' the plain Bas filter. Type 4 can only come from the user choosing it, and on T12
                 ' the list has only three entries.
-                Case eDateityp.ADbasic4
+                Case ClassDateiInfo.eDateityp.ADbasic4
                     SaveFileDialog1.FilterIndex = 1
             End Select
 
@@ -82,20 +82,20 @@ Partial Public Class FHauptform
 
 
                 Dim strDatei As String = SaveFileDialog1.FileName
-                Dim eTyp As eDateityp
+                Dim eTyp As ClassDateiInfo.eDateityp
 
                 Select Case SaveFileDialog1.FilterIndex
                     Case 1
-                        eTyp = eDateityp.BAS
+                        eTyp = ClassDateiInfo.eDateityp.BAS
                     Case 2
-                        eTyp = eDateityp.INC
+                        eTyp = ClassDateiInfo.eDateityp.INC
                     Case 3
-                        eTyp = eDateityp.LIB
+                        eTyp = ClassDateiInfo.eDateityp.LIB
                     Case 4
-                        eTyp = eDateityp.ADbasic4
+                        eTyp = ClassDateiInfo.eDateityp.ADbasic4
                 End Select
 
-                If eTyp = eDateityp.LIB Then
+                If eTyp = ClassDateiInfo.eDateityp.LIB Then
                     Dim LibName As String
                     LibName = System.IO.Path.GetFileNameWithoutExtension(SaveFileDialog1.FileName)
 
@@ -113,7 +113,7 @@ Partial Public Class FHauptform
 
                 ' The ADbasic4 export has no result check, so the following steps always run after
                 ' it.
-                If eTyp = eDateityp.ADbasic4 Then
+                If eTyp = ClassDateiInfo.eDateityp.ADbasic4 Then
                     Child.Datei_SpeichernAlsADbasic4(SaveFileDialog1.FileName)
                 Else
                     ' Exit Function leaves the default False result, so a failed save looks to

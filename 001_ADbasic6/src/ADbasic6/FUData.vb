@@ -12,6 +12,7 @@ Module ModulExtensions
     ''' Returns Nothing when no MDI child is active; the active child must be an FEditorFenster,
     ''' because another form type fails the conversion.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ActiveMdiEditorFenster(F As Form) As FEditorFenster
         Return F.ActiveMdiChild
     End Function

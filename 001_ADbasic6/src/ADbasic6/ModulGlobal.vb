@@ -229,7 +229,7 @@ Module ModulGlobal
 
         If Not FileExists(TiCoBasicPfad) Then Exit Sub
 
-        Dim p As New Process
+        Dim p As New System.Diagnostics.Process
         p.StartInfo.FileName = TiCoBasicPfad
         p.StartInfo.Arguments = Chr(34) + Dateiname + Chr(34)
         p.Start()
@@ -293,6 +293,9 @@ Module ModulGlobal
         FehlerBeimSimulinkPatchen
         FalscherMatLabPfad
         UngueltigerLibDateiName
+        TiCo_Fehler
+        Falscher_TiCoTreiber
+        TiCo_Fehler_Wrong_Firmware
     End Enum
     ''' <summary>
     ''' P1 is inserted into the message where the text uses it. A value without a Case leaves s
@@ -367,6 +370,17 @@ Module ModulGlobal
 
             Case eFehlermeldung.UngueltigerLibDateiName
                 s = "Library filename ending with '.X.bas' is not allowed" & Chr(13) & Chr(10) & "( X is a numeral)!"
+            Case eFehlermeldung.TiCo_Fehler
+                s = P1
+            Case eFehlermeldung.Falscher_TiCoTreiber
+                s = "No TiCo communication driver or an incompatible TiCo communication " & vbCr &
+                    "driver process was detected on the ADwin CPU." & vbCr &
+                    "Please press the 'I' button to initialize."
+            Case eFehlermeldung.TiCo_Fehler_Wrong_Firmware
+                s = "Error on load bin file into the TiCo." & vbCr &
+                    "Maybe you have a wrong firmware in your ADwin ethernet interface." & vbCr &
+                    "You need a firmware from version 1.74." & vbCr &
+                    "Use ADconfig to check your firmware version."
 
         End Select
         If s <> "" Then
@@ -468,6 +482,7 @@ Module ModulGlobal
         Make_LIB_Hinweis
         Keine_Dokumente_im_Projekt
         KeinProfilerFile
+        TiCo_Im_Reset
     End Enum
     Public Sub InfoDialog(ByVal Info As eInfo)
         Dim s As String = ""
@@ -488,6 +503,11 @@ Module ModulGlobal
                 s = "No documents in the project !"
             Case eInfo.KeinProfilerFile
                 s = "No Call tree Info File found. " & Chr(13) & "Please Use ""Create Call tree Info File"" !"
+            Case eInfo.TiCo_Im_Reset
+                s = "TiCo processor is stopped." & vbCr & vbCr &
+                    "Please use ""Compile"" or ""Load Bin File"" Or " & vbCr &
+                    "the ""(P2_)TiCo_Start"" instruction of" & vbCr &
+                    "the ADwin CPU."
 
         End Select
         MessageBox.Show(FHauptform.oberstes_Fenster, s, ADbasic6.Programmname, MessageBoxButtons.OK, MessageBoxIcon.Information)

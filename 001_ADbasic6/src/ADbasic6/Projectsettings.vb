@@ -64,6 +64,8 @@ Public Class Projectsettings
       If CO.intProcessor = 12 Then FH.SetStackTest(Me.StackTest)
       If CO.intProcessor = 121 Then FH.SetStackTest(Me.StackTest)
     End If
+    If StoreTiCoProcessor Then CO.ComboBoxTiCo.Text = TiCoProcessor
+    If StoreModuleAddress Then CO.intModulAddress = ModuleAddress
   End Sub
 
   ''' <summary>
@@ -77,6 +79,8 @@ Public Class Projectsettings
     DebugMode = FH.ActionDebugDebugMode.Checked
     StackTest = CO.Stack_Test
     _TimingAnalyzer = FH.ActionDebugTimingAnalyser.Checked
+    TiCoProcessor = CO.ComboBoxTiCo.Text
+    ModuleAddress = CO.intModulAddress
   End Sub
 
   Property StoreDeviceNo() As Boolean
@@ -157,6 +161,36 @@ Public Class Projectsettings
       End If
     End Set
   End Property
+
+  ' TiCo processor and module address (from 006's Projectsettings; used by FProject and FProjectSettings).
+  Public Property StoreTiCoProcessor As Boolean = False
+  Public Property TiCoProcessor As String
+    Get
+      Return _TiCoProcessor
+    End Get
+    Set(value As String)
+      If value = "TiCo1" Or value = "TiCo2" Then
+        _TiCoProcessor = value
+      Else
+        _TiCoProcessor = "TiCo1"
+      End If
+    End Set
+  End Property
+  Private _TiCoProcessor As String
+
+  Public Property StoreModuleAddress As Boolean = False
+  Public Property ModuleAddress As Integer
+    Get
+      Return _ModuleAddress
+    End Get
+    Set(value As Integer)
+      If value < 1 Or value > 15 Then
+        value = 1
+      End If
+      _ModuleAddress = value
+    End Set
+  End Property
+  Private _ModuleAddress As Integer
 
   Public Event EinstellungenGeaendert(ByVal sender As Object)
 

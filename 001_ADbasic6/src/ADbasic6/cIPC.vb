@@ -31,7 +31,7 @@ Namespace ADbasic6
 
 
 			' The viewer gets the window handle so it can build the matching channel names.
-			Parameter = New System.Diagnostics.ProcessStartInfo(Application.StartupPath & "\ADwinHelp.exe", IPC_ID)
+			Parameter = New System.Diagnostics.ProcessStartInfo(IO.Path.Combine(Application.StartupPath, "ADwinHelp.exe"), IPC_ID)
 			Parameter.Arguments = IPC_ID
 			System.Diagnostics.Process.Start(Parameter)
 

@@ -20,7 +20,7 @@ Partial Class MyApplication
       ADwinLog("ADbasic Startup", False)
       ADwinLog(".NET Version:  " + Environment.Version.ToString(), True)
       'For DPI Handling!!!!!!!!
-      If Environment.OSVersion.Version.Major >= 6 Then SetProcessDPIAware()
+      If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Environment.OSVersion.Version.Major >= 6 Then SetProcessDPIAware()
       ADwinLog("After >SetProcessDPIAware<", True)
 
       If isRESTRICTED_MODE() Then

@@ -1,4 +1,4 @@
-Namespace ADbasic5
+Namespace ADbasic6
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FProjectSettings
     Inherits System.Windows.Forms.Form

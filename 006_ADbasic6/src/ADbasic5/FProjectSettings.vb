@@ -1,8 +1,9 @@
 Option Strict On
-Namespace ADbasic5
+Namespace ADbasic6
 Public Class FProjectSettings
 
-    Public Sub Anzeigen(ByVal Projekteinstellungen As Projectsettings)
+    ''' <summary>True when the settings were taken over with OK.</summary>
+    Public Function Anzeigen(ByVal Projekteinstellungen As Projectsettings) As Boolean
         CBDeviceNo.Checked = Projekteinstellungen.StoreDeviceNo()
         CBADwinSystem.Checked = Projekteinstellungen.StoreADwinSystem()
         CBTiCoProcessor.Checked = Projekteinstellungen.StoreTiCoProcessor()
@@ -16,8 +17,10 @@ Public Class FProjectSettings
             Projekteinstellungen.StoreTiCoProcessor = CBTiCoProcessor.Checked
             Projekteinstellungen.StoreModuleAddress = CBModulAdress.Checked
             Projekteinstellungen.Description = TBDescription.Text
+            Return True
         End If
-    End Sub
+        Return False
+    End Function
 
     Private Sub FProjectSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Disposing removes these two boxes from GroupBox1, so debug mode and timing analyzer are

@@ -141,8 +141,6 @@ Public Class ClassADwinTimer
         Dim myADwin As New ADwinSystem
         myADwin.DeviceNumber = DeviceNo
 
-        Dim ret As ClassTiCo.retTyp
-
         'einfachste Kontrolle ob es sich um ein Gerät handelt:
         Try
             If myADwin.isADsimDeskBTL() Then
@@ -155,63 +153,78 @@ Public Class ClassADwinTimer
             Exit Sub
         End Try
 
-        cTiCo.ModulNr = ModulNr
-
         Try
-
-            ' Each query runs only if the previous one returned OK, so ret holds the first result
-            ' that is not OK.
-            ret = cTiCo.Get_Par_All_and_Processstatus_TiCo(ADwinDaten)
-            If ret = ClassTiCo.retTyp.OK Then
-                ret = cTiCo.Get_All_Register_TiCo(ADwinDaten)
-            End If
-            If ret = ClassTiCo.retTyp.OK Then
-                ret = cTiCo.Get_Auslastung_TiCo(ADwinDaten)
-            End If
-            Select Case ret
-                Case ClassTiCo.retTyp.ADwinError
-                    ErgebnisADwinDaten_lesen = eDatenErgebnis.Fehler
-                Case ClassTiCo.retTyp.OK
-                    TiCoFehlerzaehler = 0
-                    ErgebnisADwinDaten_lesen = eDatenErgebnis.DatenGelesen
-                Case ClassTiCo.retTyp.FalscherTreiber
-                    ErgebnisADwinDaten_lesen = eDatenErgebnis.FalscherTreiber
-                ' Other results are tolerated twice in a row, and the third in a row becomes
-                ' Fehler. Only OK resets the counter; ADwinError and FalscherTreiber leave it
-                ' unchanged.
-                Case Else
-                    TiCoFehlerzaehler += 1
-                    ErgebnisADwinDaten_lesen = eDatenErgebnis.DatenNichtGelesen
-                    If TiCoFehlerzaehler >= 3 Then
-                        ErgebnisADwinDaten_lesen = eDatenErgebnis.Fehler
-                    End If
-            End Select
-
-
-            ' Only channels 1 to 4 get text, whatever ret was. TiCoFrequenz 50 (MHz) gives 20 ns
-            ' per tick; Globaldelay 50000 then gives 1,000,000 ns, that is 1000 Hz.
-            For i As Integer = 1 To 4
-                ADwinDaten.FrequenzText(i) = ""
-                ' The Globaldelay > 0 check keeps 1 / Ticks_in_Perioden from dividing by zero.
-                If (ADwinDaten.TiCoVorhanden AndAlso ADwinDaten.Globaldelay(i) > 0) Then
-                    Dim Ticks_in_Perioden As Double = 1000 / ADwinDaten.TiCoFrequenz * ADwinDaten.Globaldelay(i)  'in ns
-                    Dim Frequenz As New ProcessFrequency(1 / (Ticks_in_Perioden * 1.0E-9))
-                    Dim Zeitspanne As New ProcessDelay(ADwinDaten.Globaldelay(i), ADwinDaten.TiCoFrequenz * 1000000) 'Umrechung in Hz
-                    'Text:
-                    ADwinDaten.FrequenzText(i) = " ≈ " & Frequenz.ToString("0.###") & "    ≈ " & Zeitspanne.ToString(AlreVia.Driver.TimeSpan.PrefixFormat.optimal, "0.#####")
-                End If
-            Next i
-
-            ' A missing TiCo overrides every earlier result, including DatenGelesen.
-            If Not ADwinDaten.TiCoVorhanden Then
-                ErgebnisADwinDaten_lesen = eDatenErgebnis.Fehler
-            End If
+            ErgebnisADwinDaten_lesen = CPU_Daten_lesen(myADwin)
         Catch ex As Exception
+            lastTimerErrorMessage = ex.Message
             ErgebnisADwinDaten_lesen = eDatenErgebnis.Fehler
         End Try
 
     End Sub
 
+    ''' <summary>
+    ''' Reads what the ADbasic windows show from the ADwin CPU: Par_1 to Par_80, FPar_1 to FPar_80,
+    ''' workload, free memory and the state of processes 1 to 15 (delay, frequency text, priority,
+    ''' trigger, debug, timing and stack-test flags, lost events, debug error code).
+    ''' </summary>
+    Private Function CPU_Daten_lesen(ByVal myADwin As ADwinSystem) As eDatenErgebnis
+        With ADwinDaten
+            .Processor_Type = myADwin.ProcessorType
+            Dim Pars() As Integer = myADwin.Pars.GetAsArray(FirstArrayIndex.One)
+            Dim FPars() As Double = myADwin.FPars.GetAsArrayDouble(FirstArrayIndex.One)
+            For i As Integer = 1 To 80
+                .Parameter(i) = Pars(i)
+                .FParameterDouble(i) = FPars(i)
+                .FParameter(i) = CSng(FPars(i))
+            Next
+            .Auslastung = myADwin.Workload
+
+            For Each Typ As MemoryTypes.Type In myADwin.ProcessorInfo.ValidMemoryTypes
+                Select Case Typ
+                    Case MemoryTypes.Type.TransputerMemory : .Mem_Transputer = myADwin.GetFreeMemory(Typ)
+                    Case MemoryTypes.Type.PM : .Mem_PM = myADwin.GetFreeMemory(Typ)
+                    Case MemoryTypes.Type.EM : .Mem_EM = myADwin.GetFreeMemory(Typ)
+                    Case MemoryTypes.Type.DM : .Mem_DM = myADwin.GetFreeMemory(Typ)
+                    Case MemoryTypes.Type.DX : .Mem_DX = myADwin.GetFreeMemory(Typ)
+                End Select
+            Next
+
+            .DebugFehlerVorhanden = False
+            For Pro As Integer = 1 To 15
+                Dim Info As ProcessInfo = myADwin.Processes(Pro).Info
+                .ProcessStatus(Pro) = Info.Status
+                .ProcessLoaded(Pro) = (Info.Status = ProcessStatus.Stopped Or Info.Status = ProcessStatus.Running Or Info.Status = ProcessStatus.TryingToStop)
+                .FrequenzText(Pro) = ""
+                If .ProcessLoaded(Pro) Then
+                    .Globaldelay(Pro) = myADwin.Processes(Pro).Delay
+                    .ProcessHigh(Pro) = (Info.Priority = ProcessPriority.High)
+                    .TriggerExtern(Pro) = (Info.TriggerSource = ProcessTriggerSource.External)
+                    .MitDebugInformation(Pro) = Info.HasDebugInfo.GetValueOrDefault
+                    .MitTimingInformation(Pro) = Info.HasTimingInfo.GetValueOrDefault
+                    .MitStackTest(Pro) = Info.HasStackSizeInfo.GetValueOrDefault
+                    .T12LostEvents(Pro) = Info.LostEvents
+                    .DebugInfo(Pro) = Info.DebugErrorCode
+                    ' Same text as for the TiCo: "≈ frequency    ≈ period" of the process cycle.
+                    If Not .TriggerExtern(Pro) AndAlso .Globaldelay(Pro) > 0 Then
+                        Try
+                            .FrequenzText(Pro) = " ≈ " & Info.Frequency.ToString("0.###") & "    ≈ " & Info.Delay.ToString(AlreVia.Driver.TimeSpan.PrefixFormat.optimal, "0.#####")
+                        Catch ex As Exception
+                        End Try
+                    End If
+                Else
+                    .ProcessHigh(Pro) = False
+                    .TriggerExtern(Pro) = False
+                    .MitDebugInformation(Pro) = False
+                    .MitTimingInformation(Pro) = False
+                    .MitStackTest(Pro) = False
+                    .T12LostEvents(Pro) = 0
+                    .DebugInfo(Pro) = 0
+                End If
+                If .DebugInfo(Pro) <> 0 Then .DebugFehlerVorhanden = True
+            Next
+        End With
+        Return eDatenErgebnis.DatenGelesen
+    End Function
     Public Function Lesen_ist_aktiv() As Boolean
         Return ADwin_DatenLesenTaskAktiv
     End Function

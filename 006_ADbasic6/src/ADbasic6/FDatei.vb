@@ -14,8 +14,8 @@ Public Class FDatei
     Private Aktion As eAktion = eAktion.Oeffnen
 
     ''' <summary>
-    ''' Opens a file according to its detected type. Only ADbasic files show this form. A missing
-    ''' file only reports an error.
+    ''' Opens a file according to its detected type. Only TiCoBasic files show this form (open here
+    ''' or with TiCoBasic). A missing file only reports an error.
     ''' </summary>
     Public Sub Datei_Typabhaengig_Oeffnen(ByVal Datei As String)
         Dim Dateityp As eDateityp = Bestimme_Dateityp(Datei)
@@ -23,12 +23,14 @@ Public Class FDatei
             Select Case Dateityp
                 Case eDateityp.NichtVorhanden
                     Fehlermeldung(eFehlermeldung.Datei_nicht_gefunden, Datei)
-                Case eDateityp.TiCoBasicProjekt
+                Case eDateityp.ADbasicProjekt
                     .OpenProjectFile(Datei)
                     .LetzterPfad = Path.GetDirectoryName(Datei)
-                Case eDateityp.ADbasic
-                    Me.LText.Text = Path.GetFileName(Datei) & vbCr & " is a ADbasic file." & vbCr & "What do you want to do ?"
-                    BOpenWith.Text = "Open with ADbasic"
+                Case eDateityp.TiCoBasicProjekt
+                    TicoBasicStarten(Datei)
+                Case eDateityp.TiCoBasic
+                    Me.LText.Text = Path.GetFileName(Datei) & vbCr & " is a TiCoBasic file." & vbCr & "What do you want to do ?"
+                    BOpenWith.Text = "Open with TiCoBasic"
                     ' All three buttons return OK, so the choice is read from Aktion, not from
                     ' ShowDialog. Defaulting to cancel means closing the window without a button
                     ' opens nothing.
@@ -43,16 +45,16 @@ Public Class FDatei
                             End If
                             .LetzterPfad = Path.GetDirectoryName(Datei)
                         Case eAktion.OeffnenMit
-                            ADbasicStarten(Datei)
+                            TicoBasicStarten(Datei)
                     End Select
                 Case eDateityp.Unbekannt
-                    If FrageDialog(eFrage.Ist_eventuell_Kein_TiCoBasic_File, Datei) = Windows.Forms.DialogResult.Yes Then
+                    If FrageDialog(eFrage.Ist_eventuell_Kein_ADbasic_File, Datei) = Windows.Forms.DialogResult.Yes Then
                         If .neues_Editorfenster(Datei, True, False) IsNot Nothing AndAlso Path.GetExtension(Datei).ToUpper = ".BAS" Then
                             InfoDialog(eInfo.Prozesseinstellungen_Pruefen)
                         End If
                         .LetzterPfad = Path.GetDirectoryName(Datei)
                     End If
-                Case eDateityp.TiCoBasic
+                Case eDateityp.ADbasic
                     .neues_Editorfenster(Datei, True, False)
                     .LetzterPfad = Path.GetDirectoryName(Datei)
             End Select

@@ -22,12 +22,19 @@ Partial Public Class FPar
         eInDiesemFile
         eInAnderemFile
         eInDiesemUndAnderemFile
+        ' The scan (ClassParFParScan) combines these two with Or: both together give eInDiesemUndAnderemFile.
+        eImEditorFarbeEnabled = eInDiesemFile
+        eAndererEditorFarbeEnabled = eInAnderemFile
     End Enum
     ''' <summary>
     ''' Same layout as Par_Hexanzeige: grid row r reads index r + 1, and index 0 is only reset by
     ''' Benutzung_loeschen.
     ''' </summary>
     Public Par_Benutzung(80) As eBenutzungTyp
+    ''' <summary>Usage of FPAR_1 to FPAR_80, laid out like Par_Benutzung.</summary>
+    Public FPar_Benutzung(80) As eBenutzungTyp
+    ''' <summary>Number of digits shown for FPar values (FSettings.DigitsFParDouble).</summary>
+    Public AnzahlStellenDouble As Integer = 7
     Public StatusLabel As ToolStripStatusLabel = Nothing
 
     Public Event Parameter_setzen(ByVal Wert As Object, ByVal index As Short, ByVal typ As eParameterTyp)
@@ -44,6 +51,7 @@ Partial Public Class FPar
     Public Sub Benutzung_loeschen(ByVal doRefresh As Boolean)
         For i As Integer = 0 To Par_Benutzung.GetLength(0) - 1
             Par_Benutzung(i) = eBenutzungTyp.eFarbeEnabled
+            FPar_Benutzung(i) = eBenutzungTyp.eFarbeEnabled
         Next
         ' Passing False lets the caller change several entries and refresh once.
         If doRefresh = True Then
@@ -81,7 +89,8 @@ Partial Public Class FPar
             If (editingActive And col = 0 And row = i) = False Then
                 DgvParameter(0, i).Value = HexDezNachText(Daten.Parameter(i + 1), Par_Hexanzeige(i + 1))
             End If
-            DgvParameter(1, i).Value = ""
+            ' FPar values with the number of digits set in the options (7 or 15).
+            DgvParameter(1, i).Value = If(AnzahlStellenDouble > 7, Daten.FPar_Darstellung_Double_15Stellen(i + 1), Daten.FPar_Darstellung_Double_7Stellen(i + 1))
         Next
     End Sub
 
@@ -123,14 +132,12 @@ Partial Public Class FPar
         If Col = 0 Then
             Benutzung = Par_Benutzung(row + 1)
         Else
-            Benutzung = eBenutzungTyp.eFarbeEnabled
+            Benutzung = FPar_Benutzung(row + 1)
         End If
 
         ' Entry 0 is empty, so an unused parameter switches cell tooltips off in the next line.
         Text = Benutzung_text(Benutzung)
-        ' The tooltip always goes on the Par cell of the row, even when the mouse is over column
-        ' 1.
-        DgvParameter(0, row).ToolTipText = Text
+        DgvParameter(Col, row).ToolTipText = Text
         DgvParameter.ShowCellToolTips = Text <> ""
 
     End Sub
@@ -232,8 +239,8 @@ Partial Public Class FPar
         Dim Farbe As Drawing.Color
         Dim Benutzung As eBenutzungTyp
 
-        ' The FPar column is always drawn in the disabled colour, whatever its usage.
-        If Me.DgvParameter.Enabled = False Or e.ColumnIndex = 1 Then
+        ' Each column is coloured by the usage of its Par or FPar.
+        If Me.DgvParameter.Enabled = False Then
             Farbe = FarbeDisabled
 
         Else
@@ -241,7 +248,7 @@ Partial Public Class FPar
             If e.ColumnIndex = 0 Then
                 Benutzung = Par_Benutzung(e.RowIndex + 1)
             Else
-                Benutzung = eBenutzungTyp.eFarbeEnabled
+                Benutzung = FPar_Benutzung(e.RowIndex + 1)
             End If
 
             Select Case Benutzung

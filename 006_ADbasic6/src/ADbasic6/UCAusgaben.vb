@@ -35,6 +35,10 @@ Public Class UCAusgaben
         DebugFenster.EnableListview = False
     End Sub
 
+    Public Sub TimingFenster_Disablen()
+        TimingFenster.EnableGrid = False
+    End Sub
+
 
     Private Sub TSInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSInfo.Click, TSToDo.Click, TSFind.Click, TSParameterScan.Click, TSDeclarations.Click, TSDebug.Click, TSTiming.Click
         ' Nach dem Aufrufen einer Fehlermeldung muss das Fenster wieder zu sehen sein

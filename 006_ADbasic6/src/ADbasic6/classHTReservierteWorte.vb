@@ -24,7 +24,7 @@ Public Class classHTReservierteWorte
     eProzessorTyp.TiCo Or _
     eProzessorTyp.Transputer_mit_Float Or eProzessorTyp.Transputer_ohne_Float Or _
     eProzessorTyp.T9 Or eProzessorTyp.T10 Or eProzessorTyp.T11 Or eProzessorTyp.T12 Or eProzessorTyp.T121), _
-    New cEintrag("_Rem", AdwinParser.ADLexerToken.Rem, _
+    New cEintrag("_Rem", AdwinParser.ADLexerToken.[Rem], _
     eProzessorTyp.TiCo Or _
     eProzessorTyp.Transputer_mit_Float Or eProzessorTyp.Transputer_ohne_Float Or _
     eProzessorTyp.T9 Or eProzessorTyp.T10 Or eProzessorTyp.T11 Or eProzessorTyp.T12 Or eProzessorTyp.T121), _
