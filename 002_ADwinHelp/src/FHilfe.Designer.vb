@@ -66,7 +66,7 @@ Partial Class FHilfe
            '
            'IL
            '
-           Me.IL.ImageStream = CType(resources.GetObject("IL.ImageStream"), System.Windows.Forms.ImageListStreamer)
+           Me.IL.Images.AddRange(Leere_Bilder(6))
            Me.IL.TransparentColor = System.Drawing.Color.Fuchsia
            Me.IL.Images.SetKeyName(0, "Control_TreeView.bmp")
            Me.IL.Images.SetKeyName(1, "List_Bullets.bmp")
@@ -216,7 +216,7 @@ Partial Class FHilfe
            '
            'ILReiter
            '
-           Me.ILReiter.ImageStream = CType(resources.GetObject("ILReiter.ImageStream"), System.Windows.Forms.ImageListStreamer)
+           Me.ILReiter.Images.AddRange(Leere_Bilder(1))
            Me.ILReiter.TransparentColor = System.Drawing.Color.White
            Me.ILReiter.Images.SetKeyName(0, "CloseEnabled.bmp")
            '
@@ -337,12 +337,12 @@ Partial Class FHilfe
 	Friend WithEvents TPInhalt As System.Windows.Forms.TabPage
 	Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
 	Friend WithEvents TPSuche As System.Windows.Forms.TabPage
-       Friend WithEvents UcSuche1 As ADwinHelp.ucSuche
-       Friend WithEvents UcInhalt1 As ADwinHelp.ucInhalt
+       Friend WithEvents UcSuche1 As ADbasic6.ucSuche
+       Friend WithEvents UcInhalt1 As ADbasic6.ucInhalt
 	Friend WithEvents TPIndex As System.Windows.Forms.TabPage
-       Friend WithEvents UcIndex1 As ADwinHelp.ucIndex
+       Friend WithEvents UcIndex1 As ADbasic6.ucIndex
 	Friend WithEvents TPBefehle As System.Windows.Forms.TabPage
-       Friend WithEvents UcBefehle1 As ADwinHelp.ucBefehle
+       Friend WithEvents UcBefehle1 As ADbasic6.ucBefehle
 	Friend WithEvents Panel1 As System.Windows.Forms.Panel
 	Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
 	Friend WithEvents IL As System.Windows.Forms.ImageList

@@ -676,7 +676,7 @@ Public Class classHilfeInfo
 
 
                     Catch ex As Exception
-                        ModulGlobal.Fehlermeldung(ex)
+                        Fehlermeldung(ex)
                         Return False
                     End Try
                 Next
@@ -714,7 +714,7 @@ Public Class classHilfeInfo
 
 
                     Catch ex As Exception
-                        ModulGlobal.Fehlermeldung(ex)
+                        Fehlermeldung(ex)
                         Return False
                     End Try
                 Next
@@ -738,7 +738,7 @@ Public Class classHilfeInfo
 
 
             Catch ex As Exception
-                ModulGlobal.Fehlermeldung(ex)
+                Fehlermeldung(ex)
                 Return False
             Finally
 

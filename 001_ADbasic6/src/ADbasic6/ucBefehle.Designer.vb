@@ -23,7 +23,7 @@ Partial Class ucBefehle
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.TC = New ADbasic6.TabControlEx
+        Me.TC = New TabControlEx
         Me.TabPage1 = New System.Windows.Forms.TabPage
         Me.TabPage2 = New System.Windows.Forms.TabPage
         Me.TC.SuspendLayout()
@@ -71,7 +71,7 @@ Partial Class ucBefehle
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents TC As ADbasic6.TabControlEx
+    Friend WithEvents TC As TabControlEx
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
 

@@ -147,14 +147,14 @@ Public Class ucBefehle
     Public Function Syncronisiere(ByVal Datei As String) As Boolean
         Dim Tab As String = ""
 
-        If FCompilerOptions.ADwinSystem = FCompilerOptions.eADwinSystem.Card Then Return False
-        If FCompilerOptions.ADwinSystem = FCompilerOptions.eADwinSystem.Gold Then
+        If IPC_ADwinSystem = IPC_ADwinHelp.IPC_ADwinHelp.eADwinSystem.Katze Then Return False
+        If IPC_ADwinSystem = IPC_ADwinHelp.IPC_ADwinHelp.eADwinSystem.GoldI Then
             Tab = "Gold"
-        ElseIf FCompilerOptions.ADwinSystem = FCompilerOptions.eADwinSystem.L16 Then
+        ElseIf IPC_ADwinSystem = IPC_ADwinHelp.IPC_ADwinHelp.eADwinSystem.L16 Then
             Tab = "L16"
-        ElseIf FCompilerOptions.ADwinSystem = FCompilerOptions.eADwinSystem.Pro Then
+        ElseIf IPC_ADwinSystem = IPC_ADwinHelp.IPC_ADwinHelp.eADwinSystem.ProI Then
             Tab = "Pro I / II"
-        ElseIf FCompilerOptions.ADwinSystem = FCompilerOptions.eADwinSystem.GoldII Then
+        ElseIf IPC_ADwinSystem = IPC_ADwinHelp.IPC_ADwinHelp.eADwinSystem.GoldII Then
             Tab = "Gold II"
         End If
 
@@ -212,7 +212,7 @@ Public Class ucBefehle
         Dim Seite As String = Seite_Extrahieren(Url)
         If Seite.StartsWith("ica") Then
             If FPinout Is Nothing Then FPinout = New FPinbelegung()
-            FPinout.Anzeigen(Url, FHauptform)
+            FPinout.Anzeigen(Url, Me.FindForm)
             Return True
         End If
         Return False

@@ -29,13 +29,13 @@ Partial Class ucInhalt
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip
         Me.ToolStripButton2 = New System.Windows.Forms.ToolStripButton
         Me.ToolStripButton3 = New System.Windows.Forms.ToolStripButton
-        Me.TV = New ADbasic6.BuffertTreeView
+        Me.TV = New BuffertTreeView
         Me.ToolStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
         'IL
         '
-        Me.IL.ImageStream = CType(resources.GetObject("IL.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.IL.Images.AddRange(Leere_Bilder(3))
         Me.IL.TransparentColor = System.Drawing.Color.Fuchsia
         Me.IL.Images.SetKeyName(0, "HelpFile.bmp")
         Me.IL.Images.SetKeyName(1, "book_angle.bmp")
@@ -99,7 +99,7 @@ Partial Class ucInhalt
 
     End Sub
     Friend WithEvents IL As System.Windows.Forms.ImageList
-    Friend WithEvents TV As ADbasic6.BuffertTreeView
+    Friend WithEvents TV As BuffertTreeView
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
     Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripButton3 As System.Windows.Forms.ToolStripButton

@@ -24,9 +24,12 @@ Public Class BuffertTreeView
         ' wParam is the mask and lParam the value, so passing the flag in both turns on only that
         ' bit and leaves other extended styles as they are. This runs on every handle creation
         ' because a recreated handle loses the style.
-        SendMessage(Me.Handle, TVM_SETEXTENDEDSTYLE, _
-          CType(TVS_EX_DOUBLEBUFFER, IntPtr), _
-          CType(TVS_EX_DOUBLEBUFFER, IntPtr))
+        ' user32.dll exists on Windows only.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            SendMessage(Me.Handle, TVM_SETEXTENDEDSTYLE, _
+              CType(TVS_EX_DOUBLEBUFFER, IntPtr), _
+              CType(TVS_EX_DOUBLEBUFFER, IntPtr))
+        End If
 
         MyBase.OnHandleCreated(e)
     End Sub

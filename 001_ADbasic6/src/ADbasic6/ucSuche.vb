@@ -62,6 +62,13 @@ Public Class ucSuche
         Next
     End Sub
 
+    ''' <summary>
+    ''' Empties the hit list when another help file is loaded.
+    ''' </summary>
+    Public Sub Suchergebnisse_Loeschen()
+        LBSuche.Items.Clear()
+    End Sub
+
     Private Sub TBSuche_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TBSuche.KeyDown
         If e.KeyValue = 13 Then 'Enter gedrückt
             Dim W = TBSuche.Text.Trim
