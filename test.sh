@@ -17,7 +17,8 @@ rm -rf TestResults && mkdir -p TestResults
 i=0
 for d in "${dlls[@]}"; do
   i=$((i+1))
-  xvfb-run -a -s "-screen 0 1280x1024x24" timeout 1200 mono "$runner" "$d" -noshadow -parallel none -xml "TestResults/$i.xml"
+  # A home of its own: the IDE keeps its settings and layout in the user's (Mono) registry there.
+  HOME="$TMPDIR/home" xvfb-run -a -s "-screen 0 1280x1024x24" timeout 1200 mono "$runner" "$d" -noshadow -parallel none -xml "TestResults/$i.xml"
 done
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET

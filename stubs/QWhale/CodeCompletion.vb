@@ -262,7 +262,7 @@ Namespace QWhale.Syntax.CodeCompletion
         End Sub
 
         ''' <summary>All snippets, folders flattened.</summary>
-        Public Function AllSnippets() As List(Of CodeSnippet)
+        Private Function AllSnippets() As List(Of CodeSnippet)
             Dim l As New List(Of CodeSnippet)
             Collect(Me, l)
             Return l

@@ -27,7 +27,7 @@ Namespace QWhale.Common
     End Interface
 
     ''' <summary>Painter on a Graphics: measures the fixed-pitch font and draws strings.</summary>
-    Public Class Painter
+    Friend Class Painter
         Implements IPainter
         Private _font As Font = New Font("Courier New", 10)
         Private _fontStyle As FontStyle = FontStyle.Regular

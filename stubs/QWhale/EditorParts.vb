@@ -10,8 +10,7 @@ Namespace QWhale.Editor.CodeCompletion
         None = 0
         KeepActive = 1
         AcceptOnTab = 2
-        AcceptOnSpace = 4
-        DisableCompletion = 8
+        DisableCompletion = 4
     End Enum
 
     Public Interface ICodeCompletionHint
@@ -105,7 +104,6 @@ Namespace QWhale.Editor
         Public Property DrawStage As DrawStage
         Public Property DrawState As DrawState
         Public Property Painter As IPainter
-        Public Property Handled As Boolean
     End Class
 
     Public Class NotifyEventArgs
@@ -263,7 +261,7 @@ Namespace QWhale.Editor
         End Sub
 
         ''' <summary>The innermost range that starts on line, or Nothing.</summary>
-        Public Function RangeAt(line As Integer) As OutlineRange
+        Friend Function RangeAt(line As Integer) As OutlineRange
             Dim found As OutlineRange = Nothing
             For Each r As OutlineRange In Ranges
                 If r.StartPoint.Y = line Then found = r
@@ -275,14 +273,6 @@ Namespace QWhale.Editor
             Dim r As OutlineRange = RangeAt(line)
             If r IsNot Nothing Then
                 r.Visible = False
-                Owner?.OutlineChanged()
-            End If
-        End Sub
-
-        Public Sub Expand(line As Integer)
-            Dim r As OutlineRange = RangeAt(line)
-            If r IsNot Nothing Then
-                r.Visible = True
                 Owner?.OutlineChanged()
             End If
         End Sub
@@ -305,7 +295,7 @@ Namespace QWhale.Editor
         End Sub
 
         ''' <summary>True when the line is hidden inside a collapsed range.</summary>
-        Public Function IsHidden(line As Integer) As Boolean
+        Friend Function IsHidden(line As Integer) As Boolean
             If Not _allow Then Return False
             For Each r As OutlineRange In Ranges
                 If Not r.Visible AndAlso line > r.StartPoint.Y AndAlso line <= r.EndPoint.Y Then Return True
@@ -335,9 +325,6 @@ Namespace QWhale.Editor
         ''' <summary>Text position (column, line) of a display position.</summary>
         Public Function DisplayPointToPoint(x As Integer, y As Integer) As Point
             Return New Point(x, _owner.TextLineOf(y))
-        End Function
-        Public Function PointToDisplayPoint(x As Integer, y As Integer) As Point
-            Return New Point(x, _owner.DisplayLineOf(y))
         End Function
         Public Sub GetOutlineRanges(ranges As IList(Of IRange)) Implements ICollapsable.GetOutlineRanges
             _owner.Outlining.GetOutlineRanges(ranges)

@@ -32,7 +32,7 @@ Namespace QWhale.Editor
             _owner = owner
         End Sub
 
-        Public ReadOnly Property PrintDocument As PrintDocument
+        Friend ReadOnly Property PrintDocument As PrintDocument
             Get
                 If _doc Is Nothing Then
                     _doc = New PrintDocument

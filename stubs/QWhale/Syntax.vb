@@ -55,10 +55,6 @@ Namespace QWhale.Syntax
         Public Property Description As String = ""
         Public Sub New()
         End Sub
-        Public Sub New(position As Point, description As String)
-            Me.Position = position
-            Me.Description = description
-        End Sub
     End Class
 
     ''' <summary>One change of a line: Len characters at Start are replaced by Text.</summary>

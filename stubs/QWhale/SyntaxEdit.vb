@@ -50,6 +50,9 @@ Namespace QWhale.Editor
         Private _hint As ICodeCompletionHint
         Private ReadOnly _parseTimer As New Timer With {.Interval = 400}
         Private ReadOnly _completionTimer As New Timer
+        Private ReadOnly _hoverTimer As New Timer
+        Private _hoverPoint As New Point(-1, -1)
+        Private _hoverWord As New Point(-1, -1)
         Private _completionChar As Char
         Private _mouseSelecting As Boolean
         Private _lastQuickInfo As New Point(-1, -1)
@@ -102,6 +105,7 @@ Namespace QWhale.Editor
                                          End Sub
             AddHandler _parseTimer.Tick, AddressOf ParseTimer_Tick
             AddHandler _completionTimer.Tick, AddressOf CompletionTimer_Tick
+            AddHandler _hoverTimer.Tick, AddressOf HoverTimer_Tick
             AllowDrop = True
             Source = New TextSource.TextSource
             InitKeyList()
@@ -432,7 +436,7 @@ Namespace QWhale.Editor
         End Sub
 
         ''' <summary>Scrolls so that the text position is shown.</summary>
-        Public Sub MakeVisible(p As Point)
+        Friend Sub MakeVisible(p As Point)
             If Not IsHandleCreated AndAlso _source Is Nothing Then Return
             If Outlining.IsHidden(p.Y) Then
                 For Each r As OutlineRange In Outlining.Ranges
@@ -466,13 +470,13 @@ Namespace QWhale.Editor
         End Function
 
         ''' <summary>Client point to a text position.</summary>
-        Public Function ScreenToText(x As Integer, y As Integer) As Point
+        Friend Function ScreenToText(x As Integer, y As Integer) As Point
             Dim d As Point = ScreenToDisplay(x, y)
             Return _source.ValidPosition(New Point(d.X, TextLineOf(d.Y)))
         End Function
 
         ''' <summary>Text position to the client point of its top left corner.</summary>
-        Public Function TextToScreen(p As Point) As Point
+        Friend Function TextToScreen(p As Point) As Point
             Return New Point(TextLeft + (p.X - _left) * _painter.FontWidth, (DisplayLineOf(p.Y) - _top) * LineHeight)
         End Function
 #End Region
@@ -742,8 +746,41 @@ Namespace QWhale.Editor
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
             If _mouseSelecting AndAlso e.Button = MouseButtons.Left Then
                 _selection.MoveCaret(ScreenToText(e.X, e.Y), True)
+            ElseIf e.Button = MouseButtons.None AndAlso e.X >= TextLeft Then
+                ' Resting the mouse on a word shows its quick info (parser option QuickInfoTips).
+                Dim p As Point = ScreenToText(e.X - _painter.FontWidth \ 2, e.Y)
+                If p <> _hoverPoint Then
+                    _hoverPoint = p
+                    If _hoverWord.Y >= 0 AndAlso _hint IsNot Nothing AndAlso _hint.Visible AndAlso TypeOf _hint.Provider Is QuickInfo Then
+                        If p.Y <> _hoverWord.Y OrElse p.X < _hoverWord.X OrElse p.X >= _hoverWord.X + Math.Max(1, GetWordLength(p)) Then _hint.Close(False)
+                    End If
+                    _hoverTimer.Stop()
+                    _hoverTimer.Interval = SyntaxConsts.DefaultCompletionDelay
+                    _hoverTimer.Start()
+                End If
             End If
             MyBase.OnMouseMove(e)
+        End Sub
+
+        Private Function GetWordLength(p As Point) As Integer
+            Dim l, r As Integer
+            If _source.Lines.GetWord(_source.Lines(p.Y), p.X, l, r) Then Return r - l + 1
+            Return 0
+        End Function
+
+        Private Sub HoverTimer_Tick(sender As Object, e As EventArgs)
+            _hoverTimer.Stop()
+            Dim p As SyntaxParser = Parser
+            If p Is Nothing OrElse (p.Options And SyntaxOptions.QuickInfoTips) = 0 OrElse Not Focused Then Return
+            If _box IsNot Nothing AndAlso _box.Visible Then Return
+            If Not ClientRectangle.Contains(PointToClient(MousePosition)) Then Return
+            Dim hp As Point = _hoverPoint
+            If hp.Y < 0 OrElse hp.Y >= _source.Lines.Count Then Return
+            Dim l, r As Integer
+            If Not _source.Lines.GetWord(_source.Lines(hp.Y), hp.X, l, r) Then Return
+            If _hint IsNot Nothing AndAlso _hint.Visible AndAlso _hoverWord = New Point(l, hp.Y) Then Return
+            _hoverWord = New Point(l, hp.Y)
+            RunCompletion(CodeCompletionType.QuickInfo, ChrW(0), New Point(r + 1, hp.Y))
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
@@ -1043,9 +1080,13 @@ Namespace QWhale.Editor
 
         ''' <summary>Asks the parser for a completion and shows what it provides.</summary>
         Friend Sub RunCompletion(type As CodeCompletionType, keyChar As Char)
+            RunCompletion(type, keyChar, _source.Position)
+        End Sub
+
+        ''' <summary>Asks the parser for a completion at pos (the caret, or the end of a word under the mouse).</summary>
+        Friend Sub RunCompletion(type As CodeCompletionType, keyChar As Char, pos As Point)
             Dim p As SyntaxParser = Parser
             If p Is Nothing Then Return
-            Dim pos As Point = _source.Position
             Dim text As String = _source.Lines(pos.Y)
             Dim e As New CodeCompletionArgs With {.CompletionType = type, .KeyChar = keyChar, .StartPosition = pos, .EndPosition = pos, .Lexer = _lexer}
             Try
@@ -1157,10 +1198,6 @@ Namespace QWhale.Editor
 #End Region
 
 #Region "Load and save"
-        Public Sub LoadFile(fileName As String)
-            LoadFile(fileName, System.Text.Encoding.Default)
-        End Sub
-
         Public Sub LoadFile(fileName As String, encoding As System.Text.Encoding)
             Using r As New StreamReader(fileName, encoding, True)
                 LoadStream(r)
@@ -1181,11 +1218,6 @@ Namespace QWhale.Editor
             _source.Position = New Point(0, 0)
             _selection.ResetAnchor()
             SetTop(0)
-        End Sub
-
-        Public Sub SaveFile(fileName As String)
-            File.WriteAllText(fileName, _source.Text)
-            _source.Modified = False
         End Sub
 
         Public Sub SaveStream(writer As TextWriter)
@@ -1292,10 +1324,6 @@ Namespace QWhale.Editor
             _selection.SetSelection(New Point(m.Index, line), New Point(m.Index + m.Length, line))
             MakeVisible(_source.Position)
             Return True
-        End Function
-
-        Public Function Find(text As String) As Boolean
-            Return Find(text, SearchOptions, Nothing)
         End Function
 
         Public Function Find(text As String, options As SearchOptions, expression As Regex) As Boolean
@@ -1433,6 +1461,7 @@ Namespace QWhale.Editor
             If disposing Then
                 _parseTimer.Dispose()
                 _completionTimer.Dispose()
+                _hoverTimer.Dispose()
                 If _searchDialog IsNot Nothing Then _searchDialog.Dispose()
                 If _defaultMenu IsNot Nothing Then _defaultMenu.Dispose()
             End If

@@ -77,7 +77,7 @@ Namespace QWhale.Editor.TextSource
         Public Sub ToggleBookMark(position As Point)
             If RemoveAll(Function(b) b.Line = position.Y) = 0 Then SetBookMark(New BookMark(position.Y, position.X, Integer.MaxValue))
         End Sub
-        Public Function FindBookMark(line As Integer) As BookMark
+        Friend Function FindBookMark(line As Integer) As BookMark
             Return Find(Function(b) b.Line = line)
         End Function
     End Class
@@ -124,7 +124,7 @@ Namespace QWhale.Editor.TextSource
                 If l.Line = line Then list.Add(l)
             Next
         End Sub
-        Public Function GetLineStyle(line As Integer) As Integer
+        Friend Function GetLineStyle(line As Integer) As Integer
             Dim ls As LineStyle = Find(Function(l) l.Line = line)
             Return If(ls Is Nothing, -1, ls.Index)
         End Function
@@ -229,7 +229,7 @@ Namespace QWhale.Editor.TextSource
             Return True
         End Function
 
-        Public Shared Function IsWordChar(c As Char) As Boolean
+        Friend Shared Function IsWordChar(c As Char) As Boolean
             Return Char.IsLetterOrDigit(c) OrElse c = "_"c
         End Function
 
@@ -352,12 +352,6 @@ Namespace QWhale.Editor.TextSource
             If _updateCount = 0 AndAlso _pending <> NotifyState.None Then Notify(NotifyState.None)
         End Sub
 
-        Public ReadOnly Property UpdateCount As Integer
-            Get
-                Return _updateCount
-            End Get
-        End Property
-
         Public Property Modified As Boolean
             Get
                 Return _modified
@@ -383,7 +377,7 @@ Namespace QWhale.Editor.TextSource
             End Set
         End Property
 
-        Public Function ValidPosition(p As Point) As Point
+        Friend Function ValidPosition(p As Point) As Point
             Dim y As Integer = Math.Max(0, Math.Min(p.Y, LineList.Count - 1))
             Dim x As Integer = Math.Max(0, Math.Min(p.X, LineList(y).Length))
             Return New Point(x, y)
@@ -404,7 +398,7 @@ Namespace QWhale.Editor.TextSource
         End Sub
 
         ''' <summary>Colour codes of a line lexed now, with all declarations the last parse found.</summary>
-        Public Function LexColors(index As Integer) As Short()
+        Friend Function LexColors(index As Integer) As Short()
             Dim s As String = LineList(index)
             Dim c As Short() = New Short(Math.Max(0, s.Length) - 1) {}
             If Lexer IsNot Nothing AndAlso s.Length > 0 Then
@@ -417,7 +411,7 @@ Namespace QWhale.Editor.TextSource
         End Function
 
         ''' <summary>Colour codes of a line (style + 1 per character), lexed when not known yet.</summary>
-        Public Function GetColors(index As Integer) As Short()
+        Friend Function GetColors(index As Integer) As Short()
             If index < 0 OrElse index >= LineList.Count Then Return Nothing
             Dim c As Short() = _colors(index)
             If c Is Nothing OrElse c.Length <> LineList(index).Length Then
@@ -453,7 +447,7 @@ Namespace QWhale.Editor.TextSource
         End Property
 
         ''' <summary>Text between two positions (a before b).</summary>
-        Public Function GetText(a As Point, b As Point) As String
+        Friend Function GetText(a As Point, b As Point) As String
             a = ValidPosition(a) : b = ValidPosition(b)
             If a.Y = b.Y Then Return LineList(a.Y).Substring(a.X, Math.Max(0, b.X - a.X))
             Dim sb As New System.Text.StringBuilder(LineList(a.Y).Substring(a.X))
@@ -465,24 +459,24 @@ Namespace QWhale.Editor.TextSource
         End Function
 
         ''' <summary>End position of text inserted at start.</summary>
-        Public Shared Function EndOf(start As Point, text As String) As Point
+        Friend Shared Function EndOf(start As Point, text As String) As Point
             Dim parts As String() = Common.StringItem.Split(text)
             If parts.Length = 1 Then Return New Point(start.X + parts(0).Length, start.Y)
             Return New Point(parts(parts.Length - 1).Length, start.Y + parts.Length - 1)
         End Function
 
-        Public Function InsertText(pos As Point, text As String) As Point
+        Friend Function InsertText(pos As Point, text As String) As Point
             Return ReplaceText(pos, pos, text)
         End Function
 
-        Public Function DeleteText(a As Point, b As Point) As String
+        Friend Function DeleteText(a As Point, b As Point) As String
             Dim old As String = GetText(a, b)
             ReplaceText(a, b, "")
             Return old
         End Function
 
         ''' <summary>Replaces the text between a and b (a before b) by text; returns the end of the new text.</summary>
-        Public Function ReplaceText(a As Point, b As Point, text As String) As Point
+        Friend Function ReplaceText(a As Point, b As Point, text As String) As Point
             a = ValidPosition(a) : b = ValidPosition(b)
             If b.Y < a.Y OrElse (b.Y = a.Y AndAlso b.X < a.X) Then
                 Dim t As Point = a : a = b : b = t
@@ -595,7 +589,7 @@ Namespace QWhale.Editor.TextSource
             End Try
         End Sub
 
-        Public Sub ClearUndo()
+        Friend Sub ClearUndo()
             _undo.Clear()
             _redo.Clear()
         End Sub
