@@ -709,7 +709,7 @@ End Sub
         main.frmADwin.ShowDialog()
     End Sub
 
-    Private Sub J_frmMain_Closing(ByVal sender As Object, ByVal e As CancelEventArgs)
+    Private Sub J_frmMain_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
         ' Closing is always cancelled here. programmende then ends the process with End, which
         ' does not return.
         e.Cancel = True
@@ -733,7 +733,7 @@ End Sub
 
     End Sub
 
-    Private Sub J_frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub J_frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         PanelsAnordnen()
     End Sub
 

@@ -744,10 +744,11 @@ Partial Public Class J_frmMain
                                     Else
                                         strCANidMsg = ""
                                     End If
-                                    ' Passes the Send SUB's own parameter names on, so the
-                                    ' call matches the TRANSMIT_DYN parameter list built from
-                                    ' the same header string.
-                                    myFunctionList.Add(strEinzug & strTransmit & "(" & strmodulecan_noHeader & strTrennungmoduleMessageHeader & strSendMsgboxRumpf & strCANidMsg & ")")
+                                    ' TRANSMIT_DYN gets the Send SUB's own parameter names, so
+                                    ' the call matches its parameter list built from the same
+                                    ' header string; TRANSMIT gets the module, channel and box
+                                    ' values, as Read_Msg does in Receive_.
+                                    myFunctionList.Add(strEinzug & strTransmit & "(" & If(strTransmit.StartsWith("TRANSMIT_DYN"), strmodulecan_noHeader & strTrennungmoduleMessageHeader, strmodulecan_noRumpf & strTrennungmoduleMessageRumpf) & strSendMsgboxRumpf & strCANidMsg & ")")
                                     decEinzug()
                                     decEinzug()
                                     myFunctionList.Add(strEinzug & "ENDSUB")
@@ -1825,7 +1826,10 @@ Partial Public Class J_frmMain
                     strInclude = Mid(strFilename, intZeilenumbruch)
                     Call inc(intZeilenumbruch)
                 Loop Until (InStr(strInclude, "\") = 0)
+                strInclude = Mid(strInclude, InStrRev(strInclude, "/") + 1)
                 strProjectname = Mid(strInclude, 1, InStr(strInclude, ".") - 1)
+                ' The process and project files are written beside the include file.
+                Dim strOrdner As String = Mid(strFilename, 1, strFilename.Length - strInclude.Length)
 
                 '------------Projektdatei ------file -------------
                 myProjectfile.Add("ADbasic Project File 1002000")
@@ -1885,13 +1889,13 @@ Partial Public Class J_frmMain
                 ' Copy_Messages needs its own process.
                 If (frmADwin.J_rtnMessageboxDynamisch.Checked = True) Or (blnOnlinemode = True) Then
                     streamwriter.Close()
-                    streamwriter = New StreamWriter(strmsgadmin, False, System.Text.Encoding.Default)
+                    streamwriter = New StreamWriter(strOrdner & strmsgadmin, False, System.Text.Encoding.Default)
                     For Each strRow In myMsgAdmin
                         streamwriter.WriteLine(strRow)
                     Next
                     streamwriter.Close()
 
-                    streamwriter = New StreamWriter(strProjectfile, False, System.Text.Encoding.Default)
+                    streamwriter = New StreamWriter(strOrdner & strProjectfile, False, System.Text.Encoding.Default)
                     For Each strRow In myProjectfile
                         streamwriter.WriteLine(strRow)
                     Next
@@ -1899,7 +1903,7 @@ Partial Public Class J_frmMain
                     If Not blnBeispiel Then frmQuellcode.PgbCreation.Value = 90
                     streamwriter.Close()
 
-                    streamwriter = New StreamWriter(strWork, False, System.Text.Encoding.Default)
+                    streamwriter = New StreamWriter(strOrdner & strWork, False, System.Text.Encoding.Default)
                     ' Index 1 is the Process_Number line, since index 0 is the header line.
                     ' msgadmin has already been written with its own number; only the work
                     ' file gets 2.
@@ -1955,6 +1959,7 @@ Partial Public Class J_frmMain
                         Do While (InStr(strDirName, "\") <> 0)
                             strDirName = Mid(strDirName, InStr(strDirName, "\") + 1)
                         Loop
+                        strDirName = Mid(strDirName, InStrRev(strDirName, "/") + 1)
                         ' Keeps the text after the last backslash up to ".dbc", matched
                         ' case-insensitively. "C:\dbc\Body.DBC" becomes the folder
                         ' JalveZa_Body under the chosen folder.
@@ -2005,6 +2010,7 @@ Partial Public Class J_frmMain
                         Do While (InStr(strDirName, "\") <> 0)
                             strDirName = Mid(strDirName, InStr(strDirName, "\") + 1)
                         Loop
+                        strDirName = Mid(strDirName, InStrRev(strDirName, "/") + 1)
                         strDirName = Mid(strDirName, 1, InStr(strDirName, ".dbc", CompareMethod.Text) - 1)
                         strDirPath = strFilename & "\JalveZa_" & strDirName
                         bolNewFile = True

@@ -87,7 +87,7 @@ Partial Public Class J_frmMain
                 drsExplorer = New FileInfo(drsADBasicB)
                 drsCompiler = New FileInfo(drsADBasicC)
                 If drsCompiler.Exists Then
-                    Call System.Diagnostics.Process.Start(drsADBasicC, "/M /LG /" & p & " /SP """ & Application.StartupPath & "\Intern_msgadmin.BAS"" /ET /O1 /PN1 /PH /PD3000 /V1")
+                    Call System.Diagnostics.Process.Start(drsADBasicC, "/M /LG /" & p & " /SP """ & Application.StartupPath & "\Intern_msgadmin.bas"" /ET /O1 /PN" & frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString & " /PH /PD3000 /V1")
                 Else
                     If drsExplorer.Exists Then
                         Call System.Diagnostics.Process.Start(drsADBasicB, "/M " & Application.StartupPath & "\Intern.BAS /SP /" & p & "/ " & drs)

@@ -29,5 +29,7 @@ Public Module Variablen
   Public intAktMessage As Integer = 0
   Public blnLicenseOK As Boolean = False
   Public hit As DataGrid.HitTestInfo
+  ' The ADwin device the bus monitor works with; errors are read with Get_Last_Error.
+  Public AlreVia As New ADbasic6.ClassADwin With {.RaiseException = False}
 
 End Module

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On 
 
 Public Class datagrid_custom
-  Inherits DataGrid
+  Inherits JKomponente.datagrid_custom
 
   ''' <summary>
   ''' &amp;H100 is a key-down message; returning True swallows Delete in every table except CANdb.

@@ -59,11 +59,11 @@ Public Class ClassADwin
 	Private Declare Function Get_ADBFPar_All Lib "adwin32.dll" (ByVal Start As Short, ByVal Count As Short, ByRef arr As Single, ByVal DeviceNo As Short) As Short
 
 	Private Declare Function ADGetErrorCode Lib "adwin32.dll" () As Integer
-	Private Declare Function ADGetErrorText Lib "adwin32.dll" (ByVal ErrorCode As Integer, ByRef text As String, ByVal length As Integer) As Integer
+	Private Declare Function ADGetErrorText Lib "adwin32.dll" (ByVal ErrorCode As Integer, ByVal text As System.Text.StringBuilder, ByVal length As Integer) As Integer
 	Private Declare Function Get_ADBPar Lib "adwin32.dll" (ByVal np As Short, ByVal DeviceNo As Short) As Integer
 	Private Declare Function ADSetLanguage Lib "adwin32.dll" (ByVal Language As Integer) As Integer
-	Private Declare Function ADboot Lib "adwin32.dll" (ByRef filename As String, ByVal DeviceNo As Short, ByVal iboardsize As Integer, ByVal msg As Short) As Integer
-	Private Declare Function ADBload96 Lib "adwin32.dll" Alias "ADBload" (ByRef filename As String, ByVal DeviceNo As Short, ByVal msg As Short) As Short
+	Private Declare Function ADboot Lib "adwin32.dll" (ByVal filename As String, ByVal DeviceNo As Short, ByVal iboardsize As Integer, ByVal msg As Short) As Integer
+	Private Declare Function ADBload96 Lib "adwin32.dll" Alias "ADBload" (ByVal filename As String, ByVal DeviceNo As Short, ByVal msg As Short) As Short
 
 	Private Declare Function ADTest_Version Lib "adwin32.dll" (ByVal DeviceNo As Short, ByVal msg As Short) As Short
 	Private Declare Function ADProzessorTyp Lib "adwin32.dll" (ByVal DeviceNo As Short) As Short
@@ -168,18 +168,16 @@ Public Class ClassADwin
 	''' </summary>
 	Private Sub Errorhandling(ByVal FunctionName As String)
 		Dim lngErrornumber As Long
-		Dim strText As String = New String(" "c, 200)
+		Dim strText As New System.Text.StringBuilder(200)
 		Dim n As Integer
 
 		lngErrornumber = ADGetErrorCode()
 		If lngErrornumber <> 0 Then
 			lngLastError = lngErrornumber
-			' The driver fills at most 200 characters of the space-filled buffer and returns how
-			' many it wrote; that count trims the padding.
+			' The driver fills at most 200 characters of the buffer and returns how many it wrote.
 			n = ADGetErrorText(CInt(lngErrornumber), strText, 200)
 			If n > 0 Then
-				strText = strText.Substring(0, n)
-				strLastErrorText = strText
+				strLastErrorText = strText.ToString(0, Math.Min(n, strText.Length))
 			Else
 				Select Case lngErrornumber
 					Case 1
@@ -319,14 +317,19 @@ Public Class ClassADwin
 		Errorhandling("Get_BTL_PATH")
 	End Function
 
+	''' <summary>The error code of the last failed call (0: none); like LastError it clears it.</summary>
+	Public Function Get_Last_Error() As Integer
+		Get_Last_Error = LastError
+	End Function
+
 	Public Function Get_Last_Error_Text(ByVal Last_Error As Integer) As String
 		Dim n As Integer = 255
 		Dim n1 As Integer
-		Dim text As String = New String(" "c, n)
+		Dim text As New System.Text.StringBuilder(n)
 		n1 = ADGetErrorText(Last_Error, text, n)
 		' There is no Errorhandling call here, so a failing lookup shows only in n1, and n1 = 0
 		' makes Substring throw.
-		Get_Last_Error_Text = text.Substring(0, n1 - 1)
+		Get_Last_Error_Text = text.ToString().Substring(0, n1 - 1)
 	End Function
 
 	Public Function ADC(ByVal channel As Short) As Integer
