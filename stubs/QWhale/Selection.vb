@@ -335,6 +335,8 @@ Namespace QWhale.Editor
             If Src.ReadOnly Then Return
             Dim smart As Boolean = (p.Options And (SyntaxOptions.SmartIndent Or SyntaxOptions.AutoIndent)) <> 0
             Dim caret As Point = Src.Position
+            Dim anchor As Point = _anchor
+            Dim hadSel As Boolean = Not IsEmpty
             Dim ts As Integer = _owner.TabSize
             ' The formatting undoes together with the change it follows.
             Src.BeginUpdate(True)
@@ -375,7 +377,8 @@ Namespace QWhale.Editor
                 Src.EndUpdate()
             End Try
             Src.Position = caret
-            _anchor = Src.Position
+            ' A selection stays selected (the lines keep their numbers), e.g. a block just commented.
+            _anchor = If(hadSel, Src.ValidPosition(anchor), Src.Position)
             _owner.Invalidate()
         End Sub
 

@@ -71,6 +71,9 @@ Namespace QWhale.Editor
         Public ReadOnly Property Printing As EditPrinting
         ''' <summary>Key bindings of the editor's own commands; removing one leaves that key to the form.</summary>
         Public ReadOnly Property KeyList As New Dictionary(Of Keys, Action)
+        ''' <summary>The second keys of the two-key commands that start with Ctrl+K (bookmarks, code snippets).</summary>
+        Public ReadOnly Property ChordKeyList As New Dictionary(Of Keys, Action)
+        Private _chord As Boolean
         Public Property AutoCorrectDelimiters As Char() = New Char() {}
         Public Property AutoCorrection As Boolean
         Public Property UseDefaultMenu As Boolean = True
@@ -133,6 +136,31 @@ Namespace QWhale.Editor
             KeyList(Keys.Control Or Keys.A) = Sub() Selection.SelectAll()
             KeyList(Keys.Control Or Keys.Space) = Sub() RunCompletion(CodeCompletionType.ListMembers, ChrW(0))
             KeyList(Keys.Control Or Keys.Shift Or Keys.Space) = Sub() RunCompletion(CodeCompletionType.ParameterInfo, ChrW(0))
+            KeyList(Keys.Control Or Keys.K) = Sub() _chord = True
+            ChordKeyList(Keys.K) = Sub()
+                                       _source.BookMarks.ToggleBookMark(_source.Position)
+                                       Invalidate()
+                                   End Sub
+            ChordKeyList(Keys.N) = Sub() GotoBookMark(True)
+            ChordKeyList(Keys.P) = Sub() GotoBookMark(False)
+            ChordKeyList(Keys.X) = Sub() CodeSnippets()
+        End Sub
+
+        ''' <summary>Moves to the next (or previous) bookmark, round the end of the text.</summary>
+        Private Sub GotoBookMark(forward As Boolean)
+            Dim marks As BookMarks = _source.BookMarks
+            If marks.Count = 0 Then Return
+            Dim y As Integer = _source.Position.Y
+            ' The list is kept in line order (BookMarks.SetBookMark).
+            Dim target As Integer = If(forward, marks(0).Line, marks(marks.Count - 1).Line)
+            For i As Integer = 0 To marks.Count - 1
+                Dim l As Integer = marks(If(forward, i, marks.Count - 1 - i)).Line
+                If (forward AndAlso l > y) OrElse (Not forward AndAlso l < y) Then
+                    target = l
+                    Exit For
+                End If
+            Next
+            MoveToLine(target)
         End Sub
 
 #Region "Text, source and lexer"
@@ -706,6 +734,8 @@ Namespace QWhale.Editor
 
         Protected Overrides Sub OnLostFocus(e As EventArgs)
             MyBase.OnLostFocus(e)
+            ' A quick-info tip goes when the editor does, e.g. when the search dialog opens.
+            If _hint IsNot Nothing AndAlso _hint.Visible AndAlso TypeOf _hint.Provider Is QuickInfo Then _hint.Close(False)
             Invalidate()
         End Sub
 #End Region
@@ -874,6 +904,14 @@ Namespace QWhale.Editor
                 Return
             End If
             Dim act As Action = Nothing
+            ' The key after Ctrl+K (with or without Ctrl) ends the two-key command; it is not typed.
+            If _chord AndAlso e.KeyCode <> Keys.ControlKey AndAlso e.KeyCode <> Keys.ShiftKey AndAlso e.KeyCode <> Keys.Menu Then
+                _chord = False
+                If ChordKeyList.TryGetValue(e.KeyCode, act) Then act.Invoke()
+                e.Handled = True
+                e.SuppressKeyPress = True
+                Return
+            End If
             If KeyList.TryGetValue(e.KeyData, act) Then
                 act.Invoke()
                 e.Handled = True

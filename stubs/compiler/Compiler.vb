@@ -6,6 +6,10 @@
 ' (stubs/adwin) loads. It translates no code.
 ' Messages: "Error: No: n <text> line: <source line> file: <file> line no.: <n>" on stderr and in
 ' <target>.ERR (exit code 1; 3 for a bad command line); on success <target>.WRN holds the warnings (also on stdout).
+' The line numbers of messages count from the first line after the IDE's file header ("'<ADbasic Header" ..
+' "'<Header End>"), as the IDE's editor shows the code. /OP (parameter scan) writes <target>.POR instead of the
+' process file: per source line that uses Par_n, FPar_n or Data_n "<file line> <names> '<file>", the line
+' counted from the top of the file (the IDE subtracts the header).
 <Assembly: Reflection.AssemblyVersion("1.0.0.0")>
 
 Module Compiler
@@ -51,6 +55,7 @@ Module Compiler
         Dim processNo As Integer = 1, priority As String = "high", lowLevel As Integer = 0
         Dim delay As Integer = -1, trigger As String = "timer", debug As Boolean = False, timing As Boolean = False
         Dim stackSize As Integer = 0, version As Integer = 1, target As String = Nothing, source As String = Nothing
+        Dim scan As Boolean = False
         For Each a As String In args
             Dim u As String = a.ToUpperInvariant()
             ' On Linux a full path starts with "/" as a switch does: an existing file, or a name with a
@@ -67,6 +72,7 @@ Module Compiler
             ElseIf u = "/ET" Then : trigger = "timer"
             ElseIf u = "/EE" Then : trigger = "external"
             ElseIf u = "/EN" Then : trigger = "none"
+            ElseIf u = "/OP" Then : scan = True
             ElseIf u = "/D" Then : debug = True
             ElseIf u = "/T" Then : timing = True
             ElseIf u.StartsWith("/V") Then : Integer.TryParse(a.Substring(2), version)
@@ -110,7 +116,12 @@ Module Compiler
         Next
         If Not File.Exists(source) Then Return Fail("Source file not found: " & source)
 
-        Dim lines As String() = File.ReadAllLines(source, Encoding.GetEncoding("ISO-8859-1"))
+        Dim fileLines As String() = File.ReadAllLines(source, Encoding.GetEncoding("ISO-8859-1"))
+        Dim header As Integer = 0
+        If fileLines.Length > 0 AndAlso fileLines(0).StartsWith("'<ADbasic Header", StringComparison.OrdinalIgnoreCase) Then
+            header = Array.FindIndex(fileLines, Function(l) l.Trim().StartsWith("'<Header End>", StringComparison.OrdinalIgnoreCase)) + 1
+        End If
+        Dim lines As String() = fileLines.Skip(header).ToArray()
         Dim datas As New List(Of String), names As New List(Of String)
         Dim sourceDelay As Integer = Check(lines, processorId, library, datas, names)
 
@@ -119,6 +130,10 @@ Module Compiler
             Return 1
         End If
         WriteMessages(wrnFile, Warnings, source, "Warning", Console.Out)
+        If scan Then
+            WriteUses(Path.ChangeExtension(output, ".POR"), fileLines, source)
+            Return 0
+        End If
 
         Dim sb As New StringBuilder()
         sb.AppendLine(If(library, "ADwin stand-in library file", "ADwin stand-in process file") & ", written by the compiler stand-in (stubs/compiler).")
@@ -286,6 +301,16 @@ Module Compiler
             sb.Append(line & vbCrLf)
         Next
         IO.File.WriteAllText(file, sb.ToString(), Encoding.GetEncoding("ISO-8859-1"))
+    End Sub
+
+    ''' <summary>The parameter scan's file: the Par_n, FPar_n and Data_n of each line, with the file line and name.</summary>
+    Private Sub WriteUses(porFile As String, fileLines As String(), source As String)
+        Dim sb As New StringBuilder()
+        For i As Integer = 0 To fileLines.Length - 1
+            Dim uses As String() = Regex.Matches(StripComment(fileLines(i)), "\b(F?Par|Data)_\d+\b", RegexOptions.IgnoreCase).Cast(Of Match)().Select(Function(x) x.Value).Distinct(StringComparer.OrdinalIgnoreCase).ToArray()
+            If uses.Length > 0 Then sb.Append((i + 1) & " " & String.Join(" ", uses) & " '" & Path.GetFileName(source) & vbCrLf)
+        Next
+        IO.File.WriteAllText(porFile, sb.ToString(), Encoding.GetEncoding("ISO-8859-1"))
     End Sub
 
     Private Function Fail(text As String) As Integer

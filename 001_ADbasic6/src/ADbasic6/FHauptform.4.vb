@@ -113,6 +113,27 @@ Partial Public Class FHauptform
                 Catch ex As Exception
                     Fehlermeldung(ex, Me)
                 End Try
+            Case eToolsAction.ClearData
+                Try
+                    ' Asks for the data number (1 to 200). After the question, a FIFO is emptied and
+                    ' every element of an array is set to 0 (a string array to "").
+                    Dim Datennummer As Short
+                    If Short.TryParse(InputBox("Data No. (1 ... 200):", "Clear Data"), Datennummer) AndAlso Datennummer > 0 AndAlso Datennummer <= 200 Then
+                        If FrageDialog(eFrage.Data_Loeschen, Datennummer.ToString) = Windows.Forms.DialogResult.Yes Then
+                            With Me.clADwinTimer.ADwinDevice.Datas(Datennummer)
+                                If .IsFifo Then
+                                    Me.clADwinTimer.ADwinDevice.Fifos(Datennummer).Clear()
+                                ElseIf .DataType = TypeCode.String Then
+                                    .SetAsString("")
+                                Else
+                                    .SetAsDouble(New Double(.Length - 1) {})
+                                End If
+                            End With
+                        End If
+                    End If
+                Catch ex As Exception
+                    Fehlermeldung(ex, Me)
+                End Try
             Case eToolsAction.CreateCFiles
                 ' Needs an active child window, although the generated file opens in a new window
                 ' of its own.
@@ -129,8 +150,12 @@ Partial Public Class FHauptform
 
                     BinDateiErstellen(neuesfenster, True, eTypErstellung.MakeLib, True)
 
-                    ' "/e,/select," opens Explorer with the generated file highlighted.
-                    Process.Start("Explorer.Exe", "/e,/select," & DateiName)
+                    ' "/e,/select," opens Explorer with the generated file highlighted; where there
+                    ' is no Explorer the files stay where they are, as with the bootloader tool above.
+                    Try
+                        Process.Start("Explorer.Exe", "/e,/select," & DateiName)
+                    Catch ex As Exception
+                    End Try
 
                 End If
 

@@ -329,8 +329,13 @@ DWN:
         If ModulGlobal.Reg.Key IsNot Nothing Then
             For Each Style As QWhale.Syntax.Lexer.ILexStyle In Parser.Scheme.Styles
                 If Style.Name(0) = "@"c Then GoTo DWN
-                Style.ForeColor = _
-                    Color.FromName(ModulGlobal.Reg.getValue(Style.Name, Style.ForeColor.Name))
+                ' A colour without a name (Standard Text, see AdwinParser.LoadStylesFrom) was
+                ' stored by Color.Name as its ARGB value in hex, e.g. "ff000000".
+                Dim Farbname As String = ModulGlobal.Reg.getValue(Style.Name, Style.ForeColor.Name)
+                Dim Farbe As Color = Color.FromName(Farbname)
+                Dim Argb As Integer
+                If Not Farbe.IsKnownColor AndAlso Integer.TryParse(Farbname, Globalization.NumberStyles.HexNumber, Nothing, Argb) Then Farbe = Color.FromArgb(Argb)
+                Style.ForeColor = Farbe
                 ' Enum.Parse accepts the comma-separated flag text that ToString wrote.
                 Style.FontStyle = [Enum].Parse(GetType(FontStyle), ModulGlobal.Reg.getValue(Style.Name & " FontStyle", "Regular"))
 DWN:

@@ -1743,9 +1743,15 @@ Public Class AdwinParser
                 region.Append(Text)
                 region.Append("""")
                 region.Append(Syntaxedit.Source.LineTerminator)
-                region.Append(Syntaxedit.Selection.SelectedText)
+                ' A selection of whole lines ends with the line break before the next line; the end
+                ' line then goes before that line instead of into it.
+                Dim Block As String = Syntaxedit.Selection.SelectedText
+                Dim GanzeZeilen As Boolean = Block.EndsWith(Syntaxedit.Source.LineTerminator)
+                If GanzeZeilen Then Block = Block.Substring(0, Block.Length - Syntaxedit.Source.LineTerminator.Length)
+                region.Append(Block)
                 region.Append(Syntaxedit.Source.LineTerminator)
                 region.Append("'<Endregion>")
+                If GanzeZeilen Then region.Append(Syntaxedit.Source.LineTerminator)
 
                 Syntaxedit.Selection.SelectedText = region.ToString
                 For Each l As Integer In lbookmarks
@@ -3455,8 +3461,8 @@ Public Class AdwinParser
 #End Region
 
     ''' <summary>
-    ''' Scans the whole text for lines holding a number, at least one global variable numbered 1-80
-    ''' or 1001-1200 in the table, and a comment. For each, Scan receives the number, the comment
+    ''' Scans the whole text for lines holding a number, at least one global variable numbered 1-80,
+    ''' 101-180 (FPar) or 1001-1200 in the table, and a comment. For each, Scan receives the number, the comment
     ''' without its first character, and the variable numbers. Only the first number of a line
     ''' counts, and all state resets on each new line.
     ''' </summary>
@@ -3470,14 +3476,17 @@ Public Class AdwinParser
         Dim Num As Integer
         Do Until Me.Eof
             Select Case Me.Token
-                Case ADLexerToken.GlobaleVariable
-                    SyntaxTabellen.GlobaleVariablen.inTable(Me.TokenString, Num)
-                    Select Case Num
-                        Case 1 To 80
-                            par.Add(Num)
-                        Case 1001 To 1200
-                            par.Add(Num)
-                    End Select
+                ' The keyword table lexes Par_n, FPar_n and Data_n as reserved words; the global
+                ' variable table tells them from the other words.
+                Case ADLexerToken.GlobaleVariable, ADLexerToken.ReserviertesWort
+                    If SyntaxTabellen.GlobaleVariablen.inTable(Me.TokenString, Num) Then
+                        Select Case Num
+                            Case 1 To 80, 101 To 180
+                                par.Add(Num)
+                            Case 1001 To 1200
+                                par.Add(Num)
+                        End Select
+                    End If
                 Case ADLexerToken.Zahl
                     If index = -1 Then Integer.TryParse(Me.TokenString, index)
 

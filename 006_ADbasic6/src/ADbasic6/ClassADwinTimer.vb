@@ -222,6 +222,11 @@ Public Class ClassADwinTimer
                 End If
                 If .DebugInfo(Pro) <> 0 Then .DebugFehlerVorhanden = True
             Next
+            ' The timing analyser's words (Data_250, 1 to 165: a marker per process 1 to 10 and a
+            ' block of 15 words at process * 15), read while a process has timing information.
+            If .MitTimingInformation.Any(Function(Mit) Mit) Then
+                myADwin.Datas(250).GetAsInteger(1, 165, .TimingDaten, 1)
+            End If
         End With
         Return eDatenErgebnis.DatenGelesen
     End Function

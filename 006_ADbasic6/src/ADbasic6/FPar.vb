@@ -197,7 +197,9 @@ Partial Public Class FPar
     Private Sub Groessen_an_DPIFaktor_anpassen()
         With DgvParameter
             .ColumnHeadersHeight = Mit_DPIFaktor_umrechnen(23)
-            .RowTemplate.Height = Mit_DPIFaktor_umrechnen(16)
+            ' The rows are at least as high as the cell font needs: a lower row leaves the value
+            ' undrawn (Mono draws no clipped cell text).
+            .RowTemplate.Height = Math.Max(Mit_DPIFaktor_umrechnen(16), .DefaultCellStyle.Font.Height + 5)
             For Each c As DataGridViewColumn In .Columns
                 c.Width = Mit_DPIFaktor_umrechnen(c.Width)
             Next

@@ -16,12 +16,13 @@ Friend Class TSDataGridView
     Protected Overrides Sub OnSelectionChanged(ByVal e As System.EventArgs)
         MyBase.OnSelectionChanged(e)
 
-        ' Setting CurrentCell raises this event again, but the flag is cleared below, so the jump
+        ' Setting CurrentCell raises this event again, so the flag is cleared before it: the jump
         ' back happens only once per Enter.
         If SpringeZurLetztenZelle = True And letzteCurrentCell IsNot Nothing Then
 
             'Führt zum Aufruf des Selection-changed ereignisses und führt dort zu einem 
             'Endlosloop, also muss die Variabel dazwichen benutzt werden!
+            SpringeZurLetztenZelle = False
             Me.CurrentCell = letzteCurrentCell
 
         End If
