@@ -935,8 +935,9 @@ Public Class ClassDateiInfo
     ''' <remarks></remarks>
     Public Function DateiNameMitPfad() As String
         Dim Result As String = ""
-        ' An empty path gives just the file name. "C:\Prog" and "a.bas" give "C:\Prog\a.bas".
-        If Pfad <> "" Then Result = Pfad + "\"
+        ' An empty path gives just the file name. "C:\Prog" and "a.bas" give "C:\Prog\a.bas"
+        ' (with this system's separator).
+        If Pfad <> "" Then Result = Pfad + IO.Path.DirectorySeparatorChar
         Result += Dateiname
         Return Result
     End Function

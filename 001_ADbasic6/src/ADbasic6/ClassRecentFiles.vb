@@ -33,7 +33,7 @@ Public Class ClassRecentFiles
 		m_BasisItem.DropDownItems.Clear()
 		Dim i As Integer = 1
 		Dim file, fileTemp As String
-		For Each valueName As String In key.GetValueNames()
+		For Each valueName As String In Eintragsnamen(key)
 			file = key.GetValue(valueName).ToString()
 			fileTemp = file
 			' Doubles each "&" so the menu shows it literally rather than as a mnemonic, e.g.
@@ -74,7 +74,7 @@ Public Class ClassRecentFiles
 		' Write values, delete old ones
 		Dim valueName As String
 		Dim oldFile As String
-		For Each valueName In key.GetValueNames()
+		For Each valueName In Eintragsnamen(key)
 			oldFile = key.GetValue(valueName).ToString()
 			' The case-insensitive comparison drops an earlier entry for the same path, so
 			' reopening a file moves it to the top instead of duplicating it.
@@ -97,5 +97,21 @@ Public Class ClassRecentFiles
 
 		ReadValues()
 	End Sub
+
+	''' <summary>
+	''' The value names File1..File10 in the order of their numbers, newest first (the registry
+	''' hands its names back in no fixed order).
+	''' </summary>
+	Private Shared Function Eintragsnamen(ByVal key As Microsoft.Win32.RegistryKey) As String()
+		Dim Namen As String() = key.GetValueNames()
+		Array.Sort(Namen, Function(a As String, b As String) Nummer(a).CompareTo(Nummer(b)))
+		Return Namen
+	End Function
+
+	Private Shared Function Nummer(ByVal Name As String) As Integer
+		Dim Wert As Integer
+		If Integer.TryParse(Name.Substring(Math.Min(4, Name.Length)), Wert) Then Return Wert
+		Return Integer.MaxValue
+	End Function
 End Class
 End Namespace

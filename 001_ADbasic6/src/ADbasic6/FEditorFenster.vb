@@ -51,7 +51,7 @@ Public Class FEditorFenster
     End If
 
     If DateiInfo.Pfad <> "" Then
-      _Reiter.ToolTipText = DateiInfo.Pfad + "\" + DateiInfo.Dateiname
+      _Reiter.ToolTipText = DateiInfo.DateiNameMitPfad()
     Else
       _Reiter.ToolTipText = DateiInfo.Dateiname
     End If
@@ -173,7 +173,7 @@ Public Class FEditorFenster
   End Sub
 
   Function Datei_Speichern() As Boolean
-    Return Datei_SpeichernAls(DateiInfo.Pfad + "\" + DateiInfo.Dateiname,
+    Return Datei_SpeichernAls(DateiInfo.DateiNameMitPfad(),
                               DateiInfo.DateiTyp,
                               True)
   End Function

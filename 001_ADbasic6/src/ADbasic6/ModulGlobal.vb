@@ -223,7 +223,8 @@ Module ModulGlobal
         Else
             Dim RegKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\" & "Pelrolin Meßtechnik GmbH" & "\" & "ADwin")
             If RegKey Is Nothing Then Exit Sub
-            TiCoBasicPfad = CStr(RegKey.GetValue("TiCobasic", "")).ToUpper
+            ' Taken as written: upper-cased, the path names no file on a file system that tells case apart.
+            TiCoBasicPfad = CStr(RegKey.GetValue("TiCobasic", ""))
             RegKey.Close()
         End If
 

@@ -49,7 +49,8 @@ Public Class FProject : Inherits FrmMuster
             Finally
                 Stream.Close()
             End Try
-            For Each sOtherFile As String In ProjektEinstellungen.OtherFiles
+            For Each sEintrag As String In ProjektEinstellungen.OtherFiles
+                Dim sOtherFile As String = sEintrag.Replace("\"c, Path.DirectorySeparatorChar)
                 ' Relative entries written by XMLEinstellungenSpeichern begin with "." (".\" or
                 ' "..\"). They are resolved against the settings file's directory, and all others
                 ' are used as absolute paths.
@@ -344,7 +345,7 @@ Public Class FProject : Inherits FrmMuster
             For Each Eintrag As ClassProjektEintrag In ProjektEintraege
                 For Each LVI As ListViewItem In LV.SelectedItems
                     If LVI Is Eintrag.LVI Then
-                        Return Eintrag.Pfad & "\" & Eintrag.Dateiname
+                        Return Path.Combine(Eintrag.Pfad, Eintrag.Dateiname)
                     End If
                 Next
             Next
@@ -368,8 +369,32 @@ Public Class FProject : Inherits FrmMuster
             Next
             Return Nothing
         End Function
-        <DllImport("shlwapi.dll", SetLastError:=True)> _
+        ''' <summary>
+        ''' The shell's PathRelativePathTo (shlwapi.dll, a Windows DLL), written out: the way from
+        ''' pszFrom (a file stands for its folder) to pszTo, as ".\src", ".." or "..\lib"; 0 when the
+        ''' two paths have no common root.
+        ''' </summary>
         Private Shared Function PathRelativePathTo(ByVal pszPath As StringBuilder, ByVal pszFrom As String, ByVal dwAttrFrom As Integer, ByVal pszTo As String, ByVal dwAttrTo As Integer) As Integer
+            Dim Trenner As Char() = {"\"c, "/"c}
+            Dim Von As New List(Of String)(pszFrom.Split(Trenner, StringSplitOptions.RemoveEmptyEntries))
+            Dim Nach As String() = pszTo.Split(Trenner, StringSplitOptions.RemoveEmptyEntries)
+            If (dwAttrFrom And FILE_ATTRIBUTE_DIRECTORY) = 0 AndAlso Von.Count > 0 Then Von.RemoveAt(Von.Count - 1)
+            Dim Gleich As Integer = 0
+            While Gleich < Von.Count AndAlso Gleich < Nach.Length AndAlso String.Equals(Von(Gleich), Nach(Gleich), StringComparison.OrdinalIgnoreCase)
+                Gleich += 1
+            End While
+            ' Without a common first part only two paths from the same root ("/") are related.
+            If Gleich = 0 AndAlso Not (pszFrom.StartsWith("/") AndAlso pszTo.StartsWith("/")) Then Return 0
+            Dim Teile As New List(Of String)
+            If Gleich = Von.Count Then Teile.Add(".")
+            For i As Integer = Gleich To Von.Count - 1
+                Teile.Add("..")
+            Next
+            For i As Integer = Gleich To Nach.Length - 1
+                Teile.Add(Nach(i))
+            Next
+            pszPath.Append(String.Join("\", Teile))
+            Return 1
         End Function
         Public Shared Sub UpdateProjektPfad(Projekt As String)
             For Each p As ClassProjektEintrag In ClassProjektEintrag.ProjektEintraege
@@ -667,7 +692,8 @@ Public Class FProject : Inherits FrmMuster
                             If AW(1).IndexOf(":") >= 0 Then
                                 strDatei = AW(1)
                             Else
-                                strDatei = Path.GetFullPath(strPfad & "\" & AW(1))
+                                ' The file keeps "\" between folders; here it becomes this system's separator.
+                                strDatei = Path.GetFullPath(Path.Combine(strPfad, AW(1).Replace("\"c, Path.DirectorySeparatorChar)))
                             End If
                             Addentry(strDatei)
                             Dim FE As FEditorFenster = Nothing
@@ -769,7 +795,7 @@ Public Class FProject : Inherits FrmMuster
     Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click
         Dim P As ClassProjektEintrag = ClassProjektEintrag.SelectedEintrag
         If P.isOther Then
-            Dim strFile As String = P.Pfad & "\" & P.Dateiname
+            Dim strFile As String = Path.Combine(P.Pfad, P.Dateiname)
             If FileExists(strFile) Then
                 Try
                     Dim proc As New Process()
