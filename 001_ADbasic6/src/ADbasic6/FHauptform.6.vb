@@ -531,7 +531,7 @@ Partial Public Class FHauptform
             For Each editor As FEditorFenster In Me.MdiChildren
                 ' This comparison is case-insensitive on full paths. A window that is already
                 ' open, hidden or visible, is reused instead of opening a second window.
-                If Path.GetFullPath(editor.DateiInfo.Pfad & "\" & editor.DateiInfo.Dateiname).ToLower = Path.GetFullPath(Dateiname).ToLower Then
+                If Path.GetFullPath(editor.DateiInfo.DateiNameMitPfad).ToLower = Path.GetFullPath(Dateiname).ToLower Then
                     ' File ist schon geöffnet in einem Fenster >> Kein neues Editorfenster öffnen,
                     ' sondern nur die Includeliste updaten
                     Includeliste.Add(Dateiname)

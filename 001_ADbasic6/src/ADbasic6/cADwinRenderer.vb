@@ -96,7 +96,7 @@ Public Class cADwinRendererKopf
 	Protected Overrides Sub OnRenderItemText(ByVal e As ToolStripItemTextRenderEventArgs)
 		Dim b As ClassExToolSTripButton = CType(e.Item, ClassExToolSTripButton)
 		If Not b.Checked Then
-			e.TextColor = Color.FromArgb(0, 100, 100, 100)
+			e.TextColor = Color.FromArgb(255, 100, 100, 100)
 			e.TextFont = New Font(e.TextFont, FontStyle.Regular)
 		End If
 		' NoPrefix shows "&" in tab text literally.
