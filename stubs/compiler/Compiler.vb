@@ -10,6 +10,7 @@
 ' "'<Header End>"), as the IDE's editor shows the code. /OP (parameter scan) writes <target>.POR instead of the
 ' process file: per source line that uses Par_n, FPar_n or Data_n "<file line> <names> '<file>", the line
 ' counted from the top of the file (the IDE subtracts the header).
+' /OCALLTREE writes <target>.T<p>T.CallTree instead: per section the Subs and Functions it calls, with depth (code size 0: no code is made).
 <Assembly: Reflection.AssemblyVersion("1.0.0.0")>
 
 Module Compiler
@@ -55,7 +56,7 @@ Module Compiler
         Dim processNo As Integer = 1, priority As String = "high", lowLevel As Integer = 0
         Dim delay As Integer = -1, trigger As String = "timer", debug As Boolean = False, timing As Boolean = False
         Dim stackSize As Integer = 0, version As Integer = 1, target As String = Nothing, source As String = Nothing
-        Dim scan As Boolean = False
+        Dim scan As Boolean = False, callTree As Boolean = False
         For Each a As String In args
             Dim u As String = a.ToUpperInvariant()
             ' On Linux a full path starts with "/" as a switch does: an existing file, or a name with a
@@ -73,6 +74,7 @@ Module Compiler
             ElseIf u = "/EE" Then : trigger = "external"
             ElseIf u = "/EN" Then : trigger = "none"
             ElseIf u = "/OP" Then : scan = True
+            ElseIf u = "/OCALLTREE" Then : callTree = True
             ElseIf u = "/D" Then : debug = True
             ElseIf u = "/T" Then : timing = True
             ElseIf u.StartsWith("/V") Then : Integer.TryParse(a.Substring(2), version)
@@ -132,6 +134,10 @@ Module Compiler
         WriteMessages(wrnFile, Warnings, source, "Warning", Console.Out)
         If scan Then
             WriteUses(Path.ChangeExtension(output, ".POR"), fileLines, source)
+            Return 0
+        End If
+        If callTree Then
+            WriteCallTree(Path.ChangeExtension(output, ".T" & code & "T.CallTree"), lines, source)
             Return 0
         End If
 
@@ -311,6 +317,58 @@ Module Compiler
             If uses.Length > 0 Then sb.Append((i + 1) & " " & String.Join(" ", uses) & " '" & Path.GetFileName(source) & vbCrLf)
         Next
         IO.File.WriteAllText(porFile, sb.ToString(), Encoding.GetEncoding("ISO-8859-1"))
+    End Sub
+
+    ''' <summary>
+    ''' The call tree file: per section "n;S;<SECTION>;DM_LOCAL;;x", then per call in the section, and
+    ''' in the routine it calls, "n;<MS|MF|LS|LF>;<name>;<call line>;<file>;<depth>;0;<definition line>;<file>"
+    ''' (depth 0 for a call from the section; lines as in the messages). Only routines of this source are known.
+    ''' </summary>
+    Private Sub WriteCallTree(treeFile As String, lines As String(), source As String)
+        Dim routines As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+        For i As Integer = 0 To lines.Length - 1
+            Dim m As Match = Regex.Match(StripComment(lines(i)).Trim(), "^(?:Lib_)?(?:Sub|Function)\s+(\w+)", RegexOptions.IgnoreCase)
+            If m.Success Then routines(m.Groups(1).Value) = i
+        Next
+        Dim fileName As String = Path.GetFullPath(source), sb As New StringBuilder(), n As Integer = 0
+        Dim isEnd As Func(Of String, Boolean) = Function(l) Regex.IsMatch(StripComment(l).Trim(), "^(Lib_)?End(Sub|Function)\b", RegexOptions.IgnoreCase)
+        ' The calls in lines first..last, each followed by the calls in its routine one level deeper.
+        Dim calls As Action(Of Integer, Integer, Integer, List(Of String)) = Nothing
+        calls = Sub(first, last, depth, callers)
+                    For i As Integer = first To last
+                        Dim s As String = Regex.Replace(StripComment(lines(i)), """[^""]*""", "")
+                        For Each t As Match In Regex.Matches(s, "\b\w+\b")
+                            ' A function's own name in its body is its result, and no routine calls itself.
+                            If Not routines.ContainsKey(t.Value) OrElse callers.Contains(t.Value, StringComparer.OrdinalIgnoreCase) Then Continue For
+                            Dim def As Integer = routines(t.Value)
+                            Dim head As Match = Regex.Match(StripComment(lines(def)).Trim(), "^(Lib_)?(Sub|Function)\s+(\w+)", RegexOptions.IgnoreCase)
+                            Dim kind As String = If(head.Groups(1).Success, "L", "M") & head.Groups(2).Value.Substring(0, 1).ToUpperInvariant()
+                            sb.Append(n & ";" & kind & ";" & head.Groups(3).Value & ";" & (i + 1) & ";" & fileName & ";" & depth & ";0;" & (def + 1) & ";" & fileName & vbCrLf)
+                            n += 1
+                            Dim ende As Integer = Array.FindIndex(lines, def + 1, Function(l) isEnd(l))
+                            calls(def + 1, If(ende < 0, lines.Length, ende) - 1, depth + 1, callers.Concat({head.Groups(3).Value}).ToList())
+                        Next
+                    Next
+                End Sub
+        ' A section runs to the next section label; a routine written inside it is not part of it.
+        Dim section As String = Nothing, start As Integer = 0, outer As String = Nothing
+        For i As Integer = 0 To lines.Length
+            Dim s As String = If(i < lines.Length, StripComment(lines(i)).Trim(), "")
+            Dim label As Match = Regex.Match(s, "^(\w+)\s*:$")
+            Dim isLabel As Boolean = label.Success AndAlso Sections.Contains(label.Groups(1).Value.ToUpperInvariant())
+            Dim isHead As Boolean = Regex.IsMatch(s, "^(Lib_)?(Sub|Function)\s", RegexOptions.IgnoreCase)
+            If section IsNot Nothing AndAlso (isLabel OrElse isHead OrElse i = lines.Length) Then calls(start, i - 1, 0, New List(Of String))
+            If isLabel Then
+                section = label.Groups(1).Value.ToUpperInvariant() : start = i + 1
+                sb.Append(n & ";S;" & section & ";DM_LOCAL;;x" & vbCrLf)
+                n += 1
+            ElseIf isHead Then
+                outer = section : section = Nothing
+            ElseIf outer IsNot Nothing AndAlso isEnd(s) Then
+                section = outer : outer = Nothing : start = i + 1
+            End If
+        Next
+        IO.File.WriteAllText(treeFile, sb.ToString(), Encoding.GetEncoding("ISO-8859-1"))
     End Sub
 
     Private Function Fail(text As String) As Integer
