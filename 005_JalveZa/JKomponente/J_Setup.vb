@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The setup of a J_Form: loads and saves the values of the remembered J_ controls of its form,
 ''' and of every J_Form whose Speicherung is mitSetup, in a setup file (keys "Form.Control").
-''' Loading raises each control's VorLadeKomponente (which may cancel it) and then the form's
+''' Loading raises each J_Label's VorLadeKomponente (which may cancel it) and then the form's
 ''' NachLade; saving raises the form's VorSpeichere first, so the form adds its own values.
 ''' </summary>
 Public Class J_Setup
@@ -78,7 +78,8 @@ Public Class J_Setup
         For Each frm As J_Form In Formulare()
             For Each k As Control In Komponenten(frm)
                 Dim jk As IJ_Komponente = CType(k, IJ_Komponente)
-                If jk.Merken AndAlso Not jk.VorLaden(Verwaltung) Then jk.LadeWert(Verwaltung, frm.Name & "." & k.Name)
+                Dim lbl As J_Label = TryCast(k, J_Label)
+                If jk.Merken AndAlso Not (lbl IsNot Nothing AndAlso lbl.VorLaden(Verwaltung)) Then jk.LadeWert(Verwaltung, frm.Name & "." & k.Name)
             Next
         Next
         frmBesitzer.LoeseNachLadeAus(Verwaltung)

@@ -4,8 +4,6 @@
 ''' </summary>
 Public Interface IJ_Komponente
     Property Merken() As Boolean
-    ''' <summary>Raises VorLadeKomponente; True when a handler cancelled the loading.</summary>
-    Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean
     Sub LadeWert(ByVal Verwaltung As J_Verwaltung, ByVal strSchluessel As String)
     Sub SpeichereWert(ByVal Verwaltung As J_Verwaltung, ByVal strSchluessel As String)
 End Interface
@@ -30,7 +28,8 @@ Public Class J_Label
         End Set
     End Property
 
-    Public Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean Implements IJ_Komponente.VorLaden
+    ''' <summary>Raises VorLadeKomponente; True when a handler cancelled the loading.</summary>
+    Public Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean
         Dim e As New CancelEventArgs
         RaiseEvent VorLadeKomponente(Me, Verwaltung, e)
         Return e.Cancel
@@ -52,15 +51,7 @@ Public Class J_CheckBox
     Inherits CheckBox
     Implements IJ_Komponente
 
-    Public Event VorLadeKomponente(ByVal sender As Object, ByVal Verwaltung As J_Verwaltung, ByVal e As CancelEventArgs)
-
     <DefaultValue(True)> Public Property Merken() As Boolean = True Implements IJ_Komponente.Merken
-
-    Public Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean Implements IJ_Komponente.VorLaden
-        Dim e As New CancelEventArgs
-        RaiseEvent VorLadeKomponente(Me, Verwaltung, e)
-        Return e.Cancel
-    End Function
 
     Public Sub LadeWert(ByVal Verwaltung As J_Verwaltung, ByVal strSchluessel As String) Implements IJ_Komponente.LadeWert
         Dim b As Boolean = Me.Checked
@@ -77,15 +68,7 @@ Public Class J_RadioButton
     Inherits RadioButton
     Implements IJ_Komponente
 
-    Public Event VorLadeKomponente(ByVal sender As Object, ByVal Verwaltung As J_Verwaltung, ByVal e As CancelEventArgs)
-
     <DefaultValue(True)> Public Property Merken() As Boolean = True Implements IJ_Komponente.Merken
-
-    Public Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean Implements IJ_Komponente.VorLaden
-        Dim e As New CancelEventArgs
-        RaiseEvent VorLadeKomponente(Me, Verwaltung, e)
-        Return e.Cancel
-    End Function
 
     Public Sub LadeWert(ByVal Verwaltung As J_Verwaltung, ByVal strSchluessel As String) Implements IJ_Komponente.LadeWert
         Dim b As Boolean = Me.Checked
@@ -103,15 +86,7 @@ Public Class J_ComboBox
     Inherits ComboBox
     Implements IJ_Komponente
 
-    Public Event VorLadeKomponente(ByVal sender As Object, ByVal Verwaltung As J_Verwaltung, ByVal e As CancelEventArgs)
-
     <DefaultValue(True)> Public Property Merken() As Boolean = True Implements IJ_Komponente.Merken
-
-    Public Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean Implements IJ_Komponente.VorLaden
-        Dim e As New CancelEventArgs
-        RaiseEvent VorLadeKomponente(Me, Verwaltung, e)
-        Return e.Cancel
-    End Function
 
     Public Sub LadeWert(ByVal Verwaltung As J_Verwaltung, ByVal strSchluessel As String) Implements IJ_Komponente.LadeWert
         Dim s As String = Me.Text
@@ -130,15 +105,7 @@ Public Class J_TextBox
     Inherits TextBox
     Implements IJ_Komponente
 
-    Public Event VorLadeKomponente(ByVal sender As Object, ByVal Verwaltung As J_Verwaltung, ByVal e As CancelEventArgs)
-
     <DefaultValue(True)> Public Property Merken() As Boolean = True Implements IJ_Komponente.Merken
-
-    Public Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean Implements IJ_Komponente.VorLaden
-        Dim e As New CancelEventArgs
-        RaiseEvent VorLadeKomponente(Me, Verwaltung, e)
-        Return e.Cancel
-    End Function
 
     Public Sub LadeWert(ByVal Verwaltung As J_Verwaltung, ByVal strSchluessel As String) Implements IJ_Komponente.LadeWert
         Dim s As String = Me.Text
@@ -155,8 +122,6 @@ Public Class J_Numeric
     Inherits NumericUpDown
     Implements IJ_Komponente
 
-    Public Event VorLadeKomponente(ByVal sender As Object, ByVal Verwaltung As J_Verwaltung, ByVal e As CancelEventArgs)
-
     <DefaultValue(True)> Public Property Merken() As Boolean = True Implements IJ_Komponente.Merken
 
     Public Property IntegerWert() As Integer
@@ -167,12 +132,6 @@ Public Class J_Numeric
             Me.Value = Math.Min(Me.Maximum, Math.Max(Me.Minimum, CDec(value)))
         End Set
     End Property
-
-    Public Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean Implements IJ_Komponente.VorLaden
-        Dim e As New CancelEventArgs
-        RaiseEvent VorLadeKomponente(Me, Verwaltung, e)
-        Return e.Cancel
-    End Function
 
     Public Sub LadeWert(ByVal Verwaltung As J_Verwaltung, ByVal strSchluessel As String) Implements IJ_Komponente.LadeWert
         Dim i As Integer = IntegerWert
@@ -224,12 +183,6 @@ Public Class J_DirectorySelect
             If d.ShowDialog(Me) = DialogResult.OK Then pathname = d.SelectedPath
         End Using
     End Sub
-
-    Public Function VorLaden(ByVal Verwaltung As J_Verwaltung) As Boolean Implements IJ_Komponente.VorLaden
-        Dim e As New CancelEventArgs
-        RaiseEvent VorLadeKomponente(Me, Verwaltung, e)
-        Return e.Cancel
-    End Function
 
     Public Sub LadeWert(ByVal Verwaltung As J_Verwaltung, ByVal strSchluessel As String) Implements IJ_Komponente.LadeWert
         Dim s As String = pathname
