@@ -54,12 +54,17 @@ Namespace Driver
             Return Nothing
         End Function
 
-        Friend Shared Function CheckParameterNumber(ByVal parameterNumber As Integer) As Exception
-            If parameterNumber < 1 Or parameterNumber > Parameter.MaxIndex Then
-                Return New ArgumentOutOfRangeException("parameterNumber", parameterNumber, _
-                    String.Format(CultureInfo.InvariantCulture, "The parameter number must be between 1 and {0}.", Parameter.MaxIndex))
+        ''' <summary>number must be between 1 and maxIndex; the message names it "The (what) number".</summary>
+        Private Shared Function CheckNumber(ByVal name As String, ByVal number As Integer, ByVal maxIndex As Integer, ByVal what As String) As Exception
+            If number < 1 Or number > maxIndex Then
+                Return New ArgumentOutOfRangeException(name, number, _
+                    String.Format(CultureInfo.InvariantCulture, "The {0} number must be between 1 and {1}.", what, maxIndex))
             End If
             Return Nothing
+        End Function
+
+        Friend Shared Function CheckParameterNumber(ByVal parameterNumber As Integer) As Exception
+            Return CheckNumber("parameterNumber", parameterNumber, Parameter.MaxIndex, "parameter")
         End Function
 
         ''' <summary>
@@ -77,19 +82,11 @@ Namespace Driver
         End Function
 
         Friend Shared Function CheckDataNumber(ByVal dataNumber As Integer) As Exception
-            If dataNumber < 1 Or dataNumber > Data.MaxIndexExtended Then
-                Return New ArgumentOutOfRangeException("dataNumber", dataNumber, _
-                    String.Format(CultureInfo.InvariantCulture, "The data number must be between 1 and {0}.", Data.MaxIndexExtended))
-            End If
-            Return Nothing
+            Return CheckNumber("dataNumber", dataNumber, Data.MaxIndexExtended, "data")
         End Function
 
         Friend Shared Function CheckProcessNumber(ByVal processNumber As Integer) As Exception
-            If processNumber < 1 Or processNumber > Process.MaxIndex Then
-                Return New ArgumentOutOfRangeException("processNumber", processNumber, _
-                    String.Format(CultureInfo.InvariantCulture, "The process number must be between 1 and {0}.", Process.MaxIndex))
-            End If
-            Return Nothing
+            Return CheckNumber("processNumber", processNumber, Process.MaxIndex, "process")
         End Function
 
         ''' <summary>
