@@ -23,7 +23,7 @@ Public Class Bedienung
     Private ReadOnly Programmwache As Timer
     Private ReadOnly Wache As New Timer With {.Interval = 150}
     Private ReadOnly AlterKontext As Threading.SynchronizationContext
-    Private ReadOnly Programm As Assembly = GetType(ADbasic6.FHauptform).Assembly
+    Private Shared ReadOnly Programm As Assembly = GetType(ADbasic6.FHauptform).Assembly
 
     Public Sub New(ByVal P As Programmstart)
         Haupt = P.Haupt
@@ -104,7 +104,7 @@ Public Class Bedienung
     End Function
 
     ''' <summary>The program's default instance of a form (My.Forms), as FHauptform reaches it.</summary>
-    Public Function Standardinstanz(Of T)(ByVal Name As String) As T
+    Public Shared Function Standardinstanz(Of T)(ByVal Name As String) As T
         Dim Forms As Object = Programm.GetType("My.MyProject").GetProperty("Forms", Alle).GetValue(Nothing, Nothing)
         Return CType(Forms.GetType().GetProperty(Name, Alle).GetValue(Forms, Nothing), T)
     End Function

@@ -30,15 +30,7 @@ Friend Class EditBedienung
 
     ''' <summary>A field, property or Friend control of an object (by name, also of its base types).</summary>
     Public Shared Function Feld(ByVal O As Object, ByVal Name As String) As Object
-        Dim T As Type = O.GetType()
-        Do While T IsNot Nothing
-            Dim P As PropertyInfo = T.GetProperty(Name, AlleFlags Or BindingFlags.DeclaredOnly)
-            If P IsNot Nothing Then Return P.GetValue(O, Nothing)
-            Dim F As FieldInfo = T.GetField(Name, AlleFlags Or BindingFlags.DeclaredOnly)
-            If F IsNot Nothing Then Return F.GetValue(O)
-            T = T.BaseType
-        Loop
-        Throw New MissingMemberException(O.GetType().Name, Name)
+        Return Bedienung.Wert(O, Name)
     End Function
 
     ''' <summary>A folder of the test's own files.</summary>

@@ -18,14 +18,12 @@ Public Class FHauptformTailTests
 
     ''' <summary>A Friend control of the form (WithEvents fields are properties).</summary>
     Private Function Feld(Of T)(ByVal Name As String) As T
-        Return CType(GetType(ADbasic6.FHauptform).GetProperty(Name, Alle).GetValue(Haupt, Nothing), T)
+        Return CType(Bedienung.Wert(Haupt, Name), T)
     End Function
 
     ''' <summary>The program's default instance of a form (My.Forms).</summary>
     Private Shared Function Standardinstanz(ByVal Name As String) As Object
-        Dim Programm As Assembly = GetType(ADbasic6.FHauptform).Assembly
-        Dim Forms As Object = Programm.GetType("My.MyProject").GetProperty("Forms", Alle).GetValue(Nothing, Nothing)
-        Return Forms.GetType().GetProperty(Name, Alle).GetValue(Forms, Nothing)
+        Return Bedienung.Standardinstanz(Of Object)(Name)
     End Function
 
     ''' <summary>Caret line (0-based) of an editor window's SyntaxEdit (a Friend control).</summary>

@@ -31,15 +31,12 @@ Public Class ProjectTests
 
     ''' <summary>The program's default instance of a form (My.Forms).</summary>
     Friend Shared Function Standardinstanz(Of T)(ByVal Name As String) As T
-        Dim Forms As Object = GetType(ADbasic6.FHauptform).Assembly.GetType("My.MyProject").GetProperty("Forms", Alle).GetValue(Nothing, Nothing)
-        Return CType(Forms.GetType().GetProperty(Name, Alle).GetValue(Forms, Nothing), T)
+        Return Bedienung.Standardinstanz(Of T)(Name)
     End Function
 
     ''' <summary>A Friend control or field of an object.</summary>
     Friend Shared Function Feld(Of T)(ByVal Objekt As Object, ByVal Name As String) As T
-        Dim Eigenschaft As PropertyInfo = Objekt.GetType().GetProperty(Name, Alle)
-        If Eigenschaft IsNot Nothing Then Return CType(Eigenschaft.GetValue(Objekt, Nothing), T)
-        Return CType(Objekt.GetType().GetField(Name, Alle).GetValue(Objekt), T)
+        Return CType(Bedienung.Wert(Objekt, Name), T)
     End Function
 
     Friend Shared Function Ordner() As String

@@ -207,8 +207,7 @@ Public Class ToolsTests
 
     ''' <summary>The program's default instance of a form (My.Forms).</summary>
     Private Shared Function Standardinstanz(ByVal Name As String) As Object
-        Dim Forms As Object = GetType(ADbasic6.FHauptform).Assembly.GetType("My.MyProject").GetProperty("Forms", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(Nothing, Nothing)
-        Return Forms.GetType().GetProperty(Name).GetValue(Forms, Nothing)
+        Return Bedienung.Standardinstanz(Of Object)(Name)
     End Function
 
     <Fact>
