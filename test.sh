@@ -15,14 +15,23 @@ mapfile -t dlls < <(ls tests/*/bin/Debug/*.Tests.dll 2>/dev/null)
 rm -rf TestResults && mkdir -p TestResults
 [ -f stubs/setup-registry.sh ] && bash stubs/setup-registry.sh
 i=0
+died=0
 for d in "${dlls[@]}"; do
   i=$((i+1))
   # A home of its own: the IDE keeps its settings and layout in the user's (Mono) registry there.
-  HOME="$TMPDIR/home" xvfb-run -a -s "-screen 0 1280x1024x24" timeout 1200 mono "$runner" "$d" -noshadow -parallel none -xml "TestResults/$i.xml"
+  # libgdiplus can abort inside fontconfig when a Font is finalized while another is in use (Mono, not the
+  # project): a run that died without writing its results is run once more.
+  for try in 1 2; do
+    HOME="$TMPDIR/home" xvfb-run -a -s "-screen 0 1280x1024x24" timeout -k 10 300 mono "$runner" "$d" -noshadow -parallel none -xml "TestResults/$i.xml"
+    [ -s "TestResults/$i.xml" ] && break
+    echo "test run of $d died without results (try $try)"
+  done
+  [ -s "TestResults/$i.xml" ] || died=$((died+1))
 done
+export died
 python3 - <<'PY'
-import glob, xml.etree.ElementTree as ET
-p = f = s = 0
+import glob, os, xml.etree.ElementTree as ET
+p, f, s = 0, int(os.environ["died"]), 0  # an assembly that died twice counts as one failure
 for x in glob.glob("TestResults/*.xml"):
     for a in ET.parse(x).getroot().iter("assembly"):
         p += int(a.get("passed", 0)); f += int(a.get("failed", 0)) + int(a.get("errors", 0)); s += int(a.get("skipped", 0))
