@@ -842,7 +842,6 @@ EXPORT int Get_ADBPar(short n, short dev) { int e; return e_Get_ADBPar(n, dev, &
 EXPORT short Set_ADBPar(short n, int v, short dev) { int e; return e_Set_ADBPar(n, v, dev, &e); }
 EXPORT float Get_ADBFPar(short n, short dev) { int e; return e_Get_ADBFPar(n, dev, &e); }
 EXPORT short Set_ADBFPar(short n, float v, short dev) { int e; return e_Set_ADBFPar(n, v, dev, &e); }
-EXPORT double Get_ADBFPar_Double(short n, short dev) { int e; return e_Get_ADBFPar_Double(n, dev, &e); }
 EXPORT short Set_ADBFPar_Double(short n, double v, short dev) { int e; return e_Set_ADBFPar_Double(n, v, dev, &e); }
 EXPORT short Get_ADBPar_All(short s, short c, int *arr, short dev) { int e; return e_Get_ADBPar_All(s, c, arr, dev, &e); }
 EXPORT short Get_ADBFPar_All(short s, short c, float *arr, short dev) { int e; return e_Get_ADBFPar_All(s, c, arr, dev, &e); }
