@@ -10,8 +10,10 @@
  * system slots below 1 and above 80 exist too), Data_1..Data_255 (array, FIFO or string),
  * 15 process slots and a word memory for Peek/Poke.  Boot takes the processor from the boot
  * file; load reads a process file written by the compiler stand-in (stubs/compiler) and
- * declares its Data/FIFO arrays.  No process code is run: a started process changes only its
- * status word.  State lives as long as the calling process.
+ * declares its Data/FIFO arrays.  No process code is run: a started process changes its status
+ * word, and what a process reports (a stack-test process its used stack, the bootloader control
+ * process its answers) comes from its process file.  The boot flash of a boot file that names
+ * one is kept over boots.  State lives as long as the calling process.
  *
  * Settings (not code) give the device list: the environment variable ADWIN_DEVICES, else the
  * file named by ADWIN_CONFIG, else libadwin.conf beside this library.  Lines/entries:
@@ -84,7 +86,10 @@ typedef struct {
     int head, count;                  /* FIFO ring (over elements 1..size) */
 } Data;
 
-typedef struct { int loaded, priority, lowlevel, trigger, debug, timing, stack; } Proc;
+/* A bootloader control process names its data array and the values it reports (see loader_*). */
+typedef struct { int data, version, magic, sector, entries, table; } Loader;
+
+typedef struct { int loaded, priority, lowlevel, trigger, debug, timing, stack, stacktest, stackuse; Loader bl; } Proc;
 
 typedef struct Device {
     int no, conn, serial, ip, mac_hi, mac_lo;
@@ -94,6 +99,7 @@ typedef struct Device {
     Data data[NDATA];
     Proc proc[NPROC];
     int mem_free[7];
+    int flash_size; int32_t *flash;   /* the boot flash (QSPI) of the boot file; kept over boots */
     Word *mem; int nmem, capmem;
     int32_t dac[64], digout;
     struct Device *next;
@@ -262,6 +268,9 @@ static int is_t12(Device *d) { return d->cpu == 1012 || d->cpu == 10121; }
 static int status_slot(int n) { return n < 11 ? -100 + n : 4890 + n; }
 static int delay_slot(int n) { return n < 11 ? -90 + n : 4900 + n; }
 #define PAR(d, n) ((d)->par[(uint16_t)(int16_t)(n)])
+/* T12: a stack test request names the process in Par 99; each process's used stack is in 29020 + n */
+#define STACK_REQUEST_SLOT 99
+#define USED_STACK_SLOT 29020
 #define FPAR(d, n) ((d)->fpar[(uint16_t)(int16_t)(n)])
 
 /* Writes the process table that ProcessInfo reads: per process a base address, the delay, the
@@ -288,7 +297,7 @@ static void table_update(Device *d, int n)
     mem_set(d, table + base_i, p->loaded ? base : 0);
     mem_set(d, table + delay_i, PAR(d, delay_slot(n)));
     mem_set(d, table + debug_i, 0);
-    mem_set(d, table + conf_i, (p->timing ? 1 : 0) | (p->debug ? 2 : 0) | (p->stack ? 16 : 0));
+    mem_set(d, table + conf_i, (p->timing ? 1 : 0) | (p->debug ? 2 : 0) | (p->stacktest ? 16 : 0));
     /* trigger word: timer and external differ per processor (see ProcessInfo) */
     int ext = p->trigger != 1;
     int trig = d->cpu == 1011 ? (ext ? 1 : 0) : is_t12(d) ? (ext ? 1 : 0) : (ext ? 0 : timer_val);
@@ -297,7 +306,8 @@ static void table_update(Device *d, int n)
     mem_set(d, base + prio_i, p->priority == 2 ? 1 : 0);
     mem_set(d, base + low_i, p->lowlevel);
     mem_set(d, base + 6, p->loaded ? base + 32 : 0);
-    if (p->stack) mem_set(d, base + 796, p->stack);
+    /* the stack the loader sets up: the compiled size (KiB) and the 20000 bytes the system keeps */
+    if (p->stack) mem_set(d, base + 796, p->stack * 1024 + 20000);
 }
 
 /* ------------------------------------------------------------------ data arrays */
@@ -440,6 +450,12 @@ static int do_boot(const char *file, int dev, int *err)
     d->card = file_key(text, "card", v, sizeof v) ? atoi(v) : 1;
     d->btlversion = file_key(text, "version", v, sizeof v) ? atoi(v) : DLL_VERSION;
     int memory = file_key(text, "memory", v, sizeof v) ? atoi(v) : 1000000;
+    int flash = file_key(text, "flash", v, sizeof v) ? atoi(v) / 4 * 4 : 0;
+    if (flash != d->flash_size) {
+        free(d->flash);
+        d->flash = flash > 0 ? calloc(flash / 4, 4) : NULL;
+        d->flash_size = flash;
+    }
     for (int i = 0; i < 7; i++) d->mem_free[i] = memory;
     free(text);
     if (is_t12(d)) PAR(d, 30000) = 0x100000;
@@ -482,12 +498,79 @@ static int do_load(const char *file, int dev, int *err)
     p->debug = file_key(text, "debug", v, sizeof v) && atoi(v);
     p->timing = file_key(text, "timing", v, sizeof v) && atoi(v);
     p->stack = file_key(text, "stacksize", v, sizeof v) ? atoi(v) : 0;
+    p->stacktest = file_key(text, "stacktest", v, sizeof v) && atoi(v);
+    p->stackuse = file_key(text, "stackuse", v, sizeof v) ? atoi(v) : 0;
+    if (is_t12(d)) PAR(d, USED_STACK_SLOT + n) = 0;   /* not started yet */
+    if (file_key(text, "bootloader", v, sizeof v)) {
+        p->bl.data = atoi(v);
+        p->bl.version = file_key(text, "version", v, sizeof v) ? atoi(v) : 0;
+        p->bl.magic = file_key(text, "magic", v, sizeof v) ? (int)strtoul(v, NULL, 0) : 0;
+        p->bl.sector = file_key(text, "sector", v, sizeof v) ? atoi(v) : 0;
+        p->bl.entries = file_key(text, "entries", v, sizeof v) ? atoi(v) : 0;
+        p->bl.table = file_key(text, "table", v, sizeof v) ? atoi(v) : 0;
+    }
     if (p->timing && !d->data[250].type) data_declare(&d->data[250], T_LONG, 255, 0, default_location(d));   /* the timing analyzer's array */
     PAR(d, delay_slot(n)) = file_key(text, "delay", v, sizeof v) ? atoi(v) : 1000;
     PAR(d, status_slot(n)) = 0;
     table_update(d, n);
     free(text);
     return 0;
+}
+
+/* ------------------------------------------------------------------ bootloader control process */
+
+/* While a control process (process file key "bootloader=<data number>") runs, it answers through
+   that data array as the library's BootloaderT121 reads it.  Words 1..10: state, end of the files
+   in bytes, version, magic flag, progress (bytes written), sector size, flash size, table entries,
+   table start, flash present.  From the table start on the array mirrors the flash word by word:
+   the table (128 words an entry: +0 active, +2 length) in the first sector, the files after it. */
+enum { BL_IDLE = 1, BL_WRITE, BL_READINFO, BL_READALL, BL_DISABLE, BL_ENABLE, BL_DETECT, BL_FLASH_ERROR = -1, BL_VALUE_ERROR = -2 };
+
+static void loader_start(Device *d, Proc *p)
+{
+    Data *a = &d->data[p->bl.data];
+    if (!a->iv || a->size < 10) return;
+    int64_t w[] = {BL_IDLE, 0, p->bl.version, p->bl.magic, 0, p->bl.sector, d->flash_size, p->bl.entries, p->bl.table, d->flash_size > 0};
+    memcpy(&a->iv[1], w, sizeof w);
+}
+
+/* Carries out the state word the host wrote, then reports Idle or an error state. */
+static void loader_command(Device *d, Proc *p, Data *a)
+{
+    int64_t *w = a->iv, t = p->bl.table;
+    int words = d->flash_size / 4, st = (int)w[1];
+    if (words > a->size - t + 1) words = (int)(a->size - t + 1);
+    if (st == BL_IDLE || st < 0) return;
+    if (st == BL_DETECT) w[10] = d->flash_size > 0;
+    else if (!d->flash || words <= 0) { w[1] = BL_FLASH_ERROR; return; }
+    else if (st == BL_WRITE) {
+        if (w[2] < p->bl.sector || w[2] > 4L * words) { w[1] = BL_VALUE_ERROR; return; }
+        for (int k = 0; k < w[2] / 4; k++) d->flash[k] = (int32_t)w[t + k];
+        w[5] = w[2];
+    } else if (st == BL_READINFO || st == BL_READALL) {
+        int n = st == BL_READALL ? words : p->bl.sector / 4 < words ? p->bl.sector / 4 : words;
+        for (int k = 0; k < n; k++) w[t + k] = d->flash[k];
+    } else if (st == BL_ENABLE || st == BL_DISABLE) {
+        for (int e = 0; e < p->bl.entries && e * 128 + 2 < words; e++)
+            d->flash[e * 128] = st == BL_ENABLE && d->flash[e * 128 + 2] > 0;
+    } else { w[1] = BL_VALUE_ERROR; return; }
+    w[1] = BL_IDLE;
+}
+
+/* After the host wrote into data array nr: a running control process of that array answers. */
+static void loader_answer(int dev, int nr)
+{
+    Device *d = dev_find(dev, NULL);
+    for (int n = 1; d && n < NPROC; n++)
+        if (d->proc[n].loaded && d->proc[n].bl.data == nr && PAR(d, status_slot(n)) == 1 && d->data[nr].iv)
+            loader_command(d, &d->proc[n], &d->data[nr]);
+}
+
+/* A process compiled with the stack test reports its used stack when it stops. */
+static void proc_stop(Device *d, int n)
+{
+    if (PAR(d, status_slot(n)) == 1 && d->proc[n].stacktest && is_t12(d)) PAR(d, USED_STACK_SLOT + n) = d->proc[n].stackuse;
+    PAR(d, status_slot(n)) = 0;
 }
 
 static int proc_op(int n, int dev, int op)
@@ -501,7 +584,10 @@ static int proc_op(int n, int dev, int op)
     if (op == 2) {                      /* clear: only a stopped process can be removed */
         if (PAR(d, status_slot(n))) return E_PROC_RUNNING;
         p->loaded = 0;
-    } else PAR(d, status_slot(n)) = op;  /* 1 start, 0 stop */
+    } else if (op == 1) {
+        if (p->bl.data && PAR(d, status_slot(n)) != 1) loader_start(d, p);
+        PAR(d, status_slot(n)) = 1;
+    } else proc_stop(d, n);
     table_update(d, n);
     return 0;
 }
@@ -579,6 +665,12 @@ EXPORT short e_Set_ADBPar(short n, int v, short dev, int *err)
     int e = 0; BEGIN;
     Device *d = dev_booted(dev, &e);
     if (d) { PAR(d, n) = v; for (int p = 1; p < NPROC; p++) if (n == delay_slot(p)) table_update(d, p); }
+    /* the named process ends its pass: it stops, reports its used stack and clears the request */
+    if (d && n == STACK_REQUEST_SLOT && is_t12(d) && v > 0 && v < NPROC && d->proc[v].loaded && d->proc[v].stacktest) {
+        proc_stop(d, v);
+        table_update(d, v);
+        PAR(d, n) = 0;
+    }
     SETERR(e); RET((short)(e ? -1 : 0));
 }
 EXPORT short e_Set_ADBFPar(short n, float v, short dev, int *err)
@@ -671,7 +763,7 @@ EXPORT short e_GetDataTyp(short nr, short dev, int *err)
 EXPORT short e_Get_Data(void *arr, short xt, short nr, int start, int count, short dev, int *err)
 { BEGIN; int e = data_transfer(arr, xt, nr, start, count, dev, 0); SETERR(e); RET((short)(e ? -1 : 0)); }
 EXPORT short e_Set_Data(void *arr, short xt, short nr, int start, int count, short dev, int *err)
-{ BEGIN; int e = data_transfer(arr, xt, nr, start, count, dev, 1); SETERR(e); RET((short)(e ? -1 : 0)); }
+{ BEGIN; int e = data_transfer(arr, xt, nr, start, count, dev, 1); if (!e && start <= 1) loader_answer(dev, nr); SETERR(e); RET((short)(e ? -1 : 0)); }
 EXPORT short e_Get_Fifo(void *arr, short xt, short nr, int count, short dev, int *err)
 { BEGIN; int e = fifo_transfer(arr, xt, nr, count, dev, 0); SETERR(e); RET((short)(e ? -1 : 0)); }
 EXPORT short e_Set_Fifo(void *arr, short xt, short nr, int count, short dev, int *err)

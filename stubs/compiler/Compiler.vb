@@ -11,6 +11,7 @@
 ' process file: per source line that uses Par_n, FPar_n or Data_n "<file line> <names> '<file>", the line
 ' counted from the top of the file (the IDE subtracts the header).
 ' /OCALLTREE writes <target>.T<p>T.CallTree instead: per section the Subs and Functions it calls, with depth (code size 0: no code is made).
+' /DS (stack test) adds to the process file the stack the process uses at most, counted from the source (see StackUse).
 <Assembly: Reflection.AssemblyVersion("1.0.0.0")>
 
 Module Compiler
@@ -56,7 +57,7 @@ Module Compiler
         Dim processNo As Integer = 1, priority As String = "high", lowLevel As Integer = 0
         Dim delay As Integer = -1, trigger As String = "timer", debug As Boolean = False, timing As Boolean = False
         Dim stackSize As Integer = 0, version As Integer = 1, target As String = Nothing, source As String = Nothing
-        Dim scan As Boolean = False, callTree As Boolean = False
+        Dim scan As Boolean = False, callTree As Boolean = False, stackTest As Boolean = False
         For Each a As String In args
             Dim u As String = a.ToUpperInvariant()
             ' On Linux a full path starts with "/" as a switch does: an existing file, or a name with a
@@ -76,13 +77,14 @@ Module Compiler
             ElseIf u = "/OP" Then : scan = True
             ElseIf u = "/OCALLTREE" Then : callTree = True
             ElseIf u = "/D" Then : debug = True
+            ElseIf u = "/DS" Then : stackTest = True
             ElseIf u = "/T" Then : timing = True
             ElseIf u.StartsWith("/V") Then : Integer.TryParse(a.Substring(2), version)
             ElseIf u.StartsWith("/A") Then : target = LocalPath(a.Substring(2).Trim(""""c))
             ElseIf Regex.IsMatch(u, "^/P\d+$") Then : processor = u.Substring(2)
             ElseIf Regex.IsMatch(u, "^/S[A-Z]+$") Then : system = u.Substring(1)
             End If
-            ' Other switches (/O.., /LG, /LE, /EO, /DS, /FS, /CO.., /OPT1 ...) change nothing the stand-in produces.
+            ' Other switches (/O.., /LG, /LE, /EO, /FS, /CO.., /OPT1 ...) change nothing the stand-in produces.
         Next
 
         Dim processorId As Integer, code As String
@@ -159,13 +161,75 @@ Module Compiler
             sb.AppendLine("debug=" & If(debug, 1, 0))
             sb.AppendLine("timing=" & If(timing, 1, 0))
             sb.AppendLine("stacksize=" & stackSize)
+            If stackTest Then
+                sb.AppendLine("stacktest=1")
+                sb.AppendLine("stackuse=" & StackUse(lines, processorId))
+            End If
             sb.AppendLine("version=" & version)
             For Each d As String In datas
                 sb.AppendLine("data=" & d)
             Next
         End If
+        ' A process file holds whole 32-bit words, as the device's loader and bootloader take them.
+        sb.Append(ControlChars.Lf, (4 - sb.Length Mod 4) Mod 4)
         File.WriteAllText(output, sb.ToString(), Encoding.GetEncoding("ISO-8859-1"))
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' The stack test's figure: the bytes of stack the process uses at most, the deepest chain of calls
+    ''' from a section. A section takes 8 bytes (return address and frame), each call 8 more with its
+    ''' parameters and local variables: 4 bytes a value, 8 for Float64, Int64 and, on T12/T12.1, Float;
+    ''' a String 1 a character; an array its elements.
+    ''' </summary>
+    Private Function StackUse(lines As String(), processorId As Integer) As Integer
+        Dim defines As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Dim frames As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+        Dim calls As New Dictionary(Of String, List(Of String))(StringComparer.OrdinalIgnoreCase)
+        Dim bytes As Func(Of String, Integer, Integer) =
+            Function(type, count) count * If(Regex.IsMatch(type, "^(Float64|Int64)$", RegexOptions.IgnoreCase) OrElse
+                (type.Equals("Float", StringComparison.OrdinalIgnoreCase) AndAlso (processorId = 1012 OrElse processorId = 10121)), 8,
+                If(type.Equals("String", StringComparison.OrdinalIgnoreCase), 1, 4))
+        ' First the routines with their frames, then who calls whom ("" stands for the sections).
+        Dim owner As String = ""
+        For Each raw As String In lines
+            Dim s As String = StripComment(raw).Trim()
+            Dim m As Match = Regex.Match(s, "^#Define\s+(\w+)\s+(.+)$", RegexOptions.IgnoreCase)
+            If m.Success Then defines(m.Groups(1).Value) = m.Groups(2).Value.Trim()
+            m = Regex.Match(s, "^(?:Lib_)?(?:Sub|Function)\s+(\w+)\s*(?:\((.*)\))?", RegexOptions.IgnoreCase)
+            If m.Success Then
+                owner = m.Groups(1).Value
+                frames(owner) = 8
+                For Each param As String In m.Groups(2).Value.Split({","c}, StringSplitOptions.RemoveEmptyEntries)
+                    Dim t As Match = Regex.Match(param, "(ByRef\b|\[)?.*\bAs\s+(\w+)", RegexOptions.IgnoreCase)
+                    frames(owner) += If(t.Groups(1).Success, 4, bytes(t.Groups(2).Value, 1))
+                Next
+            ElseIf Regex.IsMatch(s, "^(Lib_)?End(Sub|Function)\b", RegexOptions.IgnoreCase) Then
+                owner = ""
+            ElseIf owner <> "" Then
+                m = Regex.Match(s, "^Dim\s+(.+?)\s+As\s+(\w+)", RegexOptions.IgnoreCase)
+                For Each name As String In If(m.Success, m.Groups(1).Value.Split(","c), {})
+                    Dim size As Match = Regex.Match(name, "\[\s*(\w+)\s*\]")
+                    frames(owner) += bytes(m.Groups(2).Value, If(size.Success, Math.Max(SizeValue(size.Groups(1).Value, defines), 1), 1))
+                Next
+            End If
+        Next
+        owner = ""
+        For Each raw As String In lines
+            Dim s As String = Regex.Replace(StripComment(raw), """[^""]*""", "")
+            Dim head As Match = Regex.Match(s.Trim(), "^(?:Lib_)?(?:Sub|Function)\s+(\w+)", RegexOptions.IgnoreCase)
+            If head.Success Then owner = head.Groups(1).Value : Continue For
+            If Regex.IsMatch(s.Trim(), "^(Lib_)?End(Sub|Function)\b", RegexOptions.IgnoreCase) Then owner = "" : Continue For
+            If Not calls.ContainsKey(owner) Then calls(owner) = New List(Of String)
+            ' A function's own name in its body is its result, and no routine calls itself.
+            calls(owner).AddRange(Regex.Matches(s, "\b\w+\b").Cast(Of Match)().Select(Function(x) x.Value).Where(Function(w) frames.ContainsKey(w) AndAlso Not w.Equals(owner, StringComparison.OrdinalIgnoreCase)))
+        Next
+        Dim depth As Func(Of String, HashSet(Of String), Integer) = Nothing
+        depth = Function(r, seen)
+                    If Not calls.ContainsKey(r) Then Return 0
+                    Return calls(r).Where(Function(c) Not seen.Contains(c)).Select(Function(c) frames(c) + depth(c, New HashSet(Of String)(seen.Concat({c}), StringComparer.OrdinalIgnoreCase))).DefaultIfEmpty(0).Max()
+                End Function
+        Return 8 + depth("", New HashSet(Of String)(StringComparer.OrdinalIgnoreCase))
     End Function
 
     ''' <summary>

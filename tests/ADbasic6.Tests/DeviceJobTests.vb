@@ -193,15 +193,19 @@ Public Class DeviceJobTests
             Assert.Equal(ProcessorType.T12, B.Geraet.ProcessorType)
             Assert.Contains("/DS ", CType(Bedienung.Wert(B.Haupt, "TBParameter"), ToolStripItem).Text)
             Assert.True(B.Geraet.Processes(1).Info.HasStackSizeInfo.GetValueOrDefault)
-            B.Haupt.BuildAktionen(ADbasic6.FHauptform.eBuildAction.Stopp)
+            Assert.Equal(ProcessStatus.Running, B.Geraet.Processes(1).Info.Status)
 
             Dim Zeilen As New List(Of String)
             B.Antwort = Function(F As Form)
                             If Not TypeOf F Is ADbasic6.FStackTestAnalysis Then Return False
                             If Zeilen.Count > 0 Then Return True
                             Zeilen.Add("gestartet")
+                            ' A request nobody answers shows dots until Cancel.
+                            Dim Uhr As New Timer With {.Interval = 5000, .Enabled = True}
+                            AddHandler Uhr.Tick, Sub() CType(Bedienung.Wert(F, "BAbbruch"), Button).PerformClick()
                             F.BeginInvoke(New MethodInvoker(Sub()
                                                                 CType(Bedienung.Wert(F, "BStart"), Button).PerformClick()
+                                                                Uhr.Dispose()
                                                                 For Each I As ADbasic6.FStackTestAnalysis.Info In CType(Bedienung.Wert(F, "LInfo"), List(Of ADbasic6.FStackTestAnalysis.Info))
                                                                     Zeilen.Add(I.ProcessNo & ": " & I.UsedStackSize)
                                                                 Next
@@ -212,8 +216,8 @@ Public Class DeviceJobTests
 
             B.Haupt.DebugAktionen(ADbasic6.FHauptform.eDebugAction.StackTestAnalysis)
 
-            ' The stand-in runs no process code: the stopped process has no used stack size yet.
-            Assert.Contains("1: Process has never been started", Zeilen)
+            ' The source's Event section calls nothing: 8 bytes of its 1000 KiB.
+            Assert.Contains(Zeilen, Function(z) z.StartsWith("1: 8 Bytes ") AndAlso z.EndsWith(" % used"))
             Assert.Contains("2: Process not loaded", Zeilen)
         Finally
             B.Antwort = Nothing

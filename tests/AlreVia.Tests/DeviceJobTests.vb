@@ -71,6 +71,31 @@ Public Class DeviceJobTests
         Assert.Throws(Of ADwinSystemException)(Function() _Sys.Fifos(8).GetAsInt32(2))
     End Sub
 
+    <Fact>
+    Public Sub BootloaderProgramsTheFilesAndReadsThemBack()
+        ' A caller in the folder of the stand-ins: the bootloader boots the T12.1 and loads its
+        ' control process from there.
+        Dim Vorher As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = _Bin
+        Try
+            Dim f As String = Path.Combine(_Dir, "Start.TC10")
+            Dim bytes As Byte() = {1, 2, 3, 4, 5, 6, 7, 8}
+            System.IO.File.WriteAllBytes(f, bytes)
+            Dim c As New BootloaderInterface.BootloaderContent With {.Enabled = True, .ReadBackAllowed = True}
+            c.BootloaderItems(10).Filename = f
+            Dim b As BootloaderInterface = _Sys.Bootloader(ProcessorType.T12_1)
+            Assert.True(b.GetBootloaderAvailable())
+            b.Program(c)
+
+            Dim r As BootloaderInterface.BootloaderContent = b.Readback(True)
+            Assert.Equal(f, r.BootloaderItems(10).Filename)
+            Assert.Equal(bytes, r.BootloaderItems(10).Binfile)
+            Assert.Equal("", r.BootloaderItems(9).Filename)
+        Finally
+            Environment.CurrentDirectory = Vorher
+        End Try
+    End Sub
+
 End Class
 
 <Collection("Device")>
