@@ -369,32 +369,8 @@ Public Class FProject : Inherits FrmMuster
             Next
             Return Nothing
         End Function
-        ''' <summary>
-        ''' The shell's PathRelativePathTo (shlwapi.dll, a Windows DLL), written out: the way from
-        ''' pszFrom (a file stands for its folder) to pszTo, as ".\src", ".." or "..\lib"; 0 when the
-        ''' two paths have no common root.
-        ''' </summary>
+        <DllImport("shlwapi.dll", SetLastError:=True)> _
         Private Shared Function PathRelativePathTo(ByVal pszPath As StringBuilder, ByVal pszFrom As String, ByVal dwAttrFrom As Integer, ByVal pszTo As String, ByVal dwAttrTo As Integer) As Integer
-            Dim Trenner As Char() = {"\"c, "/"c}
-            Dim Von As New List(Of String)(pszFrom.Split(Trenner, StringSplitOptions.RemoveEmptyEntries))
-            Dim Nach As String() = pszTo.Split(Trenner, StringSplitOptions.RemoveEmptyEntries)
-            If (dwAttrFrom And FILE_ATTRIBUTE_DIRECTORY) = 0 AndAlso Von.Count > 0 Then Von.RemoveAt(Von.Count - 1)
-            Dim Gleich As Integer = 0
-            While Gleich < Von.Count AndAlso Gleich < Nach.Length AndAlso String.Equals(Von(Gleich), Nach(Gleich), StringComparison.OrdinalIgnoreCase)
-                Gleich += 1
-            End While
-            ' Without a common first part only two paths from the same root ("/") are related.
-            If Gleich = 0 AndAlso Not (pszFrom.StartsWith("/") AndAlso pszTo.StartsWith("/")) Then Return 0
-            Dim Teile As New List(Of String)
-            If Gleich = Von.Count Then Teile.Add(".")
-            For i As Integer = Gleich To Von.Count - 1
-                Teile.Add("..")
-            Next
-            For i As Integer = Gleich To Nach.Length - 1
-                Teile.Add(Nach(i))
-            Next
-            pszPath.Append(String.Join("\", Teile))
-            Return 1
         End Function
         Public Shared Sub UpdateProjektPfad(Projekt As String)
             For Each p As ClassProjektEintrag In ClassProjektEintrag.ProjektEintraege
