@@ -297,6 +297,8 @@ Module ModulGlobal
         TiCo_Fehler
         Falscher_TiCoTreiber
         TiCo_Fehler_Wrong_Firmware
+        Bootloader_NICHT_Erfolgreich_geladen
+        BinFile_NICHT_Erfolgreich_geladen
     End Enum
     ''' <summary>
     ''' P1 is inserted into the message where the text uses it. A value without a Case leaves s
@@ -382,6 +384,10 @@ Module ModulGlobal
                     "Maybe you have a wrong firmware in your ADwin ethernet interface." & vbCr &
                     "You need a firmware from version 1.74." & vbCr &
                     "Use ADconfig to check your firmware version."
+            Case eFehlermeldung.Bootloader_NICHT_Erfolgreich_geladen
+                s = "Loading the Bootloader failed!"
+            Case eFehlermeldung.BinFile_NICHT_Erfolgreich_geladen
+                s = "Loading binary file failed!"
 
         End Select
         If s <> "" Then
@@ -484,6 +490,8 @@ Module ModulGlobal
         Keine_Dokumente_im_Projekt
         KeinProfilerFile
         TiCo_Im_Reset
+        Bootloader_Erfolgreich_geladen
+        Bin_File_Erfolgreich_geladen
     End Enum
     Public Sub InfoDialog(ByVal Info As eInfo)
         Dim s As String = ""
@@ -509,6 +517,10 @@ Module ModulGlobal
                     "Please use ""Compile"" or ""Load Bin File"" Or " & vbCr &
                     "the ""(P2_)TiCo_Start"" instruction of" & vbCr &
                     "the ADwin CPU."
+            Case eInfo.Bootloader_Erfolgreich_geladen
+                s = "Bootloader successfully loaded!"
+            Case eInfo.Bin_File_Erfolgreich_geladen
+                s = "Binary file successfully loaded!"
 
         End Select
         MessageBox.Show(FHauptform.oberstes_Fenster, s, ADbasic6.Programmname, MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -1,4 +1,4 @@
-Namespace ADbasic5
+Namespace ADbasic6
 ''' <summary>
 ''' Bundles an editor window, a file name and a project entry; it only stores them.
 ''' </summary>
