@@ -66,7 +66,7 @@ Partial Class FHilfe
            '
            'IL
            '
-           Me.IL.Images.AddRange(Leere_Bilder(6))
+           Me.IL.ImageStream = CType(resources.GetObject("IL.ImageStream"), System.Windows.Forms.ImageListStreamer)
            Me.IL.TransparentColor = System.Drawing.Color.Fuchsia
            Me.IL.Images.SetKeyName(0, "Control_TreeView.bmp")
            Me.IL.Images.SetKeyName(1, "List_Bullets.bmp")
@@ -216,7 +216,7 @@ Partial Class FHilfe
            '
            'ILReiter
            '
-           Me.ILReiter.Images.AddRange(Leere_Bilder(1))
+           Me.ILReiter.ImageStream = CType(resources.GetObject("ILReiter.ImageStream"), System.Windows.Forms.ImageListStreamer)
            Me.ILReiter.TransparentColor = System.Drawing.Color.White
            Me.ILReiter.Images.SetKeyName(0, "CloseEnabled.bmp")
            '

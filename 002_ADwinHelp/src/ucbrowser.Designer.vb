@@ -123,7 +123,7 @@ Partial Class ucBrowser
         '
         'ILReiter
         '
-        Me.ILReiter.Images.AddRange(Leere_Bilder(4))
+        Me.ILReiter.ImageStream = CType(resources.GetObject("ILReiter.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.ILReiter.TransparentColor = System.Drawing.Color.White
         Me.ILReiter.Images.SetKeyName(0, "CloseEnabled.bmp")
         Me.ILReiter.Images.SetKeyName(1, "")

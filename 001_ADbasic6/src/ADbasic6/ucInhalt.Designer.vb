@@ -35,7 +35,7 @@ Partial Class ucInhalt
         '
         'IL
         '
-        Me.IL.Images.AddRange(Leere_Bilder(3))
+        Me.IL.ImageStream = CType(resources.GetObject("IL.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.IL.TransparentColor = System.Drawing.Color.Fuchsia
         Me.IL.Images.SetKeyName(0, "HelpFile.bmp")
         Me.IL.Images.SetKeyName(1, "book_angle.bmp")
