@@ -148,7 +148,6 @@ Public Class J_DirectorySelect
     Inherits UserControl
     Implements IJ_Komponente
 
-    Public Event VorLadeKomponente(ByVal sender As Object, ByVal Verwaltung As J_Verwaltung, ByVal e As CancelEventArgs)
     Private WithEvents txtPfad As New TextBox
     Private WithEvents btnSuchen As New Button
 

@@ -7,16 +7,6 @@ Public Class J_Verwaltung
 
     Private Werte As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
-    Public ReadOnly Property Anzahl() As Integer
-        Get
-            Return Werte.Count
-        End Get
-    End Property
-
-    Public Function Enthaelt(ByVal strSchluessel As String) As Boolean
-        Return Werte.ContainsKey(strSchluessel)
-    End Function
-
     ' blnMeldung: a missing key is reported in a message box.
     Private Function Lese(ByVal strSchluessel As String, ByVal blnMeldung As Boolean, ByRef strWert As String) As Boolean
         If Werte.TryGetValue(strSchluessel, strWert) Then Return True

@@ -44,14 +44,11 @@ Namespace QWhale.Editor
 
     <Flags()> Public Enum SelectionOptions
         None = 0
-        DisableDragging = 1
-        SelectBeyondEol = 2
         MiniToolBar = 4096
     End Enum
 
     <Flags()> Public Enum SeparatorOptions
         None = 0
-        SeparateLines = 1
         SeparateContent = 16
     End Enum
 

@@ -26,14 +26,12 @@ Namespace QWhale.Editor.TextSource
     <Flags()> Public Enum NavigateOptions
         None = 0
         BeyondEol = 1
-        BeyondEof = 2
         BacklitMatched = 4
     End Enum
 
     <Flags()> Public Enum BracesOptions
         None = 0
         Highlight = 1
-        HighlightBounds = 2
     End Enum
 
     ''' <summary>What changed, reported by SourceStateChanged.</summary>
@@ -44,7 +42,6 @@ Namespace QWhale.Editor.TextSource
         BlockChanged = 4
         SelectionChanged = 8
         ModifiedChanged = 16
-        ReadOnlyChanged = 32
         UndoChanged = 64
         Edit = 65536
         Outline = 131072

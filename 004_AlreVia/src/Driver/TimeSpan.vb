@@ -11,13 +11,6 @@ Namespace Driver
             _Seconds = seconds
         End Sub
 
-        ''' <summary>The time span in seconds.</summary>
-        Public ReadOnly Property Value() As Double
-            Get
-                Return _Seconds
-            End Get
-        End Property
-
         Public Overloads Function ToString(ByVal prefixFormat As TimeSpan.PrefixFormat, ByVal formatString As String) As String
             Select Case prefixFormat
                 Case TimeSpan.PrefixFormat.Optimal
@@ -44,10 +37,6 @@ Namespace Driver
 
         Public Overloads Function ToString(ByVal prefixFormat As TimeSpan.PrefixFormat) As String
             Return Me.ToString(prefixFormat, "G")
-        End Function
-
-        Public Overloads Function ToString(ByVal format As String) As String
-            Return Me.ToString(PrefixFormat.Optimal, format)
         End Function
 
         Public Overrides Function ToString() As String

@@ -164,12 +164,6 @@ Namespace Driver
             _ExtendedDebugPattern = pattern
         End Sub
 
-        Public Shared ReadOnly Property ExtendedDebugPattern() As String
-            Get
-                Return _ExtendedDebugPattern
-            End Get
-        End Property
-
     End Class
 
 End Namespace
