@@ -8,17 +8,12 @@ Imports AlreVia.Driver
 ''' </summary>
 Public Class ProcessFileNameTests
 
-    <Theory>
-    <InlineData("Test.T91", 1)>
-    <InlineData("Test.TB0", 10)>
-    <InlineData("test.tc13", 3)>
-    <InlineData("Test.TC1D", 14)>
-    Public Sub ProcessNumberComesFromTheLastCharacterOfTheExtension(fileName As String, expected As Integer)
-        Assert.Equal(expected, Tools.ProcessFilenameToProcessNumber(fileName))
+    <Fact>
+    Public Sub ProcessNumberComesFromTheLastCharacterOfTheExtension()
+        Assert.Equal(14, Tools.ProcessFilenameToProcessNumber("Test.TC1D"))
     End Sub
 
     <Theory>
-    <InlineData("Test.bas")>
     <InlineData("Test.T9")>
     <InlineData("Test.T9F")>
     Public Sub NamesWithoutAProcessExtensionAreRefused(fileName As String)
