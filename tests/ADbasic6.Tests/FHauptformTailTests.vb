@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Reflection
 
 ''' <summary>
-''' The handlers and helpers of FHauptform's tail (FHauptform.11.vb), run on the program's main form
+''' The handlers and helpers of FHauptform's tail (006's FHauptform.10.vb), run on the program's main form
 ''' as My.MyApplication makes and shows it (the shared Programmstart of the collection "IDE").
 ''' Each test leaves the form as it found it.
 ''' </summary>

@@ -108,6 +108,9 @@ Partial Public Class FHauptform
     Public Enum eToolsAction
         Bootloader
         LoadBinFile
+        ClearData
+        ClearProcess
+        CreateCFiles
     End Enum
 
     Public Enum eOptionsAction
@@ -147,196 +150,9 @@ Partial Public Class FHauptform
 
     Public Delegate Sub Open_Example_Delegate(ByVal Text As String, ByVal Parameter As String)
 
-#Region "Allgemeine Formenroutinen"
-
-    ''' <summary>
-    ''' Only ToolStripMenuItem entries are switched, and separators and other items are left as they
-    ''' are. Nested submenus are not visited.
-    ''' </summary>
-    Private Sub Untermenues_AnAbschalten(ByVal Menu As ToolStripMenuItem, ByVal Enable As Boolean)
-        For Each Eintrag As Object In Menu.DropDownItems
-            If TypeOf Eintrag Is ToolStripMenuItem Then
-                CType(Eintrag, ToolStripMenuItem).Enabled = Enable
-            End If
-        Next
-    End Sub
-    Private Sub Untermenues_AnAbschalten(ByVal Menu As ContextMenuStrip, ByVal Enable As Boolean)
-        For Each Eintrag As Object In Menu.Items
-            If TypeOf Eintrag Is ToolStripMenuItem Then
-                CType(Eintrag, ToolStripMenuItem).Enabled = Enable
-            End If
-        Next
-    End Sub
-
-#End Region
-
 #Region "Eventhandler"
 
 #Region "Für z1 relevante Generelle EventHandler"
-    Private Sub FHauptform_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
-        ' The Copy effect is set as soon as one dropped file exists with a .BAS, .INC or .TBP
-        ' extension. Otherwise the effect stays at its default and the drop is refused.
-        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
-            ' Repeat for each dragged file.
-            Dim MyFiles As Array
-            ' Get the files as an array.
-            MyFiles = e.Data.GetData(DataFormats.FileDrop, False)
-            For Each Eintrag As String In MyFiles
-                If FileExists(Eintrag) Then
-                    Select Case System.IO.Path.GetExtension(Eintrag).ToUpper
-                        Case ".BAS", ".INC", ".TBP"
-                            e.Effect = DragDropEffects.Copy
-                            Exit Sub
-                    End Select
-                End If
-            Next
-        End If
-    End Sub
-    Private Sub FHauptform_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
-        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
-            Dim MyFiles As Array
-            MyFiles = e.Data.GetData(DataFormats.FileDrop, False)
-            Activate()
-            ' Every dropped path is passed on, not only the ones with the extensions checked in
-            ' DragOver.
-            For Each Eintrag As String In MyFiles
-                FDatei.Datei_Typabhaengig_Oeffnen(Eintrag)
-            Next
-        End If
-    End Sub
-
-    Private Sub OutputFenster_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs)
-        FensterHilfe_Aufrufen(20300)
-    End Sub
-    Private Sub UcDebugFenster1_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs)
-        FensterHilfe_Aufrufen(131286)
-    End Sub
-    Private Sub ToolStripStandard_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles ToolStripStandard.HelpRequested
-        ' F1 on the standard toolbar only opens help when the process delay box has focus.
-        ' Otherwise the request is ignored.
-        If ToolStripTextBoxProcessDelay.Focused Then
-            FensterHilfe_Aufrufen(66696)
-        End If
-    End Sub
-    Private Sub Editor_Find(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs)
-        FensterHilfe_Aufrufen(131212) 'findForm.hlp.Htm
-    End Sub
-
-    ' Index-Dialog des Hilfesystems aufrufen
-    Private Sub IndexToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IndexToolStripMenuItem.Click, HelpToolStripButton.Click
-        Dim Hilfedatei As String = Me.Hilfedatei()
-        IPC_Help.IPC_Hilfe_Reiter_Index_Aufrufen(Hilfedatei)
-    End Sub
-    ' Inhalts-Dialog des Hilfesystems aufrufen
-    Private Sub ContentsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentsToolStripMenuItem.Click
-        Dim Hilfedatei As String = Me.Hilfedatei()
-        IPC_Help.IPC_Hilfe_Reiter_Inhalt_Aufrufen(Hilfedatei)
-    End Sub
-    Private Sub SearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchToolStripMenuItem.Click
-    End Sub
-
-    ''' <summary>
-    ''' The help file sits in the folder of the compiler executable. Its language follows the
-    ''' German/English option in the settings.
-    ''' </summary>
-    Public Function Hilfedatei() As String
-        Dim Hilfepfad As String = Path.GetDirectoryName(TiCoBasicCompilerExe)
-        If FSettings.rbDeutsch.Checked Then
-            Return System.IO.Path.Combine(Hilfepfad, "TiCoBasic_ger.chm")
-        Else
-            Return System.IO.Path.Combine(Hilfepfad, "TiCobasic_eng.chm")
-        End If
-    End Function
-
-    ' Hilfe zu einem Token (Command, Konstante, Variable, Traum) aufrufen
-    Public Sub Hilfe_Topic(ByVal OriginalText As String, ByVal S As String)
-        Dim Hilfedatei As String = Me.Hilfedatei()
-        Dim A As New cAufr(cAufr.etyp.KeyLink, OriginalText)
-        IPC_Help.IPC_Hilfe_Aufrufen(Hilfedatei, New cAufr(cAufr.etyp.KeyLink, S), _
-                                    New cAufr(cAufr.etyp.KeyLink, OriginalText), _
-                                    New cAufr(131203))
-    End Sub
-
-    ' spezifische Fensterhilfe aufrufen
-    Public Sub FensterHilfe_Aufrufen(ByVal ID As Integer)
-        Dim Hilfedatei As String = Me.Hilfedatei()
-        IPC_Help.IPC_Hilfe_Aufrufen(Hilfedatei, New cAufr(ID), New cAufr(387072))
-    End Sub
-    Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
-        If Me.ActiveMdiChild IsNot Nothing Then
-            Dim EditorFenster As FEditorFenster = Me.ActiveMdiEditorFenster
-            DirectCast(EditorFenster.SyntaxEdit.CodeCompletionHint, ICodeCompletionWindow).Close(False)
-            If EditorFenster.ContainsFocus Then
-                Dim OriginalText As String
-                If EditorFenster.SyntaxEdit.Selection.SelectedText.Trim <> "" Then
-                    OriginalText = EditorFenster.SyntaxEdit.Selection.SelectedText
-                Else
-                    OriginalText = ""
-                    Dim x, xEnd As Integer
-                    Dim CurrentCharPosition As Integer = EditorFenster.SyntaxEdit.Position.X
-                    Dim CurrentLine As String = EditorFenster.SyntaxEdit.Lines(EditorFenster.SyntaxEdit.Position.Y)
-                    ' If no word is found at the cursor, which can happen when the cursor sits
-                    ' just past the end of a word, look one character to the left instead.
-                    If Not EditorFenster.SyntaxEdit.Lines.GetWord(CurrentLine, CurrentCharPosition, x, xEnd) Then
-                        CurrentCharPosition -= 1
-                    ElseIf (CurrentLine.Substring(x, xEnd - x + 1).Trim = "") AndAlso (CurrentCharPosition > 0) Then
-                        CurrentCharPosition -= 1
-                    End If
-                    If EditorFenster.SyntaxEdit.Lines.GetWord(CurrentLine, CurrentCharPosition, x, xEnd) Then
-                        OriginalText = CurrentLine.Substring(x, xEnd - x + 1)
-                        ' A lone "#" is joined with the word after it, and a word preceded by "#"
-                        ' gets the "#" put back in front, so a name like "#x" is looked up whole.
-                        If OriginalText = "#" Then
-                            ' Check for # part of variable
-                            If EditorFenster.SyntaxEdit.Lines.GetWord(CurrentLine, CurrentCharPosition + 1, x, xEnd) Then
-                                OriginalText &= CurrentLine.Substring(x, xEnd - x + 1)
-                            End If
-                        ElseIf (x > 0) AndAlso (CurrentLine(x - 1) = "#") Then
-                            OriginalText = "#" & OriginalText
-                        End If
-                    End If
-                End If
-                ' When no word can be taken from the cursor, or the editor does not have focus,
-                ' the general help page opens instead of a keyword lookup.
-                If OriginalText.Trim = "" Then
-                    FensterHilfe_Aufrufen(131201)
-                Else
-                    Dim S As String = OriginalText
-                    Debug.WriteLine("OriginalText: " + OriginalText)
-                    ' Names found as system declarations get the prefix of the current system,
-                    ' e.g. "Foo" becomes "G2_Foo" on GoldII or "P_Foo" on ProII. Any other system
-                    ' leaves the name unchanged.
-                    If EditorFenster.Parser.Suche_System_Declaration(OriginalText, EditorFenster.SyntaxEdit.Source.Position.Y) Then
-                        Select Case FCompilerOptions.ADwinSystem
-                            Case FCompilerOptions.eADwinSystem.GoldII
-                                OriginalText = "G2_" + OriginalText
-                            Case FCompilerOptions.eADwinSystem.ProII
-                                OriginalText = "P_" + OriginalText
-                        End Select
-                    End If
-                    Dim T As String = OriginalText + " "
-                    Debug.WriteLine("T           : " + T)
-                    ' The arguments are swapped on purpose: the prefixed name goes in as S and the
-                    ' plain name as OriginalText. Hilfe_Topic then passes the prefixed key first,
-                    ' the plain key second and topic 131203 last.
-                    Hilfe_Topic(S, OriginalText)
-                End If
-            Else
-                FensterHilfe_Aufrufen(131201)
-            End If
-        Else
-            FensterHilfe_Aufrufen(131201) 'IHID_ALLGEMEIN_131201
-        End If
-    End Sub
-
-    ' Hilfstexte befinden sich direkt in 2 Folgefenstern, nicht in einem nach Schlagworten durchsuchbaren Hilfesystem
-    Public Sub Hilfe_2Fenster(ByVal Seite As String)
-        Dim Hilfedatei As String = Me.Hilfedatei()
-        ' The language suffix completes the page name, e.g. "TiCoBasic_Pro-Alpha_" becomes
-        ' "TiCoBasic_Pro-Alpha_eng.htm".
-        Seite &= If(FSettings.rbDeutsch.Checked, "ger.htm", "eng.htm")
-        IPC_Help.IPC_Hilfe_Aufrufen(Hilfedatei, New cAufr(cAufr.etyp.Web, Seite), New cAufr(387072))
-    End Sub
     ' Alpabetischer Befehlsindex
     Private Sub InstructionAlphabetToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InstructionAlphabetToolStripMenuItem.Click
         ' Only GoldII and ProII have index pages. For other systems the click does nothing, and
@@ -677,6 +493,30 @@ Partial Public Class FHauptform
 
 #End Region
 
+
+#Region "Statusleiste"
+
+    ' Die Statusfelder zeigen Debug-Modus, Timing-Analyse und Stack-Test an: ist das Feld aktiv,
+    ' ist die Option eingeschaltet. Die Menüpunkte im Debug-Menü folgen dem Feld.
+    Private Sub STDebug_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles STDebug.EnabledChanged
+        If ActionDebugDebugMode Is Nothing Then Exit Sub
+        ActionDebugDebugMode.Checked = STDebug.Enabled
+        STDebug.ToolTipText = If(STDebug.Enabled, "Debug mode on", "Debug mode off")
+    End Sub
+
+    Private Sub STTiming_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles STTiming.EnabledChanged
+        If ActionDebugTimingAnalyser Is Nothing Then Exit Sub
+        ActionDebugTimingAnalyser.Checked = STTiming.Enabled
+        STTiming.ToolTipText = If(STTiming.Enabled, "Timing analyser on", "Timing analyser off")
+    End Sub
+
+    Private Sub STStackTest_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles STStackTest.EnabledChanged
+        If ActionStackTest Is Nothing Then Exit Sub
+        ActionStackTest.Checked = STStackTest.Enabled
+        STStackTest.ToolTipText = If(STStackTest.Enabled, "Stack test on", "Stack test off")
+    End Sub
+
+#End Region
 
 #Region "Simulink"
 
