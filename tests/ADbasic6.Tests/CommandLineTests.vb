@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 ''' <summary>
 ''' The IDE's command line, each run as a program of its own (ADbasic6.exe beside the tests), as a
 ''' user starts it: a file to open with /RTF (exported beside itself), and a TiCoBasic file, which
-''' is handed to the TiCoBasic program without the IDE's window.
+''' is handed to the TiCoBasic program without the IDE's window; /HD, which ends by itself.
 ''' </summary>
 Public Class CommandLineTests
 
@@ -67,6 +67,31 @@ Public Class CommandLineTests
             Eintragen(Schluessel, Vorher)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub HD_EndetStill()
+        Dim Datei As String = Path.Combine(ProjectTests.Ordner(), "still.bas")
+        ProjectTests.Quelle(Datei, 5)
+        Dim P As Process = Starten("/HD", Datei)
+        Try
+            ' The hidden start still shows the licence dialog: it is answered with Cancel (Escape).
+            Dim Anzeige As IntPtr = XOpenDisplay(IntPtr.Zero)
+            Dim Bis As Date = Now.AddSeconds(90)
+            While Not P.WaitForExit(1000) AndAlso Now < Bis
+                Dim Taste As UInteger = XKeysymToKeycode(Anzeige, New IntPtr(&HFF1B))
+                XTestFakeKeyEvent(Anzeige, Taste, True, IntPtr.Zero) : XTestFakeKeyEvent(Anzeige, Taste, False, IntPtr.Zero) : XFlush(Anzeige)
+            End While
+            Assert.True(P.HasExited)
+            Assert.Equal(0, P.ExitCode)
+        Finally
+            If Not P.HasExited Then P.Kill()
+        End Try
+    End Sub
+
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal Name As IntPtr) As IntPtr
+    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal Anzeige As IntPtr, ByVal Keysym As IntPtr) As Byte
+    Private Declare Function XTestFakeKeyEvent Lib "libXtst.so.6" (ByVal Anzeige As IntPtr, ByVal Taste As UInteger, ByVal Gedrueckt As Boolean, ByVal Verzoegerung As IntPtr) As Integer
+    Private Declare Function XFlush Lib "libX11.so.6" (ByVal Anzeige As IntPtr) As Integer
 
     ''' <summary>Sets (with Nothing: removes) the value TiCobasic, written out for the program to read.</summary>
     Private Shared Sub Eintragen(ByVal Schluessel As String, ByVal Wert As Object)

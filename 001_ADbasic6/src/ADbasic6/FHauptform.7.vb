@@ -533,7 +533,7 @@ Partial Public Class FHauptform
 
 
         ' A start that is still hidden at this point ends the application once processing is done.
-        If Unsichtbar_Starten = True Then Application.Exit()
+        If Unsichtbar_Starten = True Then Me.Close()
 
         If RTF_Export_und_exit = True Then
             Application.Exit()
