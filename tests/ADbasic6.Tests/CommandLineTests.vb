@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 ''' <summary>
 ''' The IDE's command line, each run as a program of its own (ADbasic6.exe beside the tests), as a
 ''' user starts it: a file to open with /RTF (exported beside itself), and a TiCoBasic file, which
-''' is handed to the TiCoBasic program without the IDE's window; /HD, which ends by itself.
+''' is handed to the TiCoBasic program without the IDE's window; /HD and a missing file alone, which end by themselves.
 ''' </summary>
 Public Class CommandLineTests
 
@@ -82,6 +82,18 @@ Public Class CommandLineTests
                 XTestFakeKeyEvent(Anzeige, Taste, True, IntPtr.Zero) : XTestFakeKeyEvent(Anzeige, Taste, False, IntPtr.Zero) : XFlush(Anzeige)
             End While
             Assert.True(P.HasExited)
+            Assert.Equal(0, P.ExitCode)
+        Finally
+            If Not P.HasExited Then P.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NurFehlendeDatei_EndetOhneFenster()
+        Dim P As Process = Starten(Path.Combine(ProjectTests.Ordner(), "fehlt.bas"))
+        Try
+            ' Nothing opened: the program ends before the licence dialog and the empty editor.
+            Assert.True(P.WaitForExit(60000))
             Assert.Equal(0, P.ExitCode)
         Finally
             If Not P.HasExited Then P.Kill()

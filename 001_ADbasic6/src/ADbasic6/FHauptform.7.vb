@@ -440,7 +440,7 @@ Partial Public Class FHauptform
 
             ' A start with arguments that opened neither a file nor a project ends the
             ' application.
-            If My.Application.CommandLineArgs.Count > 0 And ActiveMdiChild Is Nothing And FProject.AktuellesProjekt = "" Then
+            If My.Application.CommandLineArgs.Count > 0 And ActiveMdiChild Is Nothing And FProject.AktuellesProjekt.Trim = "" Then
                 Application.Exit()
                 Exit Sub
             End If
