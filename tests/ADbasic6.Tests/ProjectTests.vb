@@ -104,7 +104,7 @@ Public Class ProjectTests
         Assert.Equal({"ADbasic: Save changed project?", "ADbasic: Save changed project?"}, Programm.Boxen.ToArray())
         ' The project file names its files relative to itself with "\" and keeps the open one open.
         Dim Zeilen As String() = File.ReadAllLines(Abp)
-        Assert.Equal("TiCoBasic Project File 1002000", Zeilen(0))
+        Assert.Equal("ADbasic Project File 1002000", Zeilen(0))
         Assert.Equal("2", Zeilen(1))
         Assert.StartsWith("""" & ".\src\mess.bas"" 0 ", Zeilen(3))
         Assert.Equal("""" & ".\lib\teil.inc"" 1", Zeilen(4))

@@ -613,7 +613,7 @@ Public Class FProject : Inherits FrmMuster
         SetProjectName(strDateiname)
         AktuellesProjekt = strDateiname
         Using sw = File.CreateText(strDateiname)
-            sw.WriteLine("TiCoBasic Project File {0}", intDateiversion)
+            sw.WriteLine(strProjektHeaderIdent & "{0}", intDateiversion)
             ' Only project files are counted here. Other files are stored in the settings file.
             sw.WriteLine(ClassProjektEintrag.ProjektEintraege.Count)
             With frmHauptform
@@ -671,7 +671,7 @@ Public Class FProject : Inherits FrmMuster
                 Dim strPfad As String = New System.IO.FileInfo(strDateiname).DirectoryName
                 Dim strZeile As String = sr.ReadLine
                 If strZeile Is Nothing Then Exit Sub
-                If strZeile.ToUpper.StartsWith("TiCoBasic Project File ".ToUpper) Then
+                If strZeile.ToUpper.StartsWith(strProjektHeaderIdent.ToUpper) Then
                     ClearEntries()
                     SetProjectName(strDateiname)
                     Dim intDatei As Integer = CInt(strZeile.Substring(strZeile.LastIndexOf(" ") + 1))
