@@ -23,6 +23,9 @@ Public Class Programmstart
         ' The program reads its files beside itself (Application.StartupPath); in the test that is the
         ' runner's folder, so the code-snippets file is pointed at ADbasic6.exe's folder.
         Programm.GetType("ADbasic6.ModulGlobal").GetField("CodeSnippetsDatei").SetValue(Nothing, IO.Path.Combine(IO.Path.GetDirectoryName(Programm.Location), "Common", "ADbasicCS.XML"))
+        ' A start without arguments: My.Application's command line is the program's, not the runner's.
+        Dim Anwendung As Object = Programm.GetType("My.MyProject").GetProperty("Application", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Nothing, Nothing)
+        GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Anwendung, New ObjectModel.ReadOnlyCollection(Of String)({}), Nothing)
         Dim AppTyp As Type = Programm.GetType("My.MyApplication")
         Dim App As Object = Activator.CreateInstance(AppTyp, True)
         AppTyp.GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(App, Nothing)
