@@ -223,6 +223,25 @@ Public Class DeviceJobTests
     End Sub
 
     <Fact>
+    Public Sub StatusBar_ShowsTheFreeCmAndUmOfAT12()
+        ' On a T12 the PM and DX fields are named CM and UM and show what the device has free, in
+        ' KiB; the process's Data_7 is taken from CM.
+        Dim Vorher As Object() = B.Optionen_waehlen("ADwin-Pro II", "T12", &H150)
+        Try
+            Laden("Speicher.bas", 6, 1000)
+            Dim CM As String = (B.Geraet.GetFreeMemory(MemoryTypes.Type.CM) \ 1024).ToString("#,###,###,##0") & " KiB"
+            Dim UM As String = (B.Geraet.GetFreeMemory(MemoryTypes.Type.UM) \ 1024).ToString("#,###,###,##0") & " KiB"
+            Assert.NotEqual(CM, UM)
+            Dim Feld As Func(Of String, String) = Function(n) CType(Bedienung.Wert(B.Haupt, n), ToolStripItem).Text
+            Assert.True(Bedienung.Warten(Function() Feld("ToolStripStatusLabelPM") = CM AndAlso Feld("ToolStripStatusLabelDX") = UM), Feld("ToolStripStatusLabelPM") & " " & Feld("ToolStripStatusLabelDX"))
+            Assert.Equal("CM: UM:", Feld("ToolStripStatusLabelPMText") & " " & Feld("ToolStripStatusLabelDXText"))
+        Finally
+            If B.Geraet.Processes(6).Info.Status = ProcessStatus.Running Then B.Geraet.Processes(6).Stop()
+            B.Zuruecksetzen(Vorher)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Bootloader_AsksBeforeItRebootsTheDevice()
         ' Tools - Bootloader is the IDE's own form on a T12.1. The device has no bootloader
         ' process running, so the form asks before it reboots the device to load one; No leaves

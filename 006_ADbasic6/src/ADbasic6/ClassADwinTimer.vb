@@ -186,6 +186,9 @@ Public Class ClassADwinTimer
                     Case MemoryTypes.Type.EM : .Mem_EM = myADwin.GetFreeMemory(Typ)
                     Case MemoryTypes.Type.DM : .Mem_DM = myADwin.GetFreeMemory(Typ)
                     Case MemoryTypes.Type.DX : .Mem_DX = myADwin.GetFreeMemory(Typ)
+                    ' T12 and T12.1: CM and UM go to the PM and DX fields, which show them in KiB.
+                    Case MemoryTypes.Type.CM : .Mem_PM = myADwin.GetFreeMemory(Typ) \ 1024
+                    Case MemoryTypes.Type.UM : .Mem_DX = myADwin.GetFreeMemory(Typ) \ 1024
                 End Select
             Next
 
