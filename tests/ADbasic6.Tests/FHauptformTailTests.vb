@@ -104,6 +104,14 @@ Public Class FHauptformTailTests
         Dim Optionen As Object = Standardinstanz("FCompilerOptions")
         Dim Feldinfo As FieldInfo = Optionen.GetType().GetField("intADwinSystem", Alle)
         Dim Vorher As Object = Feldinfo.GetValue(Optionen)
+        ' The viewer's end of the link stands in the test: it notes the page each list asks for.
+        Dim IPC As Object = GetType(ADbasic6.FHauptform).Assembly.GetType("ADbasic6.ModulGlobal").GetField("IPC_Help").GetValue(Nothing)
+        Dim Verbindung As FieldInfo = IPC.GetType().GetField("IPC_ADwin_Help_Server", Alle)
+        Dim Betrachter As Object = Verbindung.GetValue(IPC)
+        Dim Hier As New IPC_ADwinHelp.IPC_ADwinHelp
+        Dim Seiten As New List(Of String)
+        AddHandler Hier.Hilfe_Aufrufen_Event, Sub(c, s, d, Aufrufe) Seiten.Add(Aufrufe(0).Text)
+        Verbindung.SetValue(IPC, Hier)
         Try
             Dim Alphabet As ToolStripMenuItem = Feld(Of ToolStripMenuItem)("InstructionAlphabetToolStripMenuItem")
             Dim Thema As ToolStripMenuItem = Feld(Of ToolStripMenuItem)("InstructionByTopicToolStripMenuItem")
@@ -112,15 +120,22 @@ Public Class FHauptformTailTests
             Feldinfo.SetValue(Optionen, 5000) ' GoldII
             Haupt.HilfeMenues_einstellen()
             Assert.True(Alphabet.Enabled) : Assert.True(Thema.Enabled) : Assert.False(Module_.Enabled)
+            Alphabet.PerformClick() : Thema.PerformClick()
 
             Feldinfo.SetValue(Optionen, 6000) ' ProII
             Haupt.HilfeMenues_einstellen()
             Assert.True(Alphabet.Enabled) : Assert.True(Thema.Enabled) : Assert.True(Module_.Enabled)
+            Alphabet.PerformClick() : Thema.PerformClick() : Module_.PerformClick()
+            ' Each is a page the help ships.
+            Assert.Equal(5, Seiten.Distinct().Count())
+            Dim Hilfe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "002_ADwinHelp", "help")
+            Assert.All(Seiten, Sub(Seite) Assert.True(IO.File.Exists(IO.Path.Combine(Hilfe, Seite)), Seite))
 
             Feldinfo.SetValue(Optionen, 2000) ' Gold: keine Befehlslisten
             Haupt.HilfeMenues_einstellen()
             Assert.False(Alphabet.Enabled) : Assert.False(Thema.Enabled) : Assert.False(Module_.Enabled)
         Finally
+            Verbindung.SetValue(IPC, Betrachter)
             Feldinfo.SetValue(Optionen, Vorher)
             Haupt.HilfeMenues_einstellen()
         End Try

@@ -159,18 +159,18 @@ Partial Public Class FHauptform
         ' HilfeMenues_einstellen disables the item.
         Select Case FCompilerOptions.ADwinSystem
             Case FCompilerOptions.eADwinSystem.GoldII 'Gold
-                Hilfe_2Fenster("TiCoBasic_Gold2-Alpha_")
+                Hilfe_2Fenster("ADbasic_Gold2-Alpha_")
             Case FCompilerOptions.eADwinSystem.ProII 'PRO
-                Hilfe_2Fenster("TiCoBasic_Pro-Alpha_")
+                Hilfe_2Fenster("ADbasic_Pro-Alpha_")
         End Select
     End Sub
     ' Befehlsindex nach Themen
     Private Sub InstructionByTopicToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InstructionByTopicToolStripMenuItem.Click
         Select Case FCompilerOptions.ADwinSystem
             Case FCompilerOptions.eADwinSystem.GoldII 'Gold
-                Hilfe_2Fenster("TiCoBasic_Gold2-Thema_")
+                Hilfe_2Fenster("ADbasic_Gold2-Thema_")
             Case FCompilerOptions.eADwinSystem.ProII 'PRO
-                Hilfe_2Fenster("TiCoBasic_Pro-Thema_")
+                Hilfe_2Fenster("ADbasic_Pro-Thema_")
         End Select
     End Sub
 
@@ -179,7 +179,7 @@ Partial Public Class FHauptform
         ' this item only for ProII.
         Select Case FCompilerOptions.ADwinSystem
             Case FCompilerOptions.eADwinSystem.ProII
-                Hilfe_2Fenster("TiCoBasic_Pro-ModulUebers_")
+                Hilfe_2Fenster("ADbasic_Pro-ModulUebers_")
         End Select
     End Sub
 
