@@ -282,8 +282,8 @@ namespace bas_dmo1
             try
             {
                 // FirstArrayIndex.One gives indexes that start at one, so the INDEX_PAR_* values
-                // are used as parameter numbers. A failure here shows a message box, but the timer
-                // stays enabled, so the box comes back on every tick until Stop is pressed.
+                // are used as parameter numbers. A failure here stops the timer and then shows a
+                // message box, so polling resumes only after Stop and then Start are pressed.
                 pArr = aDwinSystem1.GetPars(AlreVia.Driver.FirstArrayIndex.One);
                 // Min and max are shown only when Par_10 holds 1, the data-ready flag. Otherwise
                 // the boxes keep their last values.
@@ -298,6 +298,7 @@ namespace bas_dmo1
             {
                 dwinEx = adEx;
 
+                timer1.Enabled = false;
                 System.Windows.Forms.MessageBox.Show(dwinEx.Message);
             }
         }

@@ -86,6 +86,35 @@ Public Class DemoTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AFailedReadStopsPollingAfterOneMessage()
+        Using f As New bas_dmo1.Form1()
+            f.Show()
+            Application.DoEvents()
+            Find(Of Button)(f, "BStart").PerformClick()
+            ' The device goes out of reach: the form now addresses a number the stand-in does not know.
+            Dim system As AlreVia.Driver.ADwinSystem = CType(GetType(bas_dmo1.Form1).GetField("aDwinSystem1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), AlreVia.Driver.ADwinSystem)
+            system.DeviceNumber = 2
+            ' Each message box is closed as it opens; polling that goes on opens one after another.
+            Dim boxes As Integer = 0
+            Using closer As New Timer()
+                closer.Interval = 50
+                AddHandler closer.Tick, Sub()
+                                            For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o IsNot f).ToList()
+                                                boxes += 1
+                                                box.Close()
+                                            Next
+                                        End Sub
+                closer.Start()
+                Pump(Function() False, 1500)
+            End Using
+            Assert.Equal(1, boxes)
+            system.DeviceNumber = 336
+            Find(Of Button)(f, "BStop").PerformClick()
+            f.Close()
+        End Using
+    End Sub
+
     Private Shared Sub Pump(done As Func(Of Boolean), milliseconds As Integer)
         Dim sw As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
         Do Until done() OrElse sw.ElapsedMilliseconds > milliseconds
