@@ -376,7 +376,7 @@ Partial Public Class J_frmMain
             Exit Function
         End If
 
-        intLeseCANdbresult = CInt(DateiLesen.Lese_CANDb(strfile, DateiLesen.Candbfiles))
+        intLeseCANdbresult = DateiLesen.Lese_CANDb(strfile, DateiLesen.Candbfiles)
 
         ' The CANdb row is created first, so the units, messages and signals added below have a
         ' parent to attach to.
