@@ -1674,18 +1674,18 @@ Partial Public Class J_frmMain
                 If blnOnlinemode = True Then
                     ' Worked example for 500000 baud: 300000000 / (500000 / 92) = 55200 here,
                     ' and 7360 in the #ELSE branch. The baud rate must not be 0.
-                    myFunctionList.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(300000000 / (frmOnlineModus.J_NmbBaudrate.IntegerWert / 92)))) 'Calculate the best processdelay
+                    myFunctionList.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT11ProzessorTakt / (frmOnlineModus.J_NmbBaudrate.IntegerWert / 92)))) 'Calculate the best processdelay
                 Else
-                    myFunctionList.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(300000000 / (frmADwin.J_NmbBaudrate.IntegerWert / 92)))) 'Calculate the best processdelay
+                    myFunctionList.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT11ProzessorTakt / (frmADwin.J_NmbBaudrate.IntegerWert / 92)))) 'Calculate the best processdelay
                 End If
 
                 decEinzug()
                 myFunctionList.Add("#ELSE")
                 incEinzug()
                 If blnOnlinemode = True Then
-                    myFunctionList.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(40000000 / (frmOnlineModus.J_NmbBaudrate.IntegerWert / 92)))) 'Calculate the best processdelay
+                    myFunctionList.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT9ProzessorTakt / (frmOnlineModus.J_NmbBaudrate.IntegerWert / 92)))) 'Calculate the best processdelay
                 Else
-                    myFunctionList.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(40000000 / (frmADwin.J_NmbBaudrate.IntegerWert / 92)))) 'Calculate the best processdelay
+                    myFunctionList.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT9ProzessorTakt / (frmADwin.J_NmbBaudrate.IntegerWert / 92)))) 'Calculate the best processdelay
                 End If
 
 
