@@ -451,7 +451,7 @@ Partial Public Class J_frmMain
                                     ' traversal. An 8th message would need box 16, so at most
                                     ' 7 messages fit, and the run stops before that message's
                                     ' code is emitted.
-                                    If intAktMessagebox > 15 Then
+                                    If intAktMessagebox > intAktMessageboxMax Then
                                         MsgBox("There are to many messages for fix allocation of the messageboxes." & vbNewLine & "The creation of the include file will be stopped.", MsgBoxStyle.OkOnly, "Configurationerror")
                                         Exit Sub
                                     End If
