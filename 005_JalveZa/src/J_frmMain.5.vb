@@ -475,7 +475,7 @@ Partial Public Class J_frmMain
                                     ' The third message therefore uses slots 25..36: 1-8 data
                                     ' bytes, 9 DLC, 10 ID, 11 timestamp, 12 flag (-1 = never
                                     ' received, 0 = received).
-                                    myMessageList.Add("#DEFINE " & strMessagename & " " & (intAktMessage * 12).ToString & "   ''<HIDE>")
+                                    myMessageList.Add("#DEFINE " & strMessagename & " " & (intAktMessage * intByteProMessage).ToString & "   ''<HIDE>")
                                 Else
                                     myMessageList.Add("DIM " & strMessagename & "[12] AS LONG")
                                 End If
@@ -1483,9 +1483,9 @@ Partial Public Class J_frmMain
                     ' Sized intAnzMessage * 12. This matches the #DEFINE offsets because both
                     ' counters advance once per active message. In the multiple can_no mode
                     ' the first dimension has one row per module channel.
-                    myMessageList.Insert(0, "DIM " & strCANData & "[" & CStr(intAnzCanBox) & "][" & (intAnzMessage * 12).ToString & "] AS LONG  ' Array to store the current CAN values")
+                    myMessageList.Insert(0, "DIM " & strCANData & "[" & CStr(intAnzCanBox) & "][" & (intAnzMessage * intByteProMessage).ToString & "] AS LONG  ' Array to store the current CAN values")
                 Else
-                    myMessageList.Insert(0, "DIM " & strCANData & "[" & (intAnzMessage * 12).ToString & "] AS LONG  ' Array to store the current CAN values")
+                    myMessageList.Insert(0, "DIM " & strCANData & "[" & (intAnzMessage * intByteProMessage).ToString & "] AS LONG  ' Array to store the current CAN values")
                 End If
                 If blnOnlinemode = True Then
                     If intAnzSignalFloat > 0 Then
@@ -1626,18 +1626,18 @@ Partial Public Class J_frmMain
                     ' Slot 10 holds the ID that Init_ wrote. A block receives data only after
                     ' its Init_ has run. Every block whose ID matches is updated, not just the
                     ' first.
-                    myFunctionList.Add(strEinzug & "IF (ret = " & strCANData & strModRet & "[(i * " & 12 & ") + 10]) THEN")
+                    myFunctionList.Add(strEinzug & "IF (ret = " & strCANData & strModRet & "[(i * " & intByteProMessage & ") + 10]) THEN")
                     incEinzug()
                     myFunctionList.Add(strEinzug & "FOR j = 1 TO 9")
                     incEinzug()
-                    myFunctionList.Add(strEinzug & strCANData & strModRet & "[(i * " & 12 & ") + j] = CAN_MSG[j]")
+                    myFunctionList.Add(strEinzug & strCANData & strModRet & "[(i * " & intByteProMessage & ") + j] = CAN_MSG[j]")
                     decEinzug()
                     myFunctionList.Add(strEinzug & "NEXT j")
                     ' The timestamp in slot 11 and the flag 0 in slot 12 are what Read_ and
                     ' Read_Timestamp_ test before they return anything other than the lowest
                     ' LONG value.
-                    myFunctionList.Add(strEinzug & strCANData & strModRet & "[(i * " & 12 & ") + 11] = READ_TIMER()")
-                    myFunctionList.Add(strEinzug & strCANData & strModRet & "[(i * " & 12 & ") + 12] = 0")
+                    myFunctionList.Add(strEinzug & strCANData & strModRet & "[(i * " & intByteProMessage & ") + 11] = READ_TIMER()")
+                    myFunctionList.Add(strEinzug & strCANData & strModRet & "[(i * " & intByteProMessage & ") + 12] = 0")
                     decEinzug()
                     myFunctionList.Add(strEinzug & "ENDIF")
                     decEinzug()
