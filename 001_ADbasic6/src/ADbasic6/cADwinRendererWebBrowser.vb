@@ -157,10 +157,10 @@ Public Class cADwinRendererWebBrowser
         Dim path As New Drawing2D.GraphicsPath()
         Dim b As ClassBrowserButton = CType(e.Item, ClassBrowserButton)
         ' The plus button gets only the base background, with no tab shape.
-        If CType(e.Item, ClassBrowserButton).isPlusButton Then
+        If b.isPlusButton Then
             Return
         End If
-        If Not CType(e.Item, ClassBrowserButton).IsOnOverflow Then
+        If Not b.IsOnOverflow Then
             ' Tab outline in item coordinates: a slanted left edge, a top edge, a small corner at
             ' the right and an open bottom. Only the checked tab is filled.
             Dim points0 As Point() = New Point() {
@@ -209,8 +209,6 @@ Public Class cADwinRendererWebBrowser
         ' NoPrefix shows an "&" in a page title as itself instead of as a mnemonic underline.
         e.TextFormat = TextFormatFlags.HorizontalCenter + TextFormatFlags.VerticalCenter + TextFormatFlags.NoPrefix
         MyBase.OnRenderItemText(e)
-
-        Dim Bounds = CType(e.Item.Bounds, RectangleF)
     End Sub
     Protected Overrides Sub OnRenderOverflowButtonBackground(ByVal e As System.Windows.Forms.ToolStripItemRenderEventArgs)
         If OverFlowButton IsNot Nothing Then
