@@ -141,10 +141,10 @@ Public Class cADwinRendererWebBrowser
     End Sub
     Protected Overrides Sub OnRenderItemImage(ByVal e As System.Windows.Forms.ToolStripItemImageRenderEventArgs)
         If TypeOf e.Item Is ClassBrowserButton Then
-            Dim top_s_b As ClassBrowserButton = CType(e.Item, ClassBrowserButton)
+            Dim btn As ClassBrowserButton = CType(e.Item, ClassBrowserButton)
             ' The image position changes between paints, so it is stored here for the hit test in
             ' OnMouseUp.
-            top_s_b.ImageRect = e.ImageRectangle
+            btn.ImageRect = e.ImageRectangle
         End If
         MyBase.OnRenderItemImage(e)
     End Sub
