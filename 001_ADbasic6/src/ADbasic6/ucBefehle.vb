@@ -72,11 +72,11 @@ Public Class ucBefehle
     Private Sub WB_NewWindow(ByVal sender As Object, ByVal e As CancelEventArgs)
         Try
 
-            Dim tmp As String = CType(CType(sender, WebBrowser).Document.ActiveElement.DomElement, mshtml.HTMLAnchorElement).href.ToString()
+            Dim Link As String = CType(CType(sender, WebBrowser).Document.ActiveElement.DomElement, mshtml.HTMLAnchorElement).href.ToString()
 
-            If tmp.StartsWith("its") Then
+            If Link.StartsWith("its") Then
                 e.Cancel = True
-                Dim url As New System.Uri(tmp)
+                Dim url As New System.Uri(Link)
                 Dim Seite As String = Seite_Extrahieren(url)
                 If Pinbelegung(url) Then Exit Sub
 
