@@ -51,8 +51,7 @@ Module mGlobal
         Pos2 = s.IndexOf(".htm")
         If Pos1 > 0 And Pos2 > 0 Then
             ' Example: "x::/a.htm" gives Pos1 = 1 and Pos2 = 5, so Substring(4, 5) is "a.htm".
-            Dim Datei As String = CStr(s.Substring(Pos1 + 3, (Pos2 - Pos1) + 1))
-            Return Datei
+            Return s.Substring(Pos1 + 3, (Pos2 - Pos1) + 1)
         Else
             Return ""
         End If
