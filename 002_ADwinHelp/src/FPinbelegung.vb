@@ -17,7 +17,7 @@ Public Class FPinbelegung
     ''' A user close only hides the form so the same instance can be shown again; other close
     ''' reasons still close it.
     ''' </summary>
-    Private Sub FHilfe_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FPinbelegung_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If (e.CloseReason = CloseReason.UserClosing) Then
             e.Cancel = True
             Me.Hide()

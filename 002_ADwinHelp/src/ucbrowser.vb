@@ -417,7 +417,7 @@ Public Class ucBrowser
         End If
     End Sub
 
-    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSBPrint.Click
+    Private Sub TSBPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSBPrint.Click
         Me.aktueller_Webbrowser.ShowPrintDialog()
     End Sub
 
