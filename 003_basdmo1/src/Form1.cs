@@ -70,7 +70,7 @@ namespace bas_dmo1
             // components is null only if InitializeComponent failed before creating it.
             if (components != null)
             {
-                (components as IDisposable).Dispose();
+                components.Dispose();
             }
         }
 
@@ -211,7 +211,6 @@ namespace bas_dmo1
         //------------------------------
         private void BStart_Click(System.Object sender, System.EventArgs e)
         {
-            AlreVia.Driver.ADwinSystemException dwinEx = null;
             // The buttons switch before Start is tried and are not restored if it throws, so after
             // a failure only Stop is enabled.
             BStop.Enabled = true;
@@ -228,9 +227,7 @@ namespace bas_dmo1
             }
             catch (AlreVia.Driver.ADwinSystemException adEx)
             {
-                dwinEx = adEx;
-
-                System.Windows.Forms.MessageBox.Show(dwinEx.Message);
+                System.Windows.Forms.MessageBox.Show(adEx.Message);
             }
        }
 
@@ -241,7 +238,6 @@ namespace bas_dmo1
         //----------------------
         private void Form1_Load(System.Object sender, System.EventArgs e)
         {
-            AlreVia.Driver.ADwinSystemException dwinEx = null;
             // The device number is set before Boot, because Boot addresses the device by it.
             aDwinSystem1.DeviceNumber = 336;
 
@@ -261,9 +257,7 @@ namespace bas_dmo1
             }
             catch (AlreVia.Driver.ADwinSystemException adEx)
             {
-                dwinEx = adEx;
-
-                System.Windows.Forms.MessageBox.Show				(dwinEx.Message);
+                System.Windows.Forms.MessageBox.Show				(adEx.Message);
                 Linfo.ForeColor                                   = System.Drawing.Color.Red;
                 Linfo.Text                                        = " Boot ADwin System failed!";
             }
@@ -277,7 +271,6 @@ namespace bas_dmo1
         private void timer1_Tick(System.Object sender, System.EventArgs e)
         {
             int[] pArr = null;
-            AlreVia.Driver.ADwinSystemException dwinEx = null;
 
             try
             {
@@ -296,10 +289,8 @@ namespace bas_dmo1
             }
             catch (AlreVia.Driver.ADwinSystemException adEx)
             {
-                dwinEx = adEx;
-
                 timer1.Enabled = false;
-                System.Windows.Forms.MessageBox.Show(dwinEx.Message);
+                System.Windows.Forms.MessageBox.Show(adEx.Message);
             }
         }
 
@@ -310,7 +301,6 @@ namespace bas_dmo1
         //---------------------
         private void BStop_Click(System.Object sender, System.EventArgs e)
         {
-            AlreVia.Driver.ADwinSystemException dwinEx = null;
             
             BStop.Enabled = false;
             BStart.Enabled = true;
@@ -324,9 +314,7 @@ namespace bas_dmo1
             }
             catch (AlreVia.Driver.ADwinSystemException adEx)
             {
-                dwinEx = adEx;
-
-                System.Windows.Forms.MessageBox.Show(dwinEx.Message);
+                System.Windows.Forms.MessageBox.Show(adEx.Message);
             }
 
             // This runs after the catch, so polling ends even when Stop throws.
