@@ -372,8 +372,7 @@ Namespace Driver
         <System.ComponentModel.Description("get the processor tick length in nanoseconds")> _
         Public ReadOnly Property ProcessorTickLength() As Double
             Get
-                Dim processor As ProcessorInfo = Me.ProcessorInfo
-                Select Case processor.Type
+                Select Case Me.ProcessorInfo.Type
                     Case ProcessorType.T2, ProcessorType.T4, ProcessorType.T5, ProcessorType.T8
                         Return 1000
                     Case ProcessorType.T9, ProcessorType.T10

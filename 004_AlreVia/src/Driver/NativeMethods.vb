@@ -653,8 +653,7 @@ Namespace Driver
             If _ADwSys.inDesignMode Then
                 Return 0
             End If
-            Dim res As Short = SetParAnyCpu.Invoke(parameterNumber, value, _ADwSys.DeviceNumber, errorNumber)
-            Return res
+            Return SetParAnyCpu.Invoke(parameterNumber, value, _ADwSys.DeviceNumber, errorNumber)
         End Function
 
         Friend Function SetFPar(ByVal parameterNumber As Integer, ByVal value As Single, ByRef errorNumber As Integer) As Short

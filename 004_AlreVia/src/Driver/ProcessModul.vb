@@ -135,8 +135,7 @@ Namespace Driver
                 ' startup folder. The second result is not checked here; File.Open runs before the
                 ' number check and the native load and throws if the file cannot be read.
                 If Not Tools.TestFile(fileName, fileName) Then
-                    Dim s As String = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, fileName)
-                    Tools.TestFile(s, fileName)
+                    Tools.TestFile(System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, fileName), fileName)
                 End If
             End If
 
