@@ -88,7 +88,7 @@ Namespace Driver
           commBuffer(i * 128 + PROC_TABLE_OFFSET_MAGIC_FLAG) = MAGIC_FLAG_PROCESS_TABLE_ENTRIES
           CopyFilenameToBuffer(bc.BootloaderItems(i).Filename, commBuffer, i * 128 + PROC_TABLE_OFFSET_FILENAME)
           ' Example: a 1000-byte file starting at 65536 moves the next start to 66540.
-          nextSectorStart += CInt((FileContent.Length \ 4) * 4) + 4 ' Align to next multiple of 4 (QSPI page size in SPI mode)
+          nextSectorStart += (FileContent.Length \ 4) * 4 + 4 ' Align to next multiple of 4 (QSPI page size in SPI mode)
         End If
         commBuffer(i * 128 + PROC_TABLE_OFFSET_READBACK_ALLOWED) = If(bc.ReadBackAllowed, 1, 0)
       Next
@@ -106,10 +106,9 @@ Namespace Driver
     ''' </summary>
     Private Sub CopyDateToBuffer(Filename As String, Buffer() As Integer, BufferIndex As Integer)
       Dim LastWriteTime As Date = System.IO.File.GetLastWriteTime(Filename)
-      Dim w As Int64 = LastWriteTime.ToBinary
-      Dim arrChars() As Byte = BitConverter.GetBytes(w)
-      Buffer(BufferIndex) = BitConverter.ToInt32(arrChars, 0)
-      Buffer(BufferIndex + 1) = BitConverter.ToInt32(arrChars, 4)
+      Dim timeBytes() As Byte = BitConverter.GetBytes(LastWriteTime.ToBinary)
+      Buffer(BufferIndex) = BitConverter.ToInt32(timeBytes, 0)
+      Buffer(BufferIndex + 1) = BitConverter.ToInt32(timeBytes, 4)
     End Sub
     ''' <summary>
     ''' Stores at most 256 UTF-8 bytes, which is 64 words. Longer names keep their tail behind
@@ -231,10 +230,9 @@ Namespace Driver
           Dim entryMagicFlag As Integer = rawData(i * 128 + PROC_TABLE_OFFSET_MAGIC_FLAG)
           ' One byte larger than the 256 bytes copied, so the array always keeps a trailing zero.
           ' Padding NULs are trimmed afterwards.
-          Dim bc_fn = New Byte(MAX_FILENAME_LENGTH) {}
-          System.Buffer.BlockCopy(rawData, (i * 128 + PROC_TABLE_OFFSET_FILENAME) * 4, bc_fn, 0, MAX_FILENAME_LENGTH)
-          Dim fn As String = System.Text.Encoding.UTF8.GetString(bc_fn).TrimEnd(ControlChars.NullChar)
-          bc.BootloaderItems(i).Filename = fn
+          Dim fileNameBytes = New Byte(MAX_FILENAME_LENGTH) {}
+          System.Buffer.BlockCopy(rawData, (i * 128 + PROC_TABLE_OFFSET_FILENAME) * 4, fileNameBytes, 0, MAX_FILENAME_LENGTH)
+          bc.BootloaderItems(i).Filename = System.Text.Encoding.UTF8.GetString(fileNameBytes).TrimEnd(ControlChars.NullChar)
         End If
       Next
       Return bc
