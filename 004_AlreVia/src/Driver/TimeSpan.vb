@@ -14,12 +14,12 @@ Namespace Driver
         Public Overloads Function ToString(ByVal prefixFormat As TimeSpan.PrefixFormat, ByVal formatString As String) As String
             Select Case prefixFormat
                 Case TimeSpan.PrefixFormat.Optimal
-                    Dim a As Double = Math.Abs(_Seconds)
-                    If a >= 1.0# OrElse a = 0.0# Then
+                    Dim magnitude As Double = Math.Abs(_Seconds)
+                    If magnitude >= 1.0# OrElse magnitude = 0.0# Then
                         Return Me.ToString(TimeSpan.PrefixFormat.Seconds, formatString)
-                    ElseIf a >= 0.001# Then
+                    ElseIf magnitude >= 0.001# Then
                         Return Me.ToString(TimeSpan.PrefixFormat.MilliSeconds, formatString)
-                    ElseIf a >= 0.000001# Then
+                    ElseIf magnitude >= 0.000001# Then
                         Return Me.ToString(TimeSpan.PrefixFormat.MicroSeconds, formatString)
                     Else
                         Return Me.ToString(TimeSpan.PrefixFormat.NanoSeconds, formatString)
