@@ -119,9 +119,9 @@ Namespace Driver
     Public Function GetAsInt8(ByVal count As Integer) As Byte()
         ' The upper bound works out to count - 1, so the array holds exactly count elements. A
         ' count of 0 gives an empty array.
-        Dim re As Byte() = New Byte(count - 1 + 1 - 1) {}
-        Me.GetAsInt8(count, re, 0)
-        Return re
+        Dim result As Byte() = New Byte(count - 1 + 1 - 1) {}
+        Me.GetAsInt8(count, result, 0)
+        Return result
     End Function
     Public Function GetAsInt8(ByVal pcArray As Byte()) As Integer
         Return Me.GetAsInt8(pcArray, 0)
@@ -166,9 +166,9 @@ Namespace Driver
     End Function
     Public Function GetAsInt16(ByVal count As Integer) As Short()
         ' The array holds exactly count elements, as in GetAsInt8.
-        Dim re As Short() = New Short(count - 1 + 1 - 1) {}
-        Me.GetAsInt16(count, re, 0)
-        Return re
+        Dim result As Short() = New Short(count - 1 + 1 - 1) {}
+        Me.GetAsInt16(count, result, 0)
+        Return result
     End Function
     Public Function GetAsInt16(ByVal pcArray As Short()) As Integer
         Return Me.GetAsInt16(pcArray, 0)
@@ -214,9 +214,9 @@ Namespace Driver
 		End Function
 		Public Function GetAsInt32(ByVal count As Integer) As Integer()
 			' The array holds exactly count elements, as in GetAsInt8.
-			Dim re As Integer() = New Integer(count - 1 + 1 - 1) {}
-			Me.GetAsInt32(count, re, 0)
-			Return re
+			Dim result As Integer() = New Integer(count - 1 + 1 - 1) {}
+			Me.GetAsInt32(count, result, 0)
+			Return result
 		End Function
 		Public Function GetAsInt32(ByVal pcArray As Integer()) As Integer
 			Return Me.GetAsInt32(pcArray, 0)
@@ -335,9 +335,9 @@ Namespace Driver
     End Function
     Public Function GetAsInt64(ByVal count As Integer) As Long()
         ' The array holds exactly count elements, as in GetAsInt8.
-        Dim re As Long() = New Long(count - 1 + 1 - 1) {}
-        Me.GetAsInt64(count, re, 0)
-        Return re
+        Dim result As Long() = New Long(count - 1 + 1 - 1) {}
+        Me.GetAsInt64(count, result, 0)
+        Return result
     End Function
     Public Function GetAsInt64(ByVal pcArray As Long()) As Integer
         Return Me.GetAsInt64(pcArray, 0)
@@ -379,9 +379,9 @@ Namespace Driver
     End Function
     Public Function GetAsSingle(ByVal count As Integer) As Single()
         ' The array holds exactly count elements, as in GetAsInt8.
-        Dim re As Single() = New Single(count - 1 + 1 - 1) {}
-        Me.GetAsSingle(count, re, 0)
-        Return re
+        Dim result As Single() = New Single(count - 1 + 1 - 1) {}
+        Me.GetAsSingle(count, result, 0)
+        Return result
     End Function
     Public Function GetAsSingle(ByVal pcArray As Single()) As Single
         Return Me.GetAsSingle(pcArray, 0)
@@ -424,9 +424,9 @@ Namespace Driver
     End Function
     Public Function GetAsDouble(ByVal count As Integer) As Double()
         ' The array holds exactly count elements, as in GetAsInt8.
-        Dim re As Double() = New Double(count - 1 + 1 - 1) {}
-        Me.GetAsDouble(count, re, 0)
-        Return re
+        Dim result As Double() = New Double(count - 1 + 1 - 1) {}
+        Me.GetAsDouble(count, result, 0)
+        Return result
     End Function
     Public Function GetAsDouble(ByVal pcArray As Double()) As Double
         Return Me.GetAsDouble(pcArray, 0)
