@@ -353,12 +353,12 @@ Namespace Driver
                 Return 0
             End If
 
-            Dim B(2) As Integer
+            Dim stackSizeWords(2) As Integer
 
             ' Two words are read, and only the first is returned.
-            Me._AlreViaSystem.Peek(Me._StackSizeAddress, 2, B)
+            Me._AlreViaSystem.Peek(Me._StackSizeAddress, 2, stackSizeWords)
 
-            Return B(0)
+            Return stackSizeWords(0)
 
         End Function
 
