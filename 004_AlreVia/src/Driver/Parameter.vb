@@ -37,9 +37,9 @@ Public Class FParameter
 			' The number is validated on every access, in both getter and setter, because the
 			' constructor accepts any value. The helper returns the exception, and this code
 			' throws it.
-			Dim ExceptionAsSingle As Exception = Tools.CheckParameterNumber(Me._parameterNumber)
-			If Not ExceptionAsSingle Is Nothing Then
-				Throw ExceptionAsSingle
+			Dim ex As Exception = Tools.CheckParameterNumber(Me._parameterNumber)
+			If Not ex Is Nothing Then
+				Throw ex
 			End If
 
 			Dim dblValue As Double = Me._adwinSystem.NativeMethods.GetFParDouble(Me._parameterNumber, ErrorCode)
@@ -52,9 +52,9 @@ Public Class FParameter
 		End Get
 		Set(ByVal value As Double)
 			Dim ErrorCode As Integer = 0
-			Dim ExceptionAsSingle As Exception = Tools.CheckParameterNumber(_parameterNumber)
-			If Not ExceptionAsSingle Is Nothing Then
-				Throw ExceptionAsSingle
+			Dim ex As Exception = Tools.CheckParameterNumber(_parameterNumber)
+			If Not ex Is Nothing Then
+				Throw ex
 			End If
 			' The value is written only after the number check passes. A nonzero error code
 			' afterwards becomes an ADwinSystemException.
@@ -69,22 +69,22 @@ Public Class FParameter
 	Public Property ValueAsSingle() As Single
 		Get
 			Dim ErrorCode As Integer
-			Dim ExceptionAsSingle As Exception = Tools.CheckParameterNumber(_parameterNumber)
-			If Not ExceptionAsSingle Is Nothing Then
-				Throw ExceptionAsSingle
+			Dim ex As Exception = Tools.CheckParameterNumber(_parameterNumber)
+			If Not ex Is Nothing Then
+				Throw ex
 			End If
 
-			Dim re As Single = _adwinSystem.NativeMethods.GetFPar(_parameterNumber, ErrorCode)
+			Dim result As Single = _adwinSystem.NativeMethods.GetFPar(_parameterNumber, ErrorCode)
 			If ErrorCode <> 0 Then
 				Throw New ADwinSystemException(ErrorCode)
 			End If
-			Return re
+			Return result
 		End Get
 		Set(ByVal value As Single)
 			Dim ErrorCode As Integer = 0
-			Dim ExceptionAsSingle As Exception = Tools.CheckParameterNumber(_parameterNumber)
-			If Not ExceptionAsSingle Is Nothing Then
-				Throw ExceptionAsSingle
+			Dim ex As Exception = Tools.CheckParameterNumber(_parameterNumber)
+			If Not ex Is Nothing Then
+				Throw ex
 			End If
 			_adwinSystem.NativeMethods.SetFPar(_parameterNumber, value, ErrorCode)
 			If ErrorCode <> 0 Then
