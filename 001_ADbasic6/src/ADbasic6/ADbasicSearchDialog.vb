@@ -148,7 +148,7 @@ Public Class ADbasicSearchDialog
     ''' ch "n" and "\r\n" gives a\r\nb.
     ''' </summary>
     Private Sub ReplaceChar(ByRef s As String, ByVal ch As Char, ByVal replace As String)
-        Dim index As Int32 = CType(s.Length - 1, Integer)
+        Dim index As Int32 = s.Length - 1
         Do While index > 0
             If s.Chars(index) = ch And IsEscapeChar(s, index) Then
                 s = s.Remove(index - 1, 2)
@@ -644,7 +644,7 @@ Public Class ADbasicSearchDialog
             findTextAtCursor = (CInt(value) And CType(SearchOptions.FindTextAtCursor, Integer)) <> 0
             chbPromptOnReplace.Checked = (CInt(value) And CType(SearchOptions.PromptOnReplace, Integer)) <> 0
             ' Set last, so Current Document is checked whenever no other scope button is.
-            rbSearchCurrent.Checked = Not CBool(rbSearchAllOpen.Checked Or rbSearchProject.Checked Or rbSelectionOnly.Checked) ' key modifies all options
+            rbSearchCurrent.Checked = Not (rbSearchAllOpen.Checked Or rbSearchProject.Checked Or rbSelectionOnly.Checked) ' key modifies all options
         End Set
     End Property
 

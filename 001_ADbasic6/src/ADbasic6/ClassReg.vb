@@ -46,7 +46,7 @@ Friend Class ClassReg
 
 	Public Sub SetValue(ByVal name As String, ByVal value As Integer)
 		If Not (Key Is Nothing) Then
-			Key.SetValue(name, CType(value, Object), Microsoft.Win32.RegistryValueKind.DWord)
+			Key.SetValue(name, value, Microsoft.Win32.RegistryValueKind.DWord)
 		End If
 	End Sub
 

@@ -619,9 +619,9 @@ Public Class ClassUcDockManager
             ' Widths are at least 10, with defaults 130 and 100. If the first read or assignment
             ' throws, the second width is left unchanged too.
             Index = Math.Max(CInt(Reg.getValue("ProjektSpalteDatei", 130)), 10)
-            FProject.CHDatei.Width = CInt(Index)
+            FProject.CHDatei.Width = Index
             Index = Math.Max(CInt(Reg.getValue("ProjektSpaltePfad", 100)), 10)
-            FProject.CHPfad.Width = CInt(Index)
+            FProject.CHPfad.Width = Index
         Catch Ehe
         End Try
 

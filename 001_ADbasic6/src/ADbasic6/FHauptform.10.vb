@@ -639,7 +639,7 @@ Fertig:
 						' A lone "#" is joined with the following word, and a word preceded by "#"
 						' gets it prepended, so directives are looked up with their "#".
 						If OrginalText = "#" Then
-							If EF.SyntaxEdit.Lines.GetWord(sText, CInt(p + 1), HelpTextStart, HelpTextEnd) Then
+							If EF.SyntaxEdit.Lines.GetWord(sText, p + 1, HelpTextStart, HelpTextEnd) Then
 								OrginalText = OrginalText & sText.Substring(HelpTextStart, HelpTextEnd - HelpTextStart + 1)
 							End If
 						Else

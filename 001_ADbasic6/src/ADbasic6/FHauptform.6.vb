@@ -83,7 +83,7 @@ Partial Public Class FHauptform
                     Fehlermeldung(ex, Me)
                 End Try
             Case eEditorActions.MarkControlBlock
-                parser.Mark_Controlblock(CInt(se.Source.Position.Y))
+                parser.Mark_Controlblock(se.Source.Position.Y)
             Case eEditorActions.UnmarkControlBlock
                 parser.Unmark_ControlBlock()
             Case eEditorActions.Indent
@@ -379,7 +379,7 @@ Partial Public Class FHauptform
         Else
 
             ' The window is created visible unless BleibtUnsichtbar is set.
-            fe = New FEditorFenster(CType(Not BleibtUnsichtbar, Boolean))
+            fe = New FEditorFenster(Not BleibtUnsichtbar)
 
             If Dateiname <> "" Then
                 FHinweis.Anzeigen("opening " + Path.GetFileName(Dateiname) + " ...")
@@ -539,13 +539,13 @@ Partial Public Class FHauptform
                     Dim ADwinParser As AdwinParser
                     Dim ist_schon_in_liste As Boolean
                     ADwinParser = editor.SyntaxEdit.ADwinParser
-                    Dim str As String = CStr(ADwinParser.Struktur.Pfad & ADwinParser.Struktur.Filename).ToUpper
+                    Dim str As String = (ADwinParser.Struktur.Pfad & ADwinParser.Struktur.Filename).ToUpper
 
                     ist_schon_in_liste = False
                     ' Structures are compared by upper-cased Pfad & Filename. A structure that is
                     ' already listed is not parsed again, which ends include cycles.
                     For Each Struktur As ClassStruktur In IncludeStrukturListe
-                        If CStr(Struktur.Pfad & Struktur.Filename).ToUpper = str Then
+                        If (Struktur.Pfad & Struktur.Filename).ToUpper = str Then
                             ist_schon_in_liste = True
                             Exit For
                         End If
@@ -575,11 +575,11 @@ Partial Public Class FHauptform
                 Dim ADwinParser As AdwinParser
                 Dim ist_schon_in_liste As Boolean
                 ADwinParser = ef.SyntaxEdit.ADwinParser
-                Dim str As String = CStr(ADwinParser.Struktur.Pfad & ADwinParser.Struktur.Filename).ToUpper
+                Dim str As String = (ADwinParser.Struktur.Pfad & ADwinParser.Struktur.Filename).ToUpper
 
                 ist_schon_in_liste = False
                 For Each Struktur As ClassStruktur In IncludeStrukturListe
-                    If CStr(Struktur.Pfad & Struktur.Filename).ToUpper = str Then
+                    If (Struktur.Pfad & Struktur.Filename).ToUpper = str Then
                         ist_schon_in_liste = True
                         Exit For
                     End If

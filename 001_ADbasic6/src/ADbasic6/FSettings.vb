@@ -410,10 +410,10 @@ DWN:
 
         ' Bold and italic are set or cleared independently, so other FontStyle flags on the style
         ' are kept.
-        St.FontStyle = CType(If(CBParserStyleBold.Checked, St.FontStyle Or FontStyle.Bold, _
-                                St.FontStyle And Not FontStyle.Bold), FontStyle)
-        St.FontStyle = CType(If(CBParserStyleItalic.Checked, St.FontStyle Or FontStyle.Italic, _
-                                St.FontStyle And Not FontStyle.Italic), FontStyle)
+        St.FontStyle = If(CBParserStyleBold.Checked, St.FontStyle Or FontStyle.Bold, _
+                          St.FontStyle And Not FontStyle.Bold)
+        St.FontStyle = If(CBParserStyleItalic.Checked, St.FontStyle Or FontStyle.Italic, _
+                          St.FontStyle And Not FontStyle.Italic)
         SyntaxEdit.Refresh()
     End Sub
 
@@ -590,10 +590,10 @@ DWN:
         ' Resets to Regular before adding bold and italic, so any earlier flags are cleared.
         St.FontStyle = FontStyle.Regular
         If Bold Then
-            St.FontStyle = CType(St.FontStyle Or FontStyle.Bold, FontStyle)
+            St.FontStyle = St.FontStyle Or FontStyle.Bold
         End If
         If Italic Then
-            St.FontStyle = CType(St.FontStyle Or FontStyle.Italic, FontStyle)
+            St.FontStyle = St.FontStyle Or FontStyle.Italic
         End If
     End Sub
 

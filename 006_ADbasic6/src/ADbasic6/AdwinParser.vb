@@ -1565,7 +1565,7 @@ Public Class AdwinParser
                 Case ADLexerToken.define : ParseDefineDeclaration()
                 Case ADLexerToken.include : ParseIncludeDeclaration()
                 Case ADLexerToken.CompilerDirektive
-                    Select Case CType(TokenString, String).ToUpper
+                    Select Case TokenString.ToUpper
                         Case "#IF"
 
                             ' The #If nesting depth IfZ is stored as the level so SucheTyp pairs
@@ -3151,7 +3151,7 @@ Public Class AdwinParser
 
         Dim Step_ As eStrukturStep = eStrukturStep.Namen
         Dim Type As ClassStruktur.eStrukturEintragTyp = ClassStruktur.eStrukturEintragTyp.Define
-        If CType(Me.TokenString, String).ToUpper = "#CONST" Then
+        If Me.TokenString.ToUpper = "#CONST" Then
             Type = ClassStruktur.eStrukturEintragTyp.Const
         End If
         Try
@@ -3161,7 +3161,7 @@ Public Class AdwinParser
 
                 Select Case Me.Token
                     Case ADLexerToken.Symbol
-                        If CType(Me.TokenString, String) = ":" Then Return False
+                        If Me.TokenString = ":" Then Return False
                     Case ADLexerToken.Variable, ADLexerToken.NormalerText _
                     , ADLexerToken.DeklarationSub, ADLexerToken.DeklarationFunction, ADLexerToken.DeklarationDefines
                         If Step_ = eStrukturStep.Namen Then
@@ -3310,7 +3310,7 @@ Public Class AdwinParser
 
                     If Me.TokenString.Trim <> "" Then
 
-                        Select Case CType(Me.TokenString, String).ToUpper
+                        Select Case Me.TokenString.ToUpper
                             Case "T2", "T4", "T5", "T8"
                                 If Direktive.IndexOf("TR") < 0 Then Direktive &= " TR"
 
@@ -3319,8 +3319,8 @@ Public Class AdwinParser
                                 If Direktive.IndexOf("T10") < 0 Then Direktive &= " T10"
                             Case "T9", "T10", "T11", "T12", "T121"
                                 ' The trailing space keeps "T12" from matching inside "T121".
-                                If (Direktive & " ").IndexOf(CType(Me.TokenString, String).ToUpper & " ") < 0 Then
-                                    Direktive &= " " & CType(Me.TokenString, String).ToUpper
+                                If (Direktive & " ").IndexOf(Me.TokenString.ToUpper & " ") < 0 Then
+                                    Direktive &= " " & Me.TokenString.ToUpper
                                 End If
                         End Select
                         Step_ = eStrukturStep.Komma
@@ -3368,7 +3368,7 @@ Public Class AdwinParser
 
             If Step_ = eStrukturStep.ProzessorWert AndAlso Me.TokenString.Trim <> "" Then
                 Dim Direktive$ = ""
-                Select Case CType(Me.TokenString, String).ToUpper
+                Select Case Me.TokenString.ToUpper
                     Case "T2", "T4", "T5", "T8" : Direktive = "TR"
                     Case "ADSP" : Direktive = "T9 T10"
                     Case "T9", "T10", "T11", "T12", "T121" : Direktive = Me.TokenString.ToUpper

@@ -287,7 +287,7 @@ Partial Public Class FHauptform
         ' Every MDI child must be an FEditorFenster, because the For Each cast throws on any other
         ' form. The active child is marked with " * " and its include files are listed below it.
         For Each Kind As FEditorFenster In Me.MdiChildren
-            R &= vbNewLine & If(CBool(Kind Is Me.ActiveMdiChild), " * ", "   ") 'aktive Form markieren
+            R &= vbNewLine & If(Kind Is Me.ActiveMdiChild, " * ", "   ") 'aktive Form markieren
             R &= "Visible = " & Kind.Visible.ToString & "  "
             R &= Kind.DateiInfo.DateiNameMitPfad & ControlChars.Cr
             For Each Eintrag As String In Kind.Parser.ArrayListIncludes

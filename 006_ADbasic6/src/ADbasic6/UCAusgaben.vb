@@ -22,7 +22,7 @@ Public Class UCAusgaben
 
         Me.TSInfo.PerformClick() ' im Konstruktor aktualisieren weil sonst das Height nicht stimmt 
         ' No DPI factor here; StandardLayOut_Setzen applies it.
-        Me.Height = CInt(UCAusgaben.DefaultHoehe)
+        Me.Height = UCAusgaben.DefaultHoehe
 
 
     End Sub
