@@ -42,9 +42,9 @@ Partial Public Class FHauptform
                         LoadSelected(True)
                     Case "/STARTALL"
                         ' Only process slots 1 to 10 are checked. A process is started only when
-                        ' its status equals value 1 of ProcessStatus.
+                        ' its status is Stopped.
                         For i As Integer = 1 To 10
-                            If clADwinTimer.ADwinDevice.Processes(i).Info.Status = CType(1, AlreVia.Driver.ProcessStatus) Then
+                            If clADwinTimer.ADwinDevice.Processes(i).Info.Status = AlreVia.Driver.ProcessStatus.Stopped Then
                                 clADwinTimer.ADwinDevice.Processes(i).Start()
                             End If
                         Next
@@ -312,9 +312,9 @@ a:
             ToolStripStatusLabelDX.Text = Daten.Mem_DX.ToString("#,###,###,##0")
             tslNetwork.Text = "Active" : tslNetwork.ToolTipText = "" : tslNetwork.ForeColor = Drawing.Color.Black
 
-            ' For processor types 7 and 8, memory is shown in KiB and the EM and DM fields stay
+            ' For processor types T12 and T12.1, memory is shown in KiB and the EM and DM fields stay
             ' empty.
-            If Daten.Processor_Type = CType(7, AlreVia.Driver.ProcessorType) Or Daten.Processor_Type = CType(8, AlreVia.Driver.ProcessorType) Then
+            If Daten.Processor_Type = AlreVia.Driver.ProcessorType.T12 Or Daten.Processor_Type = AlreVia.Driver.ProcessorType.T12_1 Then
 
                 ToolStripStatusLabelPM.Text += " KiB"
                 ToolStripStatusLabelDX.Text += " KiB"
