@@ -42,8 +42,7 @@ Public Class cADwinC_Info
 		' itself.
 		Dim Puffer As New StreamReader(Text)
 		Dim Konverter As New XmlSerializer(GetType(cADwinC_Info))
-		Dim Temp As cADwinC_Info = CType(Konverter.Deserialize(Puffer), cADwinC_Info)
-		Return Temp
+		Return CType(Konverter.Deserialize(Puffer), cADwinC_Info)
 	End Function
 
 	''' <summary> Infos zu defines </summary>
