@@ -487,7 +487,7 @@ Public Class ClassUcDockManager
         Dim FlgInWindow As Boolean
         Dim Index As Int32
         Dim Monitor As Rectangle
-        Dim Ehe As Exception
+        Dim ex As Exception
 
 
         Reg.OpenForRead("Software\Example Instruments\ADwin\Settings\Layout")
@@ -554,7 +554,7 @@ Public Class ClassUcDockManager
         Try
             ' If assigning the stored distance throws, the current distance is kept.
             SpcContainer.SplitterDistance = Reg.GetValue("ToolboxSplitterDistance", SpcContainer.SplitterDistance)
-        Catch Ehe
+        Catch ex
         End Try
 
         FlgInWindow = Reg.GetValue("ToolboxInWindow", False)
@@ -622,7 +622,7 @@ Public Class ClassUcDockManager
             FProject.CHDatei.Width = Index
             Index = Math.Max(CInt(Reg.getValue("ProjektSpaltePfad", 100)), 10)
             FProject.CHPfad.Width = Index
-        Catch Ehe
+        Catch ex
         End Try
 
         Reg.close()
