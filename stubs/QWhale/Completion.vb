@@ -82,7 +82,7 @@ Namespace QWhale.Editor
     Public Class CompletionHint
         Inherits Control
         Private ReadOnly _paint As HintSyntaxPaint
-        Private _s As String = ""
+        Private _text As String = ""
         Private _data As Short()
 
         Public Sub New()
@@ -105,14 +105,13 @@ Namespace QWhale.Editor
 
         ''' <summary>Sets the text and sizes the window to it.</summary>
         Public Sub SetHintText(text As String)
-            Dim sz As Size = _paint.Layout(text, _s, _data)
-            Size = sz
+            Size = _paint.Layout(text, _text, _data)
             Invalidate()
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             e.Graphics.Clear(BackColor)
-            _paint.Draw(e.Graphics, _s, _data)
+            _paint.Draw(e.Graphics, _text, _data)
             e.Graphics.DrawRectangle(SystemPens.InfoText, 0, 0, Width - 1, Height - 1)
         End Sub
     End Class
