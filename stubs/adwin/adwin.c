@@ -48,31 +48,31 @@ enum {
 };
 
 static const struct { int code; const char *en, *de; } texts[] = {
-    {0, "No error.", "Kein Fehler."},
+    {E_OK, "No error.", "Kein Fehler."},
     {1, "Timeout on writing to the ADwin system.", "Zeitueberschreitung beim Schreiben zum ADwin-System."},
     {2, "Timeout on reading from the ADwin system.", "Zeitueberschreitung beim Lesen vom ADwin-System."},
-    {11, "The device number is unknown (not in the device settings).", "Die Geraetenummer ist unbekannt (nicht in den Geraeteeinstellungen)."},
-    {20, "The ADwin system is not booted.", "Das ADwin-System ist nicht gebootet."},
-    {21, "The boot file cannot be opened.", "Die Boot-Datei kann nicht geoeffnet werden."},
-    {22, "The file is not a boot file.", "Die Datei ist keine Boot-Datei."},
-    {30, "The process file cannot be opened.", "Die Prozessdatei kann nicht geoeffnet werden."},
-    {31, "The file is not a process file.", "Die Datei ist keine Prozessdatei."},
-    {32, "The process file was compiled for another processor.", "Die Prozessdatei wurde fuer einen anderen Prozessor uebersetzt."},
-    {33, "The process number is out of range (1..15).", "Die Prozessnummer liegt ausserhalb des Bereichs (1..15)."},
-    {34, "The process is not loaded.", "Der Prozess ist nicht geladen."},
-    {35, "The process is running.", "Der Prozess laeuft."},
-    {40, "The data number is out of range (1..255).", "Die Datennummer liegt ausserhalb des Bereichs (1..255)."},
-    {41, "The data array is not declared.", "Das Datenfeld ist nicht deklariert."},
-    {42, "The data array is not a FIFO.", "Das Datenfeld ist kein FIFO."},
-    {43, "The data type does not fit the data array.", "Der Datentyp passt nicht zum Datenfeld."},
-    {44, "The file cannot be written.", "Die Datei kann nicht geschrieben werden."},
-    {45, "The file cannot be read.", "Die Datei kann nicht gelesen werden."},
-    {46, "The memory type does not exist on this processor.", "Der Speichertyp existiert auf diesem Prozessor nicht."},
-    {47, "The data array is declared with another type or size.", "Das Datenfeld ist mit anderem Typ oder anderer Groesse deklariert."},
-    {100, "The data array is too small.", "Das Datenfeld ist zu klein."},
-    {101, "The FIFO has too little free space.", "Der FIFO hat zu wenig freie Plaetze."},
-    {102, "The FIFO holds too few values.", "Der FIFO enthaelt zu wenige Werte."},
-    {1000, "Network error: there is no network device.", "Netzwerkfehler: es gibt kein Netzwerkgeraet."},
+    {E_LINK_UNKNOWN, "The device number is unknown (not in the device settings).", "Die Geraetenummer ist unbekannt (nicht in den Geraeteeinstellungen)."},
+    {E_NOT_BOOTED, "The ADwin system is not booted.", "Das ADwin-System ist nicht gebootet."},
+    {E_BOOT_FILE, "The boot file cannot be opened.", "Die Boot-Datei kann nicht geoeffnet werden."},
+    {E_BOOT_FOREIGN, "The file is not a boot file.", "Die Datei ist keine Boot-Datei."},
+    {E_PROC_FILE, "The process file cannot be opened.", "Die Prozessdatei kann nicht geoeffnet werden."},
+    {E_PROC_FOREIGN, "The file is not a process file.", "Die Datei ist keine Prozessdatei."},
+    {E_PROC_CPU, "The process file was compiled for another processor.", "Die Prozessdatei wurde fuer einen anderen Prozessor uebersetzt."},
+    {E_PROC_NUMBER, "The process number is out of range (1..15).", "Die Prozessnummer liegt ausserhalb des Bereichs (1..15)."},
+    {E_PROC_NOT_LOADED, "The process is not loaded.", "Der Prozess ist nicht geladen."},
+    {E_PROC_RUNNING, "The process is running.", "Der Prozess laeuft."},
+    {E_DATA_NUMBER, "The data number is out of range (1..255).", "Die Datennummer liegt ausserhalb des Bereichs (1..255)."},
+    {E_DATA_UNDECLARED, "The data array is not declared.", "Das Datenfeld ist nicht deklariert."},
+    {E_NOT_FIFO, "The data array is not a FIFO.", "Das Datenfeld ist kein FIFO."},
+    {E_TYPE, "The data type does not fit the data array.", "Der Datentyp passt nicht zum Datenfeld."},
+    {E_FILE_WRITE, "The file cannot be written.", "Die Datei kann nicht geschrieben werden."},
+    {E_FILE_READ, "The file cannot be read.", "Die Datei kann nicht gelesen werden."},
+    {E_MEMTYPE, "The memory type does not exist on this processor.", "Der Speichertyp existiert auf diesem Prozessor nicht."},
+    {E_DATA_DECLARED, "The data array is declared with another type or size.", "Das Datenfeld ist mit anderem Typ oder anderer Groesse deklariert."},
+    {E_DATA_SMALL, "The data array is too small.", "Das Datenfeld ist zu klein."},
+    {E_FIFO_SMALL, "The FIFO has too little free space.", "Der FIFO hat zu wenig freie Plaetze."},
+    {E_FIFO_EMPTY, "The FIFO holds too few values.", "Der FIFO enthaelt zu wenige Werte."},
+    {E_NET, "Network error: there is no network device.", "Netzwerkfehler: es gibt kein Netzwerkgeraet."},
 };
 
 /* DataTypes codes (int_e_CreateData, e_GetDataTyp) */
@@ -924,7 +924,7 @@ EXPORT short ADBload(char *file, short dev, short msg) { int e; return e_ADBload
 EXPORT short ADTest_Version(short dev, short msg) { int e; return e_ADTest_Version(dev, msg, &e); }
 EXPORT short ADProzessorTyp(short dev) { int p = 0, c, v, e; e_Adwin_Test_Transputer(&p, &c, &v, dev, &e); return (short)p; }
 EXPORT int Adwin_Test_Transputer(int *proc, int *card, int *version, short dev)
-{ int c = 0, v = 0, e; int r = e_Adwin_Test_Transputer(proc, card ? card : &c, version ? version : &v, dev, &e); return r; }
+{ int c = 0, v = 0, e; return e_Adwin_Test_Transputer(proc, card ? card : &c, version ? version : &v, dev, &e); }
 EXPORT int ADKartenTyp(short dev) { int p, c = 0, v, e; e_Adwin_Test_Transputer(&p, &c, &v, dev, &e); return c; }
 EXPORT short AD_Auslastung(short dev) { int e; return e_AD_Workload(0, dev, &e); }
 EXPORT short AD_Workload(short prio, short dev) { int e; return e_AD_Workload(prio, dev, &e); }
