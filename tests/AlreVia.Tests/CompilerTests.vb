@@ -21,8 +21,7 @@ Public Class CompilerTests
     Private Function MakeCompiler(fileName As String, script As String) As ADbasicCompiler
         Dim exe As String = Path.Combine(_Dir, fileName)
         System.IO.File.WriteAllText(exe, "#!/bin/sh" & vbLf & script.Replace(vbCrLf, vbLf) & vbLf)
-        Dim chmod = System.Diagnostics.Process.Start("chmod", "+x """ & exe & """")
-        chmod.WaitForExit()
+        System.Diagnostics.Process.Start("chmod", "+x """ & exe & """").WaitForExit()
         Dim c As New ADbasicCompiler()
         c.CompilerPath = _Dir
         Return c
