@@ -117,12 +117,12 @@ Public Class FHauptformTailTests
             Dim Thema As ToolStripMenuItem = Feld(Of ToolStripMenuItem)("InstructionByTopicToolStripMenuItem")
             Dim Module_ As ToolStripMenuItem = Feld(Of ToolStripMenuItem)("ModulListToolStripMenuItem")
 
-            Feldinfo.SetValue(Optionen, 5000) ' GoldII
+            Feldinfo.SetValue(Optionen, CInt(ADbasic6.FCompilerOptions.eADwinSystem.GoldII))
             Haupt.HilfeMenues_einstellen()
             Assert.True(Alphabet.Enabled) : Assert.True(Thema.Enabled) : Assert.False(Module_.Enabled)
             Alphabet.PerformClick() : Thema.PerformClick()
 
-            Feldinfo.SetValue(Optionen, 6000) ' ProII
+            Feldinfo.SetValue(Optionen, CInt(ADbasic6.FCompilerOptions.eADwinSystem.ProII))
             Haupt.HilfeMenues_einstellen()
             Assert.True(Alphabet.Enabled) : Assert.True(Thema.Enabled) : Assert.True(Module_.Enabled)
             Alphabet.PerformClick() : Thema.PerformClick() : Module_.PerformClick()
@@ -131,7 +131,7 @@ Public Class FHauptformTailTests
             Dim Hilfe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "002_ADwinHelp", "help")
             Assert.All(Seiten, Sub(Seite) Assert.True(IO.File.Exists(IO.Path.Combine(Hilfe, Seite)), Seite))
 
-            Feldinfo.SetValue(Optionen, 2000) ' Gold: keine Befehlslisten
+            Feldinfo.SetValue(Optionen, CInt(ADbasic6.FCompilerOptions.eADwinSystem.Gold)) ' keine Befehlslisten
             Haupt.HilfeMenues_einstellen()
             Assert.False(Alphabet.Enabled) : Assert.False(Thema.Enabled) : Assert.False(Module_.Enabled)
         Finally

@@ -163,7 +163,7 @@ Public Class ProjectTests
         Dim Suche As ADbasic6.UCFindDocumentsOfProject = Feld(Of ADbasic6.UCFindDocumentsOfProject)(Ausgaben, "FindDocumentsOfProject")
         Try
             ' The open file is searched in its window, the closed include from the disk.
-            Suche.SearchAllDocumentsOfProject(Nothing, "par_1", CType(0, QWhale.Editor.TextSource.SearchOptions))
+            Suche.SearchAllDocumentsOfProject(Nothing, "par_1", QWhale.Editor.TextSource.SearchOptions.None)
             Application.DoEvents()
             Dim Treffer As ListView = Feld(Of ListView)(Suche, "LV")
             Assert.Equal({"4 mess.bas", "2 teil.inc"}, Treffer.Items.Cast(Of ListViewItem).Select(Function(l) l.Text & " " & l.SubItems(1).Text).ToArray())
