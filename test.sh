@@ -20,11 +20,11 @@ for d in "${dlls[@]}"; do
   i=$((i+1))
   # A home of its own: the IDE keeps its settings and layout in the user's (Mono) registry there.
   # libgdiplus can abort inside fontconfig when a Font is finalized while another is in use (Mono, not the
-  # project): a run that died without writing its results is run once more.
+  # project): a run that died without writing its results, or that found no display, is run once more.
   for try in 1 2; do
     HOME="$TMPDIR/home" xvfb-run -a -s "-screen 0 1280x1024x24" timeout -k 10 300 mono "$runner" "$d" -noshadow -parallel none -xml "TestResults/$i.xml"
-    [ -s "TestResults/$i.xml" ] && break
-    echo "test run of $d died without results (try $try)"
+    [ -s "TestResults/$i.xml" ] && ! grep -q "Could not open display" "TestResults/$i.xml" && break
+    echo "test run of $d died or found no display (try $try)"
   done
   [ -s "TestResults/$i.xml" ] || died=$((died+1))
 done
