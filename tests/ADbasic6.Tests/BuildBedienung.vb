@@ -20,6 +20,15 @@ Public Class Bedienung
     ''' <summary>Answers a dialog (returns True when it did).</summary>
     Public Antwort As Func(Of Form, Boolean)
 
+    ''' <summary>The source the build and device jobs compile: it declares Data_7, counts Par_3 and sets FPar_4.</summary>
+    Public Shared ReadOnly Quelle As String() = {
+        "Dim Data_7[50] As Long",
+        "Init:",
+        "  Par_3 = 0",
+        "Event:",
+        "  Par_3 = Par_3 + 1",
+        "  FPar_4 = Par_3 * 0.5"}
+
     Private ReadOnly Programmwache As Timer
     Private ReadOnly Wache As New Timer With {.Interval = 150}
     Private ReadOnly AlterKontext As Threading.SynchronizationContext

@@ -20,18 +20,10 @@ Public Class BuildJobTests
         B.Dispose()
     End Sub
 
-    Private Shared ReadOnly Quelle As String() = {
-        "Dim Data_7[50] As Long",
-        "Init:",
-        "  Par_3 = 0",
-        "Event:",
-        "  Par_3 = Par_3 + 1",
-        "  FPar_4 = Par_3 * 0.5"}
-
     <Fact>
     Public Sub Compile_LoadsAndStartsTheProcessWithTheOptionsOfFileAndDialog()
         B.Booten()
-        B.Oeffnen("Zaehler.bas", 2, 2000, Quelle)
+        B.Oeffnen("Zaehler.bas", 2, 2000, Bedienung.Quelle)
 
         B.Haupt.BuildAktionen(ADbasic6.FHauptform.eBuildAction.Compile)
 
@@ -84,7 +76,7 @@ Public Class BuildJobTests
     <Fact>
     Public Sub MakeBin_WritesTheProcessFileNamedByProcessorAndProcessNumber()
         B.Lizenziert()
-        B.Oeffnen("Zehn.bas", 10, 500, Quelle)
+        B.Oeffnen("Zehn.bas", 10, 500, Bedienung.Quelle)
 
         B.Haupt.BuildAktionen(ADbasic6.FHauptform.eBuildAction.MakeBin)
 
@@ -100,7 +92,7 @@ Public Class BuildJobTests
 
     <Fact>
     Public Sub MakeBin_WithoutLicence_WritesNothing()
-        B.Oeffnen("Demo.bas", 1, 1000, Quelle)
+        B.Oeffnen("Demo.bas", 1, 1000, Bedienung.Quelle)
 
         B.Haupt.BuildAktionen(ADbasic6.FHauptform.eBuildAction.MakeBin)
 
@@ -125,7 +117,7 @@ Public Class BuildJobTests
     <Fact>
     Public Sub ProcessOptions_SetTheFilesProcessNumberPriorityAndDelayForTheCompile()
         B.Booten()
-        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen("Optionen.bas", 1, 1000, Quelle)
+        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen("Optionen.bas", 1, 1000, Bedienung.Quelle)
         B.Antwort = Function(F As Form)
                         If Not TypeOf F Is ADbasic6.FProcessOptions Then Return False
                         CType(Bedienung.Wert(F, "RBProcess8"), RadioButton).Checked = True
@@ -162,7 +154,7 @@ Public Class BuildJobTests
         Try
             ' Adding to the untitled project asks to save it first: not yet.
             B.Antwort = Function(F As Form) Bedienung.IstMeldung(F) AndAlso Bedienung.Meldung(F).Contains("Save changed project?") AndAlso Bedienung.Beantworten(F, DialogResult.No)
-            Projekt.Addentry(B.Oeffnen("Eins.bas", 5, 700, Quelle))
+            Projekt.Addentry(B.Oeffnen("Eins.bas", 5, 700, Bedienung.Quelle))
             Projekt.Addentry(B.Oeffnen("Bib.bas", 0, 1000, "Lib_Function Doppelt(x)", "  Doppelt = 2 * x", "Lib_EndFunction"))
             ' What Save Project As does with the name chosen in its dialog.
             Assert.True(Projekt.SpeichereProjekt(B.Haupt, Path.Combine(B.Ordner, "Zwei.abp")))
@@ -191,7 +183,7 @@ Public Class BuildJobTests
     <Fact>
     Public Sub DebugAndTimingModes_ReachCompilerAndDevice()
         B.Booten()
-        B.Oeffnen("Debug.bas", 3, 1000, Quelle)
+        B.Oeffnen("Debug.bas", 3, 1000, Bedienung.Quelle)
         Dim Vorher As Boolean() = {B.Optionen.Debug_Mode, B.Optionen.Timing_Analyzer}
         Try
             If B.Optionen.Debug_Mode Then B.Haupt.DebugAktionen(ADbasic6.FHauptform.eDebugAction.DebugMode)

@@ -19,18 +19,10 @@ Public Class DeviceJobTests
         B.Dispose()
     End Sub
 
-    Private Shared ReadOnly Quelle As String() = {
-        "Dim Data_7[50] As Long",
-        "Init:",
-        "  Par_3 = 0",
-        "Event:",
-        "  Par_3 = Par_3 + 1",
-        "  FPar_4 = Par_3 * 0.5"}
-
     ''' <summary>Boots and compiles a source into process slot Nr (autostart).</summary>
     Private Function Laden(ByVal Name As String, ByVal Nr As Integer, ByVal Delay As Integer) As ADbasic6.FEditorFenster
         B.Booten()
-        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen(Name, Nr, Delay, Quelle)
+        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen(Name, Nr, Delay, Bedienung.Quelle)
         B.Haupt.BuildAktionen(ADbasic6.FHauptform.eBuildAction.Compile)
         Assert.False(B.Ausgabe.Fehler_vorhanden(), String.Join(" | ", B.Ausgabezeilen()))
         Return Fenster
@@ -166,7 +158,7 @@ Public Class DeviceJobTests
 
     <Fact>
     Public Sub ParameterScan_MarksTheParsAndDatasTheSourceUses()
-        B.Oeffnen("Scan.bas", 1, 1000, Quelle)
+        B.Oeffnen("Scan.bas", 1, 1000, Bedienung.Quelle)
         Dim FPar As ADbasic6.FPar = B.Standardinstanz(Of ADbasic6.FPar)("FPar")
 
         FPar.Scanbutton_doClick()
