@@ -72,6 +72,12 @@ Public Class DeviceJobTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyFifoGivesAnEmptyArray()
+        _Sys.Fifos(5).Create(TypeCode.Int32, 100, Data.CreateDataLocation.T9DM)
+        Assert.Empty(_Sys.Fifos(5).GetAsInt32())
+    End Sub
+
+    <Fact>
     Public Sub BootloaderProgramsTheFilesAndReadsThemBack()
         ' A caller in the folder of the stand-ins: the bootloader boots the T12.1 and loads its
         ' control process from there.

@@ -38,15 +38,15 @@ Namespace Driver
         End Function
 
         ''' <summary>
-        ''' pcArrayIndex must not be negative, count must be at least 1, and the count elements
+        ''' pcArrayIndex must not be negative, count must not be negative, and the count elements
         ''' from pcArrayIndex on must fit into the array.
         ''' </summary>
         Friend Shared Function CheckArrayParameters(ByVal pcArrayIndex As Integer, ByVal count As Integer, ByVal pcArrayLength As Integer) As Exception
             If pcArrayIndex < 0 Then
                 Return New ArgumentOutOfRangeException("pcArrayIndex", pcArrayIndex, "pcArrayIndex must not be negative.")
             End If
-            If count < 1 Then
-                Return New ArgumentOutOfRangeException("count", count, "count must be positive.")
+            If count < 0 Then
+                Return New ArgumentOutOfRangeException("count", count, "count must not be negative.")
             End If
             If CLng(pcArrayIndex) + count > pcArrayLength Then
                 Return New ArgumentException("pcArrayIndex + count is greater than the length of the array.", "count")
