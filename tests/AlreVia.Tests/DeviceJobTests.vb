@@ -78,6 +78,13 @@ Public Class DeviceJobTests
     End Sub
 
     <Fact>
+    Public Sub GetAsStringReturnsUpToMaxLengthCharacters()
+        _Sys.Datas(6).Create(TypeCode.String, 20, Data.CreateDataLocation.T9DM)
+        _Sys.Datas(6).SetAsString("ABCDEFGHIJKLMNO")
+        Assert.Equal("ABCDEFGHIJ", _Sys.Datas(6).GetAsString(10))
+    End Sub
+
+    <Fact>
     Public Sub BootloaderProgramsTheFilesAndReadsThemBack()
         ' A caller in the folder of the stand-ins: the bootloader boots the T12.1 and loads its
         ' control process from there.

@@ -1399,11 +1399,10 @@ Namespace Driver
                 Throw New ADwinSystemException( _
                     "Global array is not declared as string or not yed initialized.")
             ElseIf strLength > maxLength Then
-                ' The result keeps one character fewer than maxLength. For example, with maxLength
-                ' 10 and a stored length of 20, strLength becomes 9, the buffer holds 10
-                ' characters and 9 are returned. With the default Integer.MaxValue this branch is
-                ' never taken.
-                strLength = maxLength - 1
+                ' The result keeps maxLength characters. For example, with maxLength 10 and a
+                ' stored length of 20, strLength becomes 10, the buffer holds 11 characters and 10
+                ' are returned. With the default Integer.MaxValue this branch is never taken.
+                strLength = maxLength
             End If
             ' The buffer is one character longer than the string so the driver has room to write
             ' the ADwin string terminator. The same length, strLength + 1, is passed as the buffer
