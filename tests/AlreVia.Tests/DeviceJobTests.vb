@@ -85,6 +85,12 @@ Public Class DeviceJobTests
     End Sub
 
     <Fact>
+    Public Sub ProcessorFrequencyIsTheInverseOfTheTickLength()
+        ' The T9 of the boot file ticks every 25 ns.
+        Assert.Equal("40 MHz", _Sys.ProcessorInfo.Frequency.ToString())
+    End Sub
+
+    <Fact>
     Public Sub BootloaderProgramsTheFilesAndReadsThemBack()
         ' A caller in the folder of the stand-ins: the bootloader boots the T12.1 and loads its
         ' control process from there.

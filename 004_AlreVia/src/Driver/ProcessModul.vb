@@ -837,8 +837,8 @@ Namespace Driver
         <System.ComponentModel.Browsable(False)> _
         Public ReadOnly Property Frequency() As ProcessorFrequency
             Get
-                ' Passes the reciprocal of the tick rate; for a T9 that is 1 / 40000000 = 2.5E-8.
-                Return New ProcessorFrequency(1.0R / Me.TicksPerSecond)
+                ' Passes the tick rate itself; for a T9 that is 40000000 Hz, the inverse of 25 ns.
+                Return New ProcessorFrequency(Me.TicksPerSecond)
             End Get
         End Property
 
