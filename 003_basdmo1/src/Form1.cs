@@ -110,6 +110,7 @@ namespace bas_dmo1
             this.Linfo.TabIndex = 0;
             this.Linfo.Text = "Created with C++.Net; .Net Framework 2.0";
 
+            this.BStart.Enabled = false;
             this.BStart.Image = ((System.Drawing.Image)(resources.GetObject("BStart.Image")));
             this.BStart.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft;
             this.BStart.Location = new System.Drawing.Point(6, 100);
@@ -211,8 +212,8 @@ namespace bas_dmo1
         //------------------------------
         private void BStart_Click(System.Object sender, System.EventArgs e)
         {
-            // The buttons switch before Start is tried and are not restored if it throws, so after
-            // a failure only Stop is enabled.
+            // The buttons switch before Start is tried and are restored if it throws, so after a
+            // failure Start is enabled and Stop is not.
             BStop.Enabled = true;
             BStart.Enabled = false;
             try
@@ -227,6 +228,8 @@ namespace bas_dmo1
             }
             catch (AlreVia.Driver.ADwinSystemException adEx)
             {
+                BStop.Enabled = false;
+                BStart.Enabled = true;
                 System.Windows.Forms.MessageBox.Show(adEx.Message);
             }
        }

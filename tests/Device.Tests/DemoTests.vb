@@ -95,25 +95,53 @@ Public Class DemoTests
             ' The device goes out of reach: the form now addresses a number the stand-in does not know.
             Dim system As AlreVia.Driver.ADwinSystem = CType(GetType(bas_dmo1.Form1).GetField("aDwinSystem1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), AlreVia.Driver.ADwinSystem)
             system.DeviceNumber = 2
-            ' Each message box is closed as it opens; polling that goes on opens one after another.
-            Dim boxes As Integer = 0
-            Using closer As New Timer()
-                closer.Interval = 50
-                AddHandler closer.Tick, Sub()
-                                            For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o IsNot f).ToList()
-                                                boxes += 1
-                                                box.Close()
-                                            Next
-                                        End Sub
-                closer.Start()
-                Pump(Function() False, 1500)
-            End Using
-            Assert.Equal(1, boxes)
+            ' Polling that goes on opens one message box after another.
+            Assert.Equal(1, CloseBoxes(f, Sub() Pump(Function() False, 1500)))
             system.DeviceNumber = 336
             Find(Of Button)(f, "BStop").PerformClick()
             f.Close()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub StartIsEnabledOnlyAfterBootAndLoadAndAgainAfterAFailedStart()
+        Using f As New bas_dmo1.Form1()
+            f.Show()
+            Application.DoEvents()
+            Using device As New ADwinSystem(336)
+                device.Processes(1).Clear()
+            End Using
+            ' "The process is not loaded"
+            CloseBoxes(f, Sub() Find(Of Button)(f, "BStart").PerformClick())
+            Assert.True(Find(Of Button)(f, "BStart").Enabled)
+            Assert.False(Find(Of Button)(f, "BStop").Enabled)
+            f.Close()
+        End Using
+        System.IO.File.WriteAllText(Path.Combine(_Work, DemoProcessFile), "no process file")
+        Using f As New bas_dmo1.Form1()
+            ' "The file is not a process file"
+            CloseBoxes(f, Sub() f.Show())
+            Assert.False(Find(Of Button)(f, "BStart").Enabled)
+            f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>Runs action while each message box is closed as it opens; returns how many were.</summary>
+    Private Shared Function CloseBoxes(f As Form, action As Action) As Integer
+        Dim boxes As Integer = 0
+        Using closer As New Timer()
+            closer.Interval = 50
+            AddHandler closer.Tick, Sub()
+                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o IsNot f).ToList()
+                                            boxes += 1
+                                            box.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            action()
+        End Using
+        Return boxes
+    End Function
 
     Private Shared Sub Pump(done As Func(Of Boolean), milliseconds As Integer)
         Dim sw As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
