@@ -72,6 +72,25 @@ Public Class DeviceJobTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyFifoGivesAnEmptyArray()
+        _Sys.Fifos(5).Create(TypeCode.Int32, 100, Data.CreateDataLocation.T9DM)
+        Assert.Empty(_Sys.Fifos(5).GetAsInt32())
+    End Sub
+
+    <Fact>
+    Public Sub GetAsStringReturnsUpToMaxLengthCharacters()
+        _Sys.Datas(6).Create(TypeCode.String, 20, Data.CreateDataLocation.T9DM)
+        _Sys.Datas(6).SetAsString("ABCDEFGHIJKLMNO")
+        Assert.Equal("ABCDEFGHIJ", _Sys.Datas(6).GetAsString(10))
+    End Sub
+
+    <Fact>
+    Public Sub ProcessorFrequencyIsTheInverseOfTheTickLength()
+        ' The T9 of the boot file ticks every 25 ns.
+        Assert.Equal("40 MHz", _Sys.ProcessorInfo.Frequency.ToString())
+    End Sub
+
+    <Fact>
     Public Sub BootloaderProgramsTheFilesAndReadsThemBack()
         ' A caller in the folder of the stand-ins: the bootloader boots the T12.1 and loads its
         ' control process from there.
