@@ -334,9 +334,8 @@ Partial Public Class J_frmMain
     End Sub
 
     ''' <summary>
-    ''' Returns True after a load and False when the dialog is cancelled or the chosen file does not
-    ''' exist. The existence check applies only with the dialog. Only the first entry of
-    ''' DateiLesen.Candbfiles is transferred.
+    ''' Returns True after a load and False when the dialog is cancelled or the file does not
+    ''' exist. Only the first entry of DateiLesen.Candbfiles is transferred.
     ''' </summary>
     Public Function ladeCANdb(ByVal showdialog As Boolean, Optional ByVal strfile As String = "", Optional ByVal blnLinking As Boolean = False) As Boolean
 
@@ -371,7 +370,7 @@ Partial Public Class J_frmMain
         myZielFile.strFileName = ""
         myZielFile.arlUnit.Clear()
 
-        If System.IO.File.Exists(strfile) = False And showdialog <> False Then
+        If System.IO.File.Exists(strfile) = False Then
             MsgBox("The file " & strfile & " does not exist. The process will be stopped.", MsgBoxStyle.OkOnly, "Dateifehler")
             Exit Function
         End If

@@ -114,6 +114,17 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CANdbAktualisieren_FehlendeDatei_WirdGemeldetUndBehaeltDieAuswahl()
+        Dim frm As J_frmMain = Haupt()
+        Dim dbc As String = Kopie("Fahrzeug.dbc")
+        Lade(frm, dbc)
+        Run(Sub() frm.mnuAlleAktivieren.PerformClick())
+        File.Delete(dbc)
+        Assert.Contains(MitAntwort(Sub() frm.mnuCANdbUpdaten.PerformClick()), Function(t) t.Contains("does not exist"))
+        Assert.Equal(7, Ausgewaehlt(frm).Count)
+    End Sub
+
+    <Fact>
     Public Sub CANdbVerknuepfen_ErsetztDieDateiUndBehaeltGleicheNamen()
         Dim frm As J_frmMain = Haupt()
         Lade(frm, Kopie("Fahrzeug.dbc"))
