@@ -1809,7 +1809,6 @@ Partial Public Class J_frmMain
 
             If Not blnStringEin Then
                 '-------------Include ------file -------------
-                streamwriter = New StreamWriter(strFilename, False, System.Text.Encoding.Default)
                 ' Index 0 (the header line) and blank lines are skipped. Any function line
                 ' listed twice, e.g. the same message name in two units with the unit prefix
                 ' turned off, stops the run and shows the first duplicate.
@@ -1821,6 +1820,7 @@ Partial Public Class J_frmMain
                         End If
                     Next
                 Next
+                streamwriter = New StreamWriter(strFilename, False, System.Text.Encoding.Default)
                 ' suchen des Titels für die Projektdatei und Message Administration
                 Do
                     strInclude = Mid(strFilename, intZeilenumbruch)

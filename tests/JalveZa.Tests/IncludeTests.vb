@@ -103,8 +103,9 @@ Public Class IncludeTests
         Dim dbc As String = "BU_: A B" & vbLf & "BO_ 1 Status: 1 A" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" B" & vbLf &
                             "BO_ 2 Status: 1 B" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" A" & vbLf
         Dim m As List(Of String) = Nothing
-        Erstelle(dbc, Sub() Optionen().J_chbOhneUnit.Checked = True, m)
+        Dim inc = Erstelle(dbc, Sub() Optionen().J_chbOhneUnit.Checked = True, m)
         Assert.Contains(m, Function(t) t.Contains("functions with the same name"))
+        Assert.False(File.Exists(inc))
     End Sub
 
 End Class
