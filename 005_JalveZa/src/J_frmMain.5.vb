@@ -236,9 +236,10 @@ Partial Public Class J_frmMain
         'Dateipfad auswählen
         If blnStringEin = True Then
             If strFilename = "" Then
-                FolderBrowserDialog.ShowDialog()
-                strFilename = FolderBrowserDialog.SelectedPath
-                Me.J_lblSimulinkPfadMerker.Text = FolderBrowserDialog.SelectedPath
+                If FolderBrowserDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                    strFilename = FolderBrowserDialog.SelectedPath
+                    Me.J_lblSimulinkPfadMerker.Text = FolderBrowserDialog.SelectedPath
+                End If
             End If
         Else
             If strFilename = "" Then

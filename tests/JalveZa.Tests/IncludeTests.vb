@@ -99,6 +99,20 @@ Public Class IncludeTests
     End Sub
 
     <Fact>
+    Public Sub Simulink_AbbruchImOrdnerdialog_SchreibtNichts()
+        Dim frm As J_frmMain = Haupt()
+        Dim d As String = Ordner()
+        Lade(frm, Kopie("Fahrzeug.dbc"))
+        Run(Sub()
+                frm.mnuAlleAktivieren.PerformClick()
+                Optionen().J_CmbADwinSystem.SelectedItem = "Simulink"
+                frm.J_lblSimulinkPfadMerker.Text = d
+            End Sub)
+        MitAntwort(Sub() frm.mnuErstellen.PerformClick(), "")
+        Assert.Empty(Directory.GetFileSystemEntries(d))
+    End Sub
+
+    <Fact>
     Public Sub OhneUnit_GleicheNachrichtennamen_WerdenGemeldet()
         Dim dbc As String = "BU_: A B" & vbLf & "BO_ 1 Status: 1 A" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" B" & vbLf &
                             "BO_ 2 Status: 1 B" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" A" & vbLf

@@ -44,8 +44,8 @@ Friend Module Ui
 
     ''' <summary>
     ''' Runs a (on the window thread) while a timer answers each message box with the first of
-    ''' antworten found among its buttons, and fills each file dialog with strDatei. Returns the
-    ''' texts of the message boxes shown.
+    ''' antworten found among its buttons, and fills each file dialog with strDatei (an empty one
+    ''' cancels a file or folder dialog). Returns the texts of the message boxes shown.
     ''' </summary>
     Public Function MitAntwort(ByVal a As Action, Optional ByVal strDatei As String = Nothing, Optional ByVal antworten() As String = Nothing) As List(Of String)
         If antworten Is Nothing Then antworten = {"Yes", "OK"}
@@ -79,6 +79,8 @@ Friend Module Ui
                     If knopf IsNot Nothing Then Exit For
                 Next
                 If knopf IsNot Nothing Then knopf.PerformClick() Else f.Close()
+            ElseIf typ.Contains("DialogForm") AndAlso strDatei IsNot Nothing AndAlso strDatei = "" Then
+                Alle(Of Button)(f).First(Function(b) b.Text.Replace("&", "") = "Cancel").PerformClick()
             ElseIf typ.Contains("DialogForm") AndAlso strDatei IsNot Nothing Then
                 ' Mono's file dialog: the editable combo box is the file name.
                 Dim name As ComboBox = Alle(Of ComboBox)(f).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
