@@ -625,10 +625,12 @@ Partial Public Class J_frmMain
     End Sub
 
     Private Sub MnuCANdbLaden_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCANdbLaden.Click
+        Dim blnHex As Boolean = mnuHEX.Checked
+        ' Loading writes decimal values, so all IDs go to decimal first and the hex view is
+        ' reapplied once, also when the dialog is cancelled.
+        If blnHex Then mnuDEC.PerformClick()
         Call ladeCANdb(True, "", False)
-
-        ' Loading writes decimal values, so the hex view is reapplied when it was active.
-        If mnuHEX.Checked Then HEX_DEC_Update()
+        If blnHex Then mnuHEX.PerformClick()
     End Sub
 
     Private Sub MnuCANdbUpdaten_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCANdbUpdaten.Click

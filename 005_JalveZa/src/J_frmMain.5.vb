@@ -27,6 +27,7 @@ Partial Public Class J_frmMain
         Dim strTrennungModuleFunctionHeader As String = ","
         Dim strP2 As String = ""
         Dim ProgressPosition As Point
+        Dim blnHex As Boolean = mnuHEX.Checked
 
         Dim strReceive As String = "Read_Msg"
 
@@ -251,6 +252,7 @@ Partial Public Class J_frmMain
         End If
         Me.Update()
 
+        Try
         '-------------Progressbar erstellen--- Start-----------------
         If Not blnBeispiel Then
             'Progressbar in die Mitte des Elternfensters positionieren
@@ -291,7 +293,8 @@ Partial Public Class J_frmMain
             If Not blnBeispiel Then
                 ' Every CANdb is reloaded before generating. A False result stops the whole
                 ' run, while an exception for one database is ignored and the next one is
-                ' loaded.
+                ' loaded. Loading writes decimal IDs, so all IDs go to decimal first.
+                If blnHex Then mnuDEC.PerformClick()
                 For Each myCANdbRow In myDataSet.Tables("CANdb").Rows
                     Try
                         If ladeCANdb(False, CStr(myCANdbRow.Item("CANdbName")), False) = False Then
@@ -2037,12 +2040,12 @@ Partial Public Class J_frmMain
                 If Not blnBeispiel Then frmQuellcode.PgbCreation.Value = 100
             End If
         End If 'Speicherort existiert
-        If mnuHEX.Checked Then
-            HEX_DEC_Update()
-        End If
-        ' Also reached when no file name was chosen; the early exits above return without
-        ' reaching it.
-        frmQuellcode.Dispose()
+        Finally
+            ' Every way out, also the early exits above, restores the hex view once and closes
+            ' the progress window.
+            If blnHex Then mnuHEX.PerformClick()
+            frmQuellcode.Dispose()
+        End Try
     End Sub
 
 End Class

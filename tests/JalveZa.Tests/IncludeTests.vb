@@ -31,6 +31,7 @@ Public Class IncludeTests
         Dim inc = Erstelle(dbc, Sub() Optionen().J_rtbMessageboxFest.Checked = True, m)
         Assert.Contains(m, Function(t) t.Contains("many messages for fix allocation"))
         Assert.False(File.Exists(inc))
+        Run(Sub() Assert.Empty(Application.OpenForms.OfType(Of formProgressBar)))
     End Sub
 
     <Fact>

@@ -179,6 +179,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Nachrichtenkennung_Hex_NachAbbruchUndZweiterCANdbEinmalGewandelt()
+        Dim frm As J_frmMain = Haupt()
+        Lade(frm, Kopie("Fahrzeug.dbc"))
+        Run(Sub() frm.mnuHEX.PerformClick())
+        ' Open CANdb and Create Include cancelled in their dialogs, then a second CANdb opened.
+        MitAntwort(Sub() frm.mnuCANdbLaden.PerformClick(), "")
+        MitAntwort(Sub() frm.mnuErstellen.PerformClick(), "")
+        MitAntwort(Sub() frm.mnuCANdbLaden.PerformClick(), Kopie("Fahrzeug.dbc", "Zweite.dbc"))
+        Assert.Equal({"100", "18FEF1FE", "200", "100", "18FEF1FE", "200"}, frm.tMessage.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ID"))).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Setup_SpeichernUndOeffnen_StelltBaumAuswahlUndOptionenWiederHer()
         Dim frm As J_frmMain = Haupt()
         Dim dbc As String = Kopie("Fahrzeug.dbc")
