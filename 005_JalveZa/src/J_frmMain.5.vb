@@ -27,6 +27,7 @@ Partial Public Class J_frmMain
         Dim strTrennungModuleFunctionHeader As String = ","
         Dim strP2 As String = ""
         Dim ProgressPosition As Point
+        Dim blnHex As Boolean = mnuHEX.Checked
 
         Dim strReceive As String = "Read_Msg"
 
@@ -236,9 +237,10 @@ Partial Public Class J_frmMain
         'Dateipfad auswählen
         If blnStringEin = True Then
             If strFilename = "" Then
-                FolderBrowserDialog.ShowDialog()
-                strFilename = FolderBrowserDialog.SelectedPath
-                Me.J_lblSimulinkPfadMerker.Text = FolderBrowserDialog.SelectedPath
+                If FolderBrowserDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                    strFilename = FolderBrowserDialog.SelectedPath
+                    Me.J_lblSimulinkPfadMerker.Text = FolderBrowserDialog.SelectedPath
+                End If
             End If
         Else
             If strFilename = "" Then
@@ -250,6 +252,7 @@ Partial Public Class J_frmMain
         End If
         Me.Update()
 
+        Try
         '-------------Progressbar erstellen--- Start-----------------
         If Not blnBeispiel Then
             'Progressbar in die Mitte des Elternfensters positionieren
@@ -290,7 +293,8 @@ Partial Public Class J_frmMain
             If Not blnBeispiel Then
                 ' Every CANdb is reloaded before generating. A False result stops the whole
                 ' run, while an exception for one database is ignored and the next one is
-                ' loaded.
+                ' loaded. Loading writes decimal IDs, so all IDs go to decimal first.
+                If blnHex Then mnuDEC.PerformClick()
                 For Each myCANdbRow In myDataSet.Tables("CANdb").Rows
                     Try
                         If ladeCANdb(False, CStr(myCANdbRow.Item("CANdbName")), False) = False Then
@@ -1809,7 +1813,6 @@ Partial Public Class J_frmMain
 
             If Not blnStringEin Then
                 '-------------Include ------file -------------
-                streamwriter = New StreamWriter(strFilename, False, System.Text.Encoding.Default)
                 ' Index 0 (the header line) and blank lines are skipped. Any function line
                 ' listed twice, e.g. the same message name in two units with the unit prefix
                 ' turned off, stops the run and shows the first duplicate.
@@ -1821,6 +1824,7 @@ Partial Public Class J_frmMain
                         End If
                     Next
                 Next
+                streamwriter = New StreamWriter(strFilename, False, System.Text.Encoding.Default)
                 ' suchen des Titels für die Projektdatei und Message Administration
                 Do
                     strInclude = Mid(strFilename, intZeilenumbruch)
@@ -2036,12 +2040,12 @@ Partial Public Class J_frmMain
                 If Not blnBeispiel Then frmQuellcode.PgbCreation.Value = 100
             End If
         End If 'Speicherort existiert
-        If mnuHEX.Checked Then
-            HEX_DEC_Update()
-        End If
-        ' Also reached when no file name was chosen; the early exits above return without
-        ' reaching it.
-        frmQuellcode.Dispose()
+        Finally
+            ' Every way out, also the early exits above, restores the hex view once and closes
+            ' the progress window.
+            If blnHex Then mnuHEX.PerformClick()
+            frmQuellcode.Dispose()
+        End Try
     End Sub
 
 End Class

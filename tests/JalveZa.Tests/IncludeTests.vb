@@ -31,6 +31,7 @@ Public Class IncludeTests
         Dim inc = Erstelle(dbc, Sub() Optionen().J_rtbMessageboxFest.Checked = True, m)
         Assert.Contains(m, Function(t) t.Contains("many messages for fix allocation"))
         Assert.False(File.Exists(inc))
+        Run(Sub() Assert.Empty(Application.OpenForms.OfType(Of formProgressBar)))
     End Sub
 
     <Fact>
@@ -99,12 +100,27 @@ Public Class IncludeTests
     End Sub
 
     <Fact>
+    Public Sub Simulink_AbbruchImOrdnerdialog_SchreibtNichts()
+        Dim frm As J_frmMain = Haupt()
+        Dim d As String = Ordner()
+        Lade(frm, Kopie("Fahrzeug.dbc"))
+        Run(Sub()
+                frm.mnuAlleAktivieren.PerformClick()
+                Optionen().J_CmbADwinSystem.SelectedItem = "Simulink"
+                frm.J_lblSimulinkPfadMerker.Text = d
+            End Sub)
+        MitAntwort(Sub() frm.mnuErstellen.PerformClick(), "")
+        Assert.Empty(Directory.GetFileSystemEntries(d))
+    End Sub
+
+    <Fact>
     Public Sub OhneUnit_GleicheNachrichtennamen_WerdenGemeldet()
         Dim dbc As String = "BU_: A B" & vbLf & "BO_ 1 Status: 1 A" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" B" & vbLf &
                             "BO_ 2 Status: 1 B" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" A" & vbLf
         Dim m As List(Of String) = Nothing
-        Erstelle(dbc, Sub() Optionen().J_chbOhneUnit.Checked = True, m)
+        Dim inc = Erstelle(dbc, Sub() Optionen().J_chbOhneUnit.Checked = True, m)
         Assert.Contains(m, Function(t) t.Contains("functions with the same name"))
+        Assert.False(File.Exists(inc))
     End Sub
 
 End Class

@@ -114,6 +114,17 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CANdbAktualisieren_FehlendeDatei_WirdGemeldetUndBehaeltDieAuswahl()
+        Dim frm As J_frmMain = Haupt()
+        Dim dbc As String = Kopie("Fahrzeug.dbc")
+        Lade(frm, dbc)
+        Run(Sub() frm.mnuAlleAktivieren.PerformClick())
+        File.Delete(dbc)
+        Assert.Contains(MitAntwort(Sub() frm.mnuCANdbUpdaten.PerformClick()), Function(t) t.Contains("does not exist"))
+        Assert.Equal(7, Ausgewaehlt(frm).Count)
+    End Sub
+
+    <Fact>
     Public Sub CANdbVerknuepfen_ErsetztDieDateiUndBehaeltGleicheNamen()
         Dim frm As J_frmMain = Haupt()
         Lade(frm, Kopie("Fahrzeug.dbc"))
@@ -165,6 +176,18 @@ Public Class JobTests
         Run(Sub() frm.mnuDEC.PerformClick())
         Assert.Equal("256", CStr(Message(frm, "MotorStatus")("ID")))
         Assert.Equal("419361278", CStr(Message(frm, "GetriebeInfo")("ID")))
+    End Sub
+
+    <Fact>
+    Public Sub Nachrichtenkennung_Hex_NachAbbruchUndZweiterCANdbEinmalGewandelt()
+        Dim frm As J_frmMain = Haupt()
+        Lade(frm, Kopie("Fahrzeug.dbc"))
+        Run(Sub() frm.mnuHEX.PerformClick())
+        ' Open CANdb and Create Include cancelled in their dialogs, then a second CANdb opened.
+        MitAntwort(Sub() frm.mnuCANdbLaden.PerformClick(), "")
+        MitAntwort(Sub() frm.mnuErstellen.PerformClick(), "")
+        MitAntwort(Sub() frm.mnuCANdbLaden.PerformClick(), Kopie("Fahrzeug.dbc", "Zweite.dbc"))
+        Assert.Equal({"100", "18FEF1FE", "200", "100", "18FEF1FE", "200"}, frm.tMessage.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ID"))).ToArray())
     End Sub
 
     <Fact>
