@@ -235,15 +235,15 @@ Public Class ucBrowser
         Dim TSB As ClassBrowserButton
 
         Dim index As Integer = 0
-        ' The index counts every item, the plus button included, so it matches the position in
-        ' TSBrowser.Items.
-        For Each TS As ClassBrowserButton In Me.TSBrowser.Items
+        ' The index counts the tabs only: the plus button is no tab.
+        Dim Reiter As List(Of ClassBrowserButton) = Me.TSBrowser.Items.Cast(Of ClassBrowserButton).Where(Function(b) Not b.isPlusButton).ToList
+        For Each TS As ClassBrowserButton In Reiter
             If Not TS.isPlusButton Then
                 If TS Is sender Then
-                    If (index + 1 < Me.TSBrowser.Items.Count) Then
-                        TSB = Me.TSBrowser.Items(index + 1)
+                    If (index + 1 < Reiter.Count) Then
+                        TSB = Reiter(index + 1)
                     Else
-                        TSB = Me.TSBrowser.Items(index - 1)
+                        TSB = Reiter(index - 1)
                     End If
 
                     sender.Webbrowser.Parent = Nothing

@@ -51,6 +51,40 @@ Public Class HilfeTests
         End Try
     End Sub
 
+       Wache.Start()
+        Try
+            ' No ADbasic_ger.chmi stands beside the runner, the viewer's exe here.
+            F.Hilfe_Aufrufen(eADwinCompiler.ADbasic6, eADwinSystem.GoldII, "ADbasic_ger.chm", _
+                New cAufr() {New cAufr(cAufr.etyp.S, "G2_Par"), New cAufr(cAufr.etyp.S, "Par"), New cAufr(131203)})
+            Assert.Equal(1, Boxen.Count)
+        Finally
+            Wache.Dispose()
+            F.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Tabs_ClosingTheSelectedTab_SelectsTheTabToItsRight_NotThePlusButton()
+        Dim F As ADwinHelp.FHilfe = Hilfe_Oeffnen()
+        Try
+            F.Show()
+            Dim Browser As ADwinHelp.ucBrowser = CType(Feld(F, "UcBrowser1"), ADwinHelp.ucBrowser)
+            Dim Items As ToolStripItemCollection = CType(Feld(Browser, "TSBrowser"), ToolStrip).Items
+            Dim Plus As ToolStripItem = Items(0)
+            ' "+" until the new tab falls into the overflow and is put at position 0, left of "+".
+            For i As Integer = 1 To 30
+                If Items(0) IsNot Plus Then Exit For
+                Plus.PerformClick()
+            Next
+            Assert.Same(Plus, Items(1))
+            Dim Rechts As ToolStripItem = Items(2)
+            Browser.doClose(Browser.aktueller_Button)
+            Assert.Same(Rechts, Browser.aktueller_Button)
+        Finally
+            F.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub History_KeepsTheLast20Calls()
         Dim F As ADwinHelp.FHilfe = Hilfe_Oeffnen()
