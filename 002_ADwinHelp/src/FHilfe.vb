@@ -39,7 +39,7 @@ Partial Public Class FHilfe
             HilfeInfo = New classHilfeInfo
         End If
         ' The help file is reloaded only when the name changes. On a failed load the name is
-        ' reset to "" so that the next call with the same name tries again.
+        ' reset to "" so that the next request with the same name tries again.
         If Aktuelle_Hilfedatei <> Hilfedatei Then
             AddHandler UcBrowser1.Navigating, AddressOf WB_Navigating
             Aktuelle_Hilfedatei = Hilfedatei
@@ -216,6 +216,8 @@ Partial Public Class FHilfe
         End If
         IPC_ADwinCompiler = ADwinCompiler
         IPC_ADwinSystem = ADwinSystem
+        ' The help file is loaded once per request, so a failed load is reported once.
+        If Not Init(Path.GetFileName(Datei)) Then Return
         ' Entries are tried in array order and the first success ends the loop. If none
         ' succeeds, or the array is empty, nothing is shown.
         For Each Auf As IPC_ADwinHelp.IPC_ADwinHelp.cAufr In Aufrufe

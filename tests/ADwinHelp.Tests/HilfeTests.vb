@@ -51,7 +51,18 @@ Public Class HilfeTests
         End Try
     End Sub
 
-       Wache.Start()
+    <Fact>
+    Public Sub Topic_HelpFileFailsToLoad_OneErrorBoxPerRequest()
+        Dim F As ADwinHelp.FHilfe = Hilfe_Oeffnen()
+        Dim Boxen As New List(Of Form)
+        Dim Wache As New Timer With {.Interval = 200}
+        AddHandler Wache.Tick, Sub()
+                                   For Each B As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso Not Boxen.Contains(x)).ToList()
+                                       Boxen.Add(B)
+                                       B.DialogResult = DialogResult.OK
+                                   Next
+                               End Sub
+        Wache.Start()
         Try
             ' No ADbasic_ger.chmi stands beside the runner, the viewer's exe here.
             F.Hilfe_Aufrufen(eADwinCompiler.ADbasic6, eADwinSystem.GoldII, "ADbasic_ger.chm", _
