@@ -249,9 +249,10 @@ Partial Public Class FHilfe
     End Sub
 
     Private Sub FHilfe_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' A close by the user only hides the window, so the process and its IPC server stay
-        ' alive. Hilfe_Beenden sets IPC_Beenden first so that its Close is not cancelled.
-        If Not IPC_Beenden Then
+        ' A close by the user only hides the window of the viewer that an IDE drives over IPC, so
+        ' the process and its IPC server stay alive; the stand-alone viewer (/R, no IPC server)
+        ' ends. Hilfe_Beenden sets IPC_Beenden first so that its Close is not cancelled.
+        If Not IPC_Beenden AndAlso IPC_Server IsNot Nothing Then
             If e.CloseReason = CloseReason.UserClosing Then
                 e.Cancel = True
                 Me.Hide()

@@ -97,6 +97,19 @@ Public Class HilfeTests
     End Sub
 
     <Fact>
+    Public Sub StandAlone_UserClose_EndsTheViewer()
+        ' Started in-process the viewer has no IPC server, as with /R.
+        Dim F As ADwinHelp.FHilfe = Hilfe_Oeffnen()
+        Try
+            F.Show()
+            F.Close()
+            Assert.True(F.IsDisposed)
+        Finally
+            F.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub History_KeepsTheLast20Calls()
         Dim F As ADwinHelp.FHilfe = Hilfe_Oeffnen()
         Try
