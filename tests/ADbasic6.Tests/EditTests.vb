@@ -386,6 +386,29 @@ Public Class EditTests
     End Sub
 
     <Fact>
+    Public Sub ErsetzenAlle_InAllenOffenenDokumenten_JedesEinmal()
+        Dim Zweites As ADbasic6.FEditorFenster = B.Oeffnen(Haupt, "x = cnt" & vbCrLf)
+        Dim Erstes As ADbasic6.FEditorFenster = B.Oeffnen(Haupt, "Dim cnt As Long" & vbCrLf & "cnt = 0" & vbCrLf & "cnt = cnt + 1" & vbCrLf)
+        Dim Dialog As ADbasic6.ADbasicSearchDialog = CType(B.Feld(Haupt, "ADbasicSearch"), ADbasic6.ADbasicSearchDialog)
+        Try
+            Programm.Boxen.Clear()
+            B.Klicken(Haupt, "ReplaceToolStripMenuItem")
+            CType(B.Feld(Dialog, "rbSearchAllOpen"), RadioButton).Checked = True
+            CType(B.Feld(Dialog, "cbFindWhat"), ComboBox).Text = "cnt"
+            CType(B.Feld(Dialog, "cbReplaceWith"), ComboBox).Text = "cnt2"
+            CType(B.Feld(Dialog, "btReplaceAll"), Button).PerformClick()
+            Assert.Equal("cnt2 = cnt2 + 1", B.Editor(Erstes).Lines(2))
+            Assert.Equal("x = cnt2", B.Editor(Zweites).Lines(0))
+            Assert.Contains(" 5 ", Programm.Boxen.Single())
+        Finally
+            CType(B.Feld(Dialog, "rbSearchCurrent"), RadioButton).Checked = True
+            Dialog.Hide()
+            B.Schliessen(Erstes)
+            B.Schliessen(Zweites)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SprungZurDeklaration_InDieIncludeDatei()
         ' The include beside the source, named as sources name it (".\name.inc").
         IO.File.WriteAllText(IO.Path.Combine(B.Ordner(), "halb.inc"), "Function Halb(x) As Long" & vbCrLf & "  Halb = x / 2" & vbCrLf & "EndFunction" & vbCrLf)

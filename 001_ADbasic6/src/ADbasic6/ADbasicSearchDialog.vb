@@ -423,7 +423,7 @@ Public Class ADbasicSearchDialog
                 ' ReplaceAll sets fertig, or when no next editor is supplied.
                 While Not nextSyntaxEdit Is firstSyntaxEdit And Not fertig
                     RaiseEvent GetNextSyntaxEdit(Me, nextSyntaxEdit, mySearch, eSearchTarget.AllOpenFiles, False)
-                    If nextSyntaxEdit IsNot Nothing Then
+                    If nextSyntaxEdit IsNot Nothing And nextSyntaxEdit IsNot firstSyntaxEdit Then
                         SyntaxEditWechsel(nextSyntaxEdit)
                         RaiseEvent FoundText(Me, mySearch)
                         gefunden = mySearch.ReplaceAll(cbFindWhat.Text, cbReplaceWith.Text, Options, GetExpression, count, fertig)
