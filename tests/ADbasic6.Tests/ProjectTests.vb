@@ -185,6 +185,27 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub DokumenteDesProjektsDurchsuchen_GanzesWortOhneText_Endet()
+        Projekt_anlegen(Standardinstanz(Of ADbasic6.FProject)("FProject"), Ordner())
+        Dim Dialog As ADbasic6.ADbasicSearchDialog = Feld(Of ADbasic6.ADbasicSearchDialog)(Haupt, "ADbasicSearch")
+        Try
+            ' Edit > Find, Project, Match whole word, Find what left empty, Find Next.
+            Feld(Of ToolStripItem)(Haupt, "FindToolStripMenuItem").PerformClick()
+            Feld(Of RadioButton)(Dialog, "rbSearchProject").Checked = True
+            Feld(Of CheckBox)(Dialog, "chbMatchWholeWord").Checked = True
+            Feld(Of ComboBox)(Dialog, "cbFindWhat").Text = ""
+            Feld(Of Button)(Dialog, "btFindNext").PerformClick()
+            Assert.Equal(0, Feld(Of ListView)(Feld(Of Object)(Feld(Of Object)(Haupt, "UcAusgaben"), "FindDocumentsOfProject"), "LV").Items.Count)
+        Finally
+            Feld(Of CheckBox)(Dialog, "chbMatchWholeWord").Checked = False
+            Feld(Of RadioButton)(Dialog, "rbSearchCurrent").Checked = True
+            Dialog.Close()
+            Haupt.ProjectAktionen(ADbasic6.FHauptform.eProjectAction.Close)
+            Application.DoEvents()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ToDoListe_ZeigtDieTodosUndSpringt()
         Dim Datei As String = Path.Combine(Ordner(), "todo.bas")
         Quelle(Datei, 4)

@@ -81,6 +81,7 @@ Public Class UCFindDocumentsOfProject
     End Function
 
     Private Function Suche(ByVal Text As String, ByVal F As FEditorFenster, ByVal Options As TextSource.SearchOptions) As Boolean
+        If Text = "" Then Return True
         Dim MatchCase As Boolean = (Options And TextSource.SearchOptions.MatchCase) > 0
         Dim MatchWholeWordOnly As Boolean = (Options And TextSource.SearchOptions.MatchWholeWorld) > 0
 
