@@ -74,6 +74,25 @@ Public Class BuildJobTests
     End Sub
 
     <Fact>
+    Public Sub Compile_WithoutTheCompiler_FailsAndLeavesTheRunningProcess()
+        B.Booten()
+        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen("P7.bas", 7, 1000, Bedienung.Quelle)
+        B.Haupt.BuildAktionen(ADbasic6.FHauptform.eBuildAction.Compile)
+        Assert.Equal(ProcessStatus.Running, B.Geraet.Processes(7).Info.Status)
+        Dim Compiler As Reflection.FieldInfo = GetType(ADbasic6.FHauptform).Assembly.GetType("ADbasic6.ModulGlobal").GetField("ADbasicCompilerExe")
+        Dim Vorher As Object = Compiler.GetValue(Nothing)
+        Compiler.SetValue(Nothing, Path.Combine(B.Ordner, "fehlt.exe"))
+        Try
+            Assert.False(B.Haupt.BinDateiErstellen(Fenster, True, ADbasic6.FHauptform.eTypErstellung.Compile))
+            Assert.StartsWith("ADbasic: Compiler not found!", B.Boxen.Single())
+            Assert.Equal(ProcessStatus.Running, B.Geraet.Processes(7).Info.Status)
+        Finally
+            Compiler.SetValue(Nothing, Vorher)
+            B.Geraet.Processes(7).Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MakeBin_WritesTheProcessFileNamedByProcessorAndProcessNumber()
         B.Lizenziert()
         B.Oeffnen("Zehn.bas", 10, 500, Bedienung.Quelle)

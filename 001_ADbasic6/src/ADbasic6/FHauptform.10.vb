@@ -144,7 +144,12 @@ Partial Public Class FHauptform
 
 			Dim sAinfo As New List(Of String)
 
-			FCompiler.ADbasic_Comiler_aufrufen(EF, sAinfo, TypErstellung = eTypErstellung.Compile, TypErstellung, Zieldatei, ADwinCLib)
+			' A compiler that did not run (missing, cancelled, failed) builds nothing: its messages are shown.
+			If Not FCompiler.ADbasic_Comiler_aufrufen(EF, sAinfo, TypErstellung = eTypErstellung.Compile, TypErstellung, Zieldatei, ADwinCLib) Then
+				Compilertext_ausgeben(sAinfo)
+				BinDateiErstellen = False
+				GoTo Fertig
+			End If
 
 			' The call-tree build calls the compiler twice, the second time with a ".xxx" target
 			' next to the source. Both runs collect into sAinfo.
