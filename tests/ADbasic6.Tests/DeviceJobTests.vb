@@ -60,6 +60,22 @@ Public Class DeviceJobTests
     End Sub
 
     <Fact>
+    Public Sub Boot_ToADeviceThatDoesNotAnswer_ShowsNotBooted()
+        ' Device 5, not in the stand-in's libadwin.conf, set as the command line's /DNO=5 sets it.
+        Dim Vorher As Short = B.Optionen.shtDeviceNo
+        B.Optionen.shtDeviceNo = 5
+        B.Haupt.Geaenderte_CompilerOptions_setzen()
+        Try
+            B.Haupt.ExAktionen(ADbasic6.FHauptform.eExAction.Boot)
+            Assert.Single(B.Boxen)
+            Assert.Equal("ADwin is not booted", CType(Bedienung.Wert(B.Haupt, "ToolStripStatusLabel"), ToolStripItem).Text)
+        Finally
+            B.Optionen.shtDeviceNo = Vorher
+            B.Haupt.Geaenderte_CompilerOptions_setzen()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ProcessWindow_ShowsAndSwitchesTheSlotsAsTheDeviceReports()
         Laden("Fenster.bas", 4, 1500)
         Dim Zeile As ADbasic6.UCProcess = Prozesszeile(4)

@@ -31,6 +31,7 @@ Partial Public Class FHauptform
                     clADwinTimer.Timer_ist_an = True
                     Me.ActionEnableTimer.Checked = True
                 Catch ex As AlreVia.Driver.ADwinSystemException
+                    Me.ToolStripStatusLabel.Text = "ADwin is not booted"
                     ' On a driver error the timer stays off and the menu stays unchecked. The
                     ' network label keeps the red "Error" state until something else resets it.
                     ADwinFehlermeldung(ex, "Boot " & strInfo, Me)
