@@ -238,19 +238,17 @@ Public Class ucBrowser
         ' The index counts the tabs only: the plus button is no tab.
         Dim Reiter As List(Of ClassBrowserButton) = Me.TSBrowser.Items.Cast(Of ClassBrowserButton).Where(Function(b) Not b.isPlusButton).ToList
         For Each TS As ClassBrowserButton In Reiter
-            If Not TS.isPlusButton Then
-                If TS Is sender Then
-                    If (index + 1 < Reiter.Count) Then
-                        TSB = Reiter(index + 1)
-                    Else
-                        TSB = Reiter(index - 1)
-                    End If
-
-                    sender.Webbrowser.Parent = Nothing
-                    Me.TSBrowser.Items.Remove(sender)
-                    Me.doCheck(TSB)
-                    Exit Sub
+            If TS Is sender Then
+                If (index + 1 < Reiter.Count) Then
+                    TSB = Reiter(index + 1)
+                Else
+                    TSB = Reiter(index - 1)
                 End If
+
+                sender.Webbrowser.Parent = Nothing
+                Me.TSBrowser.Items.Remove(sender)
+                Me.doCheck(TSB)
+                Exit Sub
             End If
             index += 1
         Next TS
