@@ -634,6 +634,7 @@ Partial Public Class J_frmMain
     End Sub
 
     Private Sub MnuCANdbUpdaten_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCANdbUpdaten.Click
+    Dim blnHex As Boolean = mnuHEX.Checked
     Dim CANDb As DataRow
     Dim Bus As DataRow
     Dim Nachricht As DataRow
@@ -646,6 +647,10 @@ Partial Public Class J_frmMain
     ' Refresh works as mark and sweep. First every row at every level is marked as not present.
     ' Reloading each file marks again whatever still exists, and the loop below deletes the rest.
     ' Signals found again keep their SignalAktiv pick, because AddSignal only updates such rows.
+    ' The reload writes decimal values, so all IDs go to decimal first and the hex view is
+    ' reapplied once at the end, also when a file fails to load.
+    If blnHex Then mnuDEC.PerformClick()
+    Try
     For Each CANDb In myDataSet.Tables("CANdb").Rows
         CANDb("CANdbVorhanden") = False
         For Each Bus In CANDb.GetChildRows("CANdbToUnit")
@@ -692,10 +697,9 @@ Partial Public Class J_frmMain
     Next
 
     UpdateSelection()
-    ' The refresh writes identifiers in decimal and does not reapply hex view, so the menu is set
-    ' back to DEC.
-    mnuHEX.Checked = False
-    mnuDEC.Checked = True
+    Finally
+        If blnHex Then mnuHEX.PerformClick()
+    End Try
 End Sub
 
     Private Sub MnuProgrammende_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuProgrammende.Click

@@ -191,6 +191,19 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Nachrichtenkennung_Hex_NachAktualisierenMitFehlenderDateiEinmalGewandelt()
+        Dim frm As J_frmMain = Haupt()
+        Lade(frm, Kopie("Fahrzeug.dbc"))
+        Dim zweite As String = Kopie("Fahrzeug.dbc", "Zweite.dbc")
+        Lade(frm, zweite)
+        Run(Sub() frm.mnuHEX.PerformClick())
+        File.Delete(zweite)
+        Assert.Contains(MitAntwort(Sub() frm.mnuCANdbUpdaten.PerformClick()), Function(t) t.Contains("does not exist"))
+        Assert.True(frm.mnuHEX.Checked)
+        Assert.Equal({"100", "18FEF1FE", "200", "100", "18FEF1FE", "200"}, frm.tMessage.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ID"))).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub Setup_SpeichernUndOeffnen_StelltBaumAuswahlUndOptionenWiederHer()
         Dim frm As J_frmMain = Haupt()
         Dim dbc As String = Kopie("Fahrzeug.dbc")
