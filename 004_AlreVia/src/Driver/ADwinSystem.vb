@@ -360,7 +360,7 @@ Namespace Driver
         <System.ComponentModel.Description("get the processor frequency in MHz")> _
         Public ReadOnly Property ProcessorFrequency() As Double
             Get
-                Return Me._ProcessorInfo.Frequency.Value
+                Return Me._ProcessorInfo.Frequency.Value / (1000.0# * 1000.0#)
             End Get
         End Property
         ''' <summary>
