@@ -75,6 +75,9 @@ Public Class DeviceJobTests
     Public Sub AnEmptyFifoGivesAnEmptyArray()
         _Sys.Fifos(5).Create(TypeCode.Int32, 100, Data.CreateDataLocation.T9DM)
         Assert.Empty(_Sys.Fifos(5).GetAsInt32())
+        ' A Data array refuses the empty read that a FIFO takes.
+        _Sys.Datas(8).Create(TypeCode.Int32, 10, Data.CreateDataLocation.T9DM)
+        Assert.Throws(Of ArgumentOutOfRangeException)(Function() _Sys.Datas(8).GetAsInt32(11, FirstArrayIndex.Zero))
     End Sub
 
     <Fact>
@@ -88,6 +91,7 @@ Public Class DeviceJobTests
     Public Sub ProcessorFrequencyIsTheInverseOfTheTickLength()
         ' The T9 of the boot file ticks every 25 ns.
         Assert.Equal("40 MHz", _Sys.ProcessorInfo.Frequency.ToString())
+        Assert.Equal(40.0, _Sys.ProcessorFrequency)
     End Sub
 
     <Fact>

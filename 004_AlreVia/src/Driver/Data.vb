@@ -1586,6 +1586,10 @@ Namespace Driver
             Dim ex As Exception = Tools.CheckArrayParameters(pcArrayIndex, count, _
                 pcArrayLength)
             If ex IsNot Nothing Then Return ex
+            ' Unlike a FIFO, a Data array takes no empty transfer.
+            If count < 1 Then
+                Return New ArgumentOutOfRangeException("count", count, "count must be positive.")
+            End If
             ' ADwin indices are one-based, so index 0 is rejected even though it is valid on the
             ' host side.
             If dataIndex < 1 Then
