@@ -375,12 +375,14 @@ Public Class FCallTree
                 If Integer.TryParse(Zeile(5), Level) Then
                     Codesize = -1
                     ' An unreadable size stays -1.
-                    Integer.TryParse(Zeile(6), Codesize)
+                    If Zeile.GetLength(0) > 6 Then Integer.TryParse(Zeile(6), Codesize)
                     ' Quellzeilennummer und Quelldatei mit gespeichert
                     If Zeile.GetLength(0) >= 9 Then
                         Dim i As Integer
                         If Integer.TryParse(Zeile(7), i) Then
                             SZeilennummer = i
+                        Else
+                            SZeilennummer = -1
                         End If
                         SDatei = Zeile(8)
                     Else
@@ -855,6 +857,7 @@ Gefunden:
             bmp = New Bitmap(width, height)
             g = Graphics.FromImage(bmp)
             IL2.Draw(g, 2, 0, I)
+            g.Dispose()
             IL.Images.Add(bmp)
 
             ' Selected bmp
@@ -862,8 +865,10 @@ Gefunden:
             g = Graphics.FromImage(bmp)
             g.FillRectangle(BG, 0, 0, width, height)
             IL2.Draw(g, 2, 0, I)
+            g.Dispose()
             IL.Images.Add(bmp)
         Next
+        BG.Dispose()
     End Sub
 
     Private Sub TSBLowInit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSBLibs.Click, TSBEvent.Click, TSBFinish.Click, TSBInit.Click, TSBLowInit.Click
