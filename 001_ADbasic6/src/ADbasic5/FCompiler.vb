@@ -235,7 +235,7 @@ Public Class FCompiler
         Try
 
             ' Overwrites any existing file, using the ISO 8859-1 encoding. Any failure, including
-            ' opening the file, only makes the function return False.
+            ' opening the file, is reported and makes the function return False.
             SW = New IO.StreamWriter(Datei, False, System.Text.Encoding.GetEncoding("iso8859-1"))
 
             Try
@@ -245,6 +245,7 @@ Public Class FCompiler
                 SW.Close()
             End Try
         Catch ex As Exception
+            Fehlermeldung(ex)
         End Try
         Return Erfolg
     End Function
@@ -424,14 +425,14 @@ Public Class FCompiler
                     Dim p As Integer = zeile.IndexOf("%")
                     ' A line with "%" after at least one character counts as progress. For "37%
                     ' done" the text before "%" is "37", so progress 37 is reported. If the number
-                    ' cannot be parsed, the line is dropped silently. Progress lines are never
-                    ' added to CompilerText.
+                    ' cannot be parsed, the line is added to CompilerText instead. Progress lines
+                    ' are never added to CompilerText.
                     If p > 0 Then
                         Try
-                            zeile = zeile.Substring(0, p)
-                            BackgroundWorker.ReportProgress(Integer.Parse(zeile))
+                            BackgroundWorker.ReportProgress(Integer.Parse(zeile.Substring(0, p)))
                             Application.DoEvents()
                         Catch ex As Exception
+                            Parameter.CompilerText.Add(zeile)
                         End Try
                     Else
                         Parameter.CompilerText.Add(zeile)
@@ -439,10 +440,10 @@ Public Class FCompiler
                 End If
             Loop
             ' Lines still buffered after the process has exited are read here. Progress lines are
-            ' filtered out, but empty lines end this loop.
+            ' filtered out and empty lines are skipped.
             zeile = Parameter.P.StandardOutput.ReadLine
-            While zeile <> Nothing
-                If zeile.IndexOf("%") < 0 Then
+            While zeile IsNot Nothing
+                If zeile <> "" AndAlso zeile.IndexOf("%") < 0 Then
                     Parameter.CompilerText.Add(zeile)
                 End If
                 zeile = Parameter.P.StandardOutput.ReadLine
@@ -466,7 +467,7 @@ Public Class FCompiler
             P = New Process
             Version = ""
             If istT12() Then
-                P.StartInfo.FileName = ADbasicCompilerExe
+                P.StartInfo.FileName = ADbasicCompilerT12Exe
             Else
                 P.StartInfo.FileName = ADbasicCompilerExe
             End If
@@ -621,7 +622,7 @@ Public Class FCompiler
                         Case "EventSource".ToUpper
                             Select Case WS
                                 Case "Timer".ToUpper : Erg.EventSource = "/ET "
-                                Case "Event".ToUpper : Erg.EventSource = "/EE "
+                                Case "Event".ToUpper, "Extern".ToUpper : Erg.EventSource = "/EE "
                                 Case "None".ToUpper : Erg.EventSource = "/EN "
                                 Case Else
                                     OptionsMeldung.Add(String.Format("@@@ Fehler in Zeile {0} : {1} ", zeilennummer, Wert))
