@@ -292,14 +292,14 @@ Public Class FCompilerOptions
             If Not objReg Is Nothing Then
                 ' The registry stores Autostart inverted: 0 means on and 1 means off (see the
                 ' save), so the read value is negated.
-                blnAutostart = CBool(objReg.GetValue("Autostart", blnAutostart)) = False
+                blnAutostart = CBool(objReg.GetValue("Autostart", If(blnAutostart, 0, 1))) = False
                 objReg.Close()
             End If
 
             objReg = Registry.CurrentUser.OpenSubKey("Software\Contoso Instruments\ADwin\Option")
             If Not objReg Is Nothing Then
                 ' Bootmode is inverted like Autostart: 0 means load the standard processes.
-                blnLoadStandard = CBool(objReg.GetValue("Bootmode", blnLoadStandard)) = False
+                blnLoadStandard = CBool(objReg.GetValue("Bootmode", If(blnLoadStandard, 0, 1))) = False
                 blnRemember = CBool(objReg.GetValue("Remember_devicno", blnRemember))
                 blnDebugMode = CBool(objReg.GetValue("Save_Compil", blnDebugMode))
                 blnTimingAnalyser = CBool(objReg.GetValue("TimingAnalyser", blnTimingAnalyser))
@@ -319,6 +319,7 @@ Public Class FCompilerOptions
             ' Stored as a string; the load converts it back to Integer.
             objReg.SetValue("IBOARDSIZE", intSpeicher.ToString)
             objReg.SetValue("Prozessor", GetProcessorIndex(intProcessor))
+            objReg.Close()
         End If
 
         objReg = Registry.CurrentUser.CreateSubKey("Software\Contoso Instruments\ADwin\Addressen")
@@ -328,11 +329,13 @@ Public Class FCompilerOptions
                 objReg.SetValue("LinkaddresseAlt", CInt(shtDeviceNo))
                 objReg.SetValue("Linkaddresse", If(blnDoNotUseDevice = False, shtDeviceNo, 0))
             End If
+            objReg.Close()
         End If
 
         objReg = Registry.CurrentUser.CreateSubKey("Software\Contoso Instruments\ADwin\Autostart")
         If Not objReg Is Nothing Then
             objReg.SetValue("Autostart", If(blnAutostart, 0, 1))
+            objReg.Close()
         End If
 
         objReg = Registry.CurrentUser.CreateSubKey("Software\Contoso Instruments\ADwin\Option")
@@ -341,6 +344,7 @@ Public Class FCompilerOptions
             objReg.SetValue("Remember_devicno", If(blnRemember, 1, 0))
             objReg.SetValue("Save_Compil", If(blnDebugMode, 1, 0))
             objReg.SetValue("TimingAnalyser", If(blnTimingAnalyser, 1, 0))
+            objReg.Close()
         End If
     End Sub
 
