@@ -181,7 +181,12 @@ Public Class FShowDeclarations
             LV = Nothing
         Next
         ListViews.Clear()
+        Dim Seiten(TC.TabPages.Count - 1) As TabPage
+        CType(TC.TabPages, ICollection).CopyTo(Seiten, 0)
         TC.TabPages.Clear()
+        For Each Seite As TabPage In Seiten
+            Seite.Dispose()
+        Next
     End Sub
 
     Private Sub doUpdate()
