@@ -96,7 +96,7 @@ Public Class FTiming
                     ' The low four bytes of this entry hold the bits of a Single.
                     KonvertWert = BitConverter.ToSingle(BitConverter.GetBytes(lerTemp), 0)
                     KonvertWert = KonvertWert * 10 + 0.5
-                    KonvertWert = CType(KonvertWert, Integer) / 10            'nur eine Stelle
+                    KonvertWert = Math.Floor(KonvertWert) / 10            'nur eine Stelle
                     ' bei der 330µs Sache zeigt VB, dass da 329.900000ein statt 330 heißen soll.
                 Catch
                 End Try
