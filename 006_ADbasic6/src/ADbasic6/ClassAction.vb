@@ -142,14 +142,12 @@ Public Class ClassAction
 
     End Sub
 
-    ''' <summary>
-    ''' Checked is not applied here, so an item added to a checked action starts unchecked.
-    ''' </summary>
     Sub ADD(ByVal MenuItem As ToolStripMenuItem)
         MenuListe.Add(MenuItem)
         MenuItem.Text = _Text
         MenuItem.ShortcutKeyDisplayString = _ShortCutText
         MenuItem.Enabled = _Enabled
+        MenuItem.Checked = _Checked
         If _imageNr >= 0 Then MenuItem.Image = ImageList.Images.Item(_imageNr)
         AddHandler MenuItem.Click, AddressOf doAction_Click
     End Sub
@@ -163,6 +161,7 @@ Public Class ClassAction
             Button.ToolTipText = _TooltipText & Chr(13) & _ShortCutText
         End If
         Button.Enabled = _Enabled
+        Button.Checked = _Checked
         If _imageNr >= 0 Then Button.Image = ImageList.Images.Item(_imageNr)
         AddHandler Button.Click, AddressOf doAction_Click
     End Sub
