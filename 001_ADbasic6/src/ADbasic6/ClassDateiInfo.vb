@@ -529,7 +529,7 @@ Public Class ClassDateiInfo
         ' This always writes the running program's version, not the IDEVersion read from the file.
         SchreibeADb4(SR, ADBasicVersionText, GetIDEVersion)
         SchreibeADb4(SR, ATSRAMText, ATSRAM)
-        SchreibeADb4(SR, Opt_LevelText, Opt_Level)
+        SchreibeADb4(SR, Opt_LevelText, If(Optimize, Opt_Level, 0))
         SchreibeADb4(SR, SaveCompilText, SaveCompil)
     End Sub
 
