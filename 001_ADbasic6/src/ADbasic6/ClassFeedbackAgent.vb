@@ -95,13 +95,15 @@ Public Class ClassFeedbackAgent
 
     Try
 
-      Me._MailMsg.Subject = Subject
+      If Me._SendThread IsNot Nothing Then Me._SendThread.Join()
+
+      Me._MailMsg.Subject = Subject.Replace(ControlChars.Cr, " ").Replace(ControlChars.Lf, " ")
       Me._MailMsg.Body = Body
 
       Try
 
-        ' A previous send gets one second to finish and is then aborted, so only one thread
-        ' reference is ever kept.
+        ' A previous send has finished before the message is changed; its reference is then
+        ' cleared, so only one thread reference is ever kept.
         If Me._SendThread IsNot Nothing Then Thread.Sleep(1000)
         If Me._SendThread IsNot Nothing Then
           Me._SendThread.Abort()
