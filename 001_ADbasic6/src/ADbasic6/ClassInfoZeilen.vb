@@ -174,10 +174,12 @@ Public Class ClassInfoZeilen
 	''' </summary>
 	Public Function AsString() As String
 		Dim R As String = ""
+		Dim erste As Boolean = True
 		For Each Z As ClassInfoZeile In Zeilen
-			If R <> "" Then
+			If Not erste Then
 				R = R & ControlChars.CrLf
 			End If
+			erste = False
 			R = R & Z.Originalzeile
 		Next
 		Return R

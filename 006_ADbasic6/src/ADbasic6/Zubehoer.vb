@@ -172,8 +172,10 @@ Namespace ADbasic6
     End Sub
     Public Function AsString() As String
       Dim TextAll As String = ""
+      Dim erste As Boolean = True
       For Each Error1 In Zeilen
-        If (TextAll <> "") Then TextAll = TextAll & vbCrLf
+        If Not erste Then TextAll = TextAll & vbCrLf
+        erste = False
         TextAll = TextAll & Error1.Originalzeile
       Next
       AsString = TextAll
