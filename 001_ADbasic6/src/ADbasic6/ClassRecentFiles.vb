@@ -38,12 +38,14 @@ Public Class ClassRecentFiles
 			fileTemp = file
 			' Doubles each "&" so the menu shows it literally rather than as a mnemonic, e.g.
 			' "a&b" becomes "a&&b". The inserted character is skipped.
-			For iSearch As Integer = 0 To file.Length - 1
+			Dim iSearch As Integer = 0
+			While iSearch < fileTemp.Length
 				If CStr(fileTemp.Chars(iSearch)) = "&" Then
 					fileTemp = fileTemp.Insert(iSearch, "&")
 					iSearch = iSearch + 1
 				End If
-			Next iSearch
+				iSearch = iSearch + 1
+			End While
 			' Mnemonics run &1..&9, and the tenth entry gets &0 through Mod 10. Tag keeps the
 			' unescaped path.
 			Dim recentFileMenuItem As New ToolStripMenuItem("&" + (i Mod 10).ToString() + " " + fileTemp)
