@@ -9,7 +9,7 @@ Public Class ClassRendererProcessStrip
     rc = e.AffectedBounds
     ' The fill reaches 2 pixels below AffectedBounds, which also covers the bottom edge.
     rc.Height += 2
-    e.Graphics.FillRectangle(New System.Drawing.SolidBrush(Drawing.SystemColors.Control), rc)
+    e.Graphics.FillRectangle(Drawing.SystemBrushes.Control, rc)
   End Sub
   ''' <summary>
   ''' Left empty on purpose, so no border is drawn.
