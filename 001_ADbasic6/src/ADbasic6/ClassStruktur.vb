@@ -627,7 +627,7 @@ Public Class ClassStruktur
 
 
                     If Array Then
-                        S = "Dim " + Name + "[]"
+                        S = "Dim " + Name + "[] "
                     Else
                         S = "Dim " + Name + " "
                     End If
@@ -1138,7 +1138,7 @@ Public Class ClassStruktur
 
         Next
 
-        If L.Count > 0 Then Return Liste
+        If L.Count > 0 Then Return L
         Return Nothing
 
     End Function
