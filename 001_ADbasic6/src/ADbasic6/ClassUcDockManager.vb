@@ -200,7 +200,7 @@ Public Class ClassUcDockManager
             Frm = CType(CType(sender, ToolStripButton).Tag, FrmMuster)
             Panel = CType(Frm.PanMain.Parent, Panel)
 
-            If Not Frm Is Panel.Controls(0) Then
+            If Not Frm.PanMain Is Panel.Controls(0) Then
                 Dim FlgEreignisseAusgefuehrt As Boolean = False
 
                 ' Controls(0) is the front panel of this half. The clicked window is brought to
@@ -496,11 +496,11 @@ Public Class ClassUcDockManager
         ' two parts. Otherwise this returns False before anything is changed.
         For Index = 0 To 2
             Fenster = Reg.GetValue("ToolboxWindow" & Index.ToString, "")
-            If Fenster = "" Then Return False
+            If Fenster = "" Then Reg.close() : Return False
 
             Dock(Index) = Fenster.Split(" ")
 
-            If Dock(Index).GetLength(0) <> 2 Then Return False
+            If Dock(Index).GetLength(0) <> 2 Then Reg.close() : Return False
         Next
 
         ' Clearing happens only after all three entries have parsed, so a rejected layout leaves
@@ -585,7 +585,7 @@ Public Class ClassUcDockManager
             With Reg.GetValue("MainWindowRect", New Rectangle(-1, -1, -1, -1))
                 If .Width > 0 Then
                     Monitor = Screen.FromControl(FHauptform).WorkingArea
-                    If (.X < Monitor.Right) Or (.Y < Monitor.Bottom) Then
+                    If (.X < Monitor.Right) And (.Y < Monitor.Bottom) Then
                         FHauptform.Location = New Point(.X, .Y)
                         FHauptform.Size = New Size(.Width, .Height)
                     End If
@@ -636,9 +636,9 @@ Public Class ClassUcDockManager
         Protected Overrides Sub OnRenderToolStripBackground(ByVal e As System.Windows.Forms.ToolStripRenderEventArgs)
             MyBase.OnRenderToolStripBackground(e)
 
-            e.Graphics.FillRectangle(New SolidBrush(SystemColors.ControlLight), e.AffectedBounds)
+            e.Graphics.FillRectangle(SystemBrushes.ControlLight, e.AffectedBounds)
 
-            e.Graphics.DrawLine(New Pen(SystemColors.ControlDark), e.AffectedBounds.Width - 1, 0, e.AffectedBounds.Width - 1, e.AffectedBounds.Height - 1)
+            e.Graphics.DrawLine(SystemPens.ControlDark, e.AffectedBounds.Width - 1, 0, e.AffectedBounds.Width - 1, e.AffectedBounds.Height - 1)
 
         End Sub
 
@@ -655,10 +655,10 @@ Public Class ClassUcDockManager
             ' Only ToolStripButtons are expected on this strip.
             If CType(e.Item, ToolStripButton).Selected Then
                 e.Item.BackColor = SystemColors.ControlLightLight
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.ControlLightLight), e.Item.Bounds)
+                e.Graphics.FillRectangle(SystemBrushes.ControlLightLight, e.Item.Bounds)
             End If
 
-            e.Graphics.DrawLines(New Pen(SystemColors.ControlDark), Points)
+            e.Graphics.DrawLines(SystemPens.ControlDark, Points)
         End Sub
 
     End Class
