@@ -72,6 +72,7 @@ Public Class FADwinBootloader
         Const ProcSymbole As String = " 1234567890ABCDE"
         For Each EI In FProject.ClassProjektEintrag.ProjektEintraege
             If Not EI.LVI.Selected Then Continue For
+            Dim EFneu As Boolean = False
             If EI.EditorFenster IsNot Nothing Then
                 'projekt schon geladen
                 If EI.EditorFenster.DateiInfo.DateiTyp = ClassDateiInfo.eDateityp.LIB Then Continue For
@@ -83,6 +84,7 @@ Public Class FADwinBootloader
                 If IO.Path.GetExtension(Datei).ToUpper <> ".BAS" Then Continue For
                 If FileExists(Datei) = False Then Continue For
                 EF = New FEditorFenster(False)
+                EFneu = True
                 EF.Datei_Laden(Datei, True, True)
                 'falls eine Datei vom Typ Lib dabei ist
                 If EF.DateiInfo.DateiTyp = ClassDateiInfo.eDateityp.LIB Then
@@ -91,13 +93,18 @@ Public Class FADwinBootloader
                 End If
             End If
             Dim PN As Integer = EF.DateiInfo.Processnumber
+            Dim Basis As String = EF.DateiInfo.DateiNameMitPfad()
+            If EFneu Then
+                EF.Close()
+                EF.Dispose()
+            End If
             ' Only rows 1 to 10 exist for processes, because row 0 holds the loader.
             If PN > 10 Then Continue For
             ' Builds the compiled-file extension from the processor and the process number. The
             ' process number indexes ProcSymbole, so process 3 gives "3" and process 10 gives "0".
             ' Processor 121 uses "C1" instead of its hex value, so process 10 becomes ".TC10".
             Dim Zusatz As String = ".T" & If(FCompilerOptions.intProcessor = 121, "C1", Hex(FCompilerOptions.intProcessor)) & ProcSymbole(PN)
-            Dim ProcessDatei = IO.Path.ChangeExtension(EF.DateiInfo.DateiNameMitPfad(), Zusatz)
+            Dim ProcessDatei = IO.Path.ChangeExtension(Basis, Zusatz)
             If FileExists(ProcessDatei) = False Then
                 Fehlermeldung(eFehlermeldung.Datei_nicht_gefunden, ProcessDatei)
                 ' The first missing compiled file stops the loop. Entries already filled in stay
@@ -246,6 +253,7 @@ Public Class FADwinBootloader
 
         Try
             If amEndeBooten Then
+                amEndeBooten = False
                 If ADwin.ADwinDevice.Processes(14).Info.Status <> 0 Then
                     Dim BootKommando As String = ""
                     Try
