@@ -59,6 +59,8 @@ Public Class FBeschreibung
         For Each Eintrag As ClassStruktur.ClassStrukturEintrag In Ls
             If Eintrag.InfoTexte IsNot Nothing Then
                 ZeilenAnzahl = Eintrag.InfoTexte.AnzahlZeilen
+            Else
+                ZeilenAnzahl = 0
             End If
             Typ = Eintrag.EintragTyp
             If Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub Or Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Function Then
