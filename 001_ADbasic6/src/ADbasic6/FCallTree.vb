@@ -192,12 +192,14 @@ Public Class FCallTree
             Dim Level As Integer
             If Not Integer.TryParse(Felder(5), Level) Then Continue For
             Dim CodeSize As Integer = -1
-            Integer.TryParse(Felder(6), CodeSize)
+            If Felder.GetLength(0) > 6 Then Integer.TryParse(Felder(6), CodeSize)
             '#### Quelldatei
             If Felder.GetLength(0) >= 9 Then
                 Dim i As Integer
                 If Integer.TryParse(Felder(7), i) Then
                     QuellZeilennummer = i
+                Else
+                    QuellZeilennummer = -1
                 End If
                 QuellDatei = Felder(8)
             Else
@@ -614,13 +616,16 @@ mweiter:
             Dim B As New Bitmap(W, H)
             Dim G As Graphics = Graphics.FromImage(B)
             IL2.Draw(G, 2, 0, i)
+            G.Dispose()
             IL.Images.Add(B)
             B = New Bitmap(W, H)
             G = Graphics.FromImage(B)
             G.FillRectangle(Brush, 0, 0, W, H)
             IL2.Draw(G, 2, 0, i)
+            G.Dispose()
             IL.Images.Add(B)
         Next
+        Brush.Dispose()
     End Sub
 
     Private Sub TSBLowInit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSBLibs.Click, TSBLowInit.Click, TSBInit.Click, TSBEvent.Click, TSBFinish.Click
