@@ -161,7 +161,7 @@ Public Class FCompiler
                                 Select Case xWert
                                     Case "Timer".ToUpper()
                                         opt.EventSource = "/ET "
-                                    Case "Event".ToUpper()
+                                    Case "Event".ToUpper(), "Extern".ToUpper()
                                         opt.EventSource = "/EE "
                                     Case "None".ToUpper()
                                         opt.EventSource = "/EN "
@@ -528,8 +528,8 @@ Public Class FCompiler
     End Sub
 
     ''' <summary>
-    ''' Overwrites the file in ISO-8859-1. Any exception returns False, and the caller then aborts
-    ''' the build.
+    ''' Overwrites the file in ISO-8859-1. Any exception is reported and returns False, and the
+    ''' caller then aborts the build.
     ''' </summary>
     Private Function Makedatei_anlegen(ByVal Datei As String, ByVal Text As String) As Boolean
         Dim erg As Boolean = False
@@ -542,6 +542,7 @@ Public Class FCompiler
                 sw.Close()
             End Try
         Catch ex As Exception
+            Fehlermeldung(ex, Me)
         End Try
 
         Return erg
@@ -578,7 +579,7 @@ Public Class FCompiler
     ''' <param name="CompilerText">Erhält den Text (Fehler) vom Compiler</param>
     Friend Function ADbasic_Comiler_aufrufen(ByVal EF As FEditorFenster, ByRef CompilerText As List(Of String), ByVal AuchOhneLizens As Boolean, ByVal TypErstellung As FHauptform.eTypErstellung, ByVal Ausgabedateiname As String, Optional ByVal ADwinCLib As Boolean = False) As Boolean
         Dim param As New cCompiler_Aufrufen_Parameter
-        Dim P As New Process
+        Using P As New Process
 
 
         With param
@@ -677,6 +678,7 @@ Public Class FCompiler
         End If
 
         Return DialogResult = Windows.Forms.DialogResult.OK
+        End Using
     End Function
 
     Private stdErrBuilder As List(Of String)
@@ -729,6 +731,7 @@ Public Class FCompiler
         Dim DialogResult As System.Windows.Forms.DialogResult = Me.ShowDialog()
 
         ' Error output is appended after the standard output lines the worker collected.
+        P.WaitForExit()
         For Each Line As String In stdErrBuilder
             CompilerText.Add(Line)
         Next
@@ -788,15 +791,15 @@ Public Class FCompiler
                 If Result <> vbNullString Then
                     ' A line with a '%' after its first character is a progress report. The text
                     ' before the first '%' must parse as an integer, e.g. "45% done" reports 45. A
-                    ' line that fails to parse is dropped, and a line starting with '%' is kept as
-                    ' compiler text.
+                    ' line that fails to parse and a line starting with '%' are kept as compiler
+                    ' text.
                     Prozent = Result.IndexOf("%")
                     If Prozent > 0 Then
                         Try
-                            Result = Result.Substring(0, Prozent)
-                            BackgroundWorker.ReportProgress(Integer.Parse(Result))
+                            BackgroundWorker.ReportProgress(Integer.Parse(Result.Substring(0, Prozent)))
                             Application.DoEvents()
                         Catch ex As Exception
+                            Param.CompilerText.Add(Result)
                         End Try
                     Else
                         Param.CompilerText.Add(Result)
@@ -807,8 +810,8 @@ Public Class FCompiler
 
             'solange lesen bis keine zeile mehr da ist
             Result = Param.P.StandardOutput.ReadLine
-            Do Until Result = vbNullString
-                If Result.IndexOf("%") < 0 Then
+            Do Until Result Is Nothing
+                If Result <> "" AndAlso Result.IndexOf("%") < 0 Then
                     Param.CompilerText.Add(Result)
                 End If
                 Result = Param.P.StandardOutput.ReadLine
@@ -889,6 +892,7 @@ Public Class FCompiler
         ' Closing while the compiler runs also cancels the worker, which kills the process.
         If BackgroundWorker.IsBusy Then
             BackgroundWorker.CancelAsync()
+            e.Cancel = True
         End If
     End Sub
 
