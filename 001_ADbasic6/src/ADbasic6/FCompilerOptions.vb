@@ -360,7 +360,7 @@ Public Class FCompilerOptions
 
             If Not (RegKey Is Nothing) Then
                 ' Werte aus Basisverzeichnis
-                blnAutostart = (CType(RegKey.GetValue("Autostart", blnAutostart), Boolean) = False)
+                blnAutostart = (CType(RegKey.GetValue("Autostart", If(blnAutostart, 0, 1)), Boolean) = False)
                 RegKey.Close()
             End If
 
@@ -368,7 +368,7 @@ Public Class FCompilerOptions
 
             If Not (RegKey Is Nothing) Then
                 ' Werte aus Basisverzeichnis
-                blnLoadStandard = (CType(RegKey.GetValue("Bootmode", blnLoadStandard), Boolean) = False)
+                blnLoadStandard = (CType(RegKey.GetValue("Bootmode", If(blnLoadStandard, 0, 1)), Boolean) = False)
                 blnRemember = (CType(RegKey.GetValue("Remember_devicno", blnRemember), Boolean))
                 blnDebugMode = (CType(RegKey.GetValue("Save_Compil", blnDebugMode), Boolean))
                 blnTimingAnalyser = (CType(RegKey.GetValue("TimingAnalyser", blnTimingAnalyser), Boolean))
@@ -389,6 +389,7 @@ Public Class FCompilerOptions
             ' Stored as a string. Loading converts it back with CType.
             RegKey.SetValue("IBOARDSIZE", intSpeicher.ToString)
             RegKey.SetValue("Prozessor", GetProcessorIndex(intProcessor))
+            RegKey.Close()
         End If
 
         RegKey = Registry.CurrentUser.CreateSubKey("Software\Pelrolin Meßtechnik GmbH\ADwin\Addressen")
@@ -401,11 +402,13 @@ Public Class FCompilerOptions
                 ' number. Loading relies on this pair.
                 RegKey.SetValue("Linkaddresse", If(blnDoNotUseDevice, 0, CInt(shtDeviceNo)))
             End If
+            RegKey.Close()
         End If
 
         RegKey = Registry.CurrentUser.CreateSubKey("Software\Pelrolin Meßtechnik GmbH\ADwin\Autostart")
         If Not (RegKey Is Nothing) Then
             RegKey.SetValue("Autostart", If(blnAutostart = True, 0, 1))
+            RegKey.Close()
         End If
 
         RegKey = Registry.CurrentUser.CreateSubKey("Software\Pelrolin Meßtechnik GmbH\ADwin\Option")
@@ -415,6 +418,7 @@ Public Class FCompilerOptions
             RegKey.SetValue("Save_Compil", If(blnDebugMode = True, 1, 0))
             RegKey.SetValue("TimingAnalyser", If(blnTimingAnalyser = True, 1, 0))
             RegKey.SetValue("StackTest", If(blnStackTest = True, 1, 0))
+            RegKey.Close()
         End If
     End Sub
 
