@@ -194,13 +194,19 @@ Public Class FEditorFenster
       If FrageDialog(eFrage.ADbasic4_als_ADbasic5_Speichern, "") = DialogResult.Cancel Then Return False
       DateiTyp = ClassDateiInfo.eDateityp.BAS
     End If
-    ' The watcher is switched off so that our own write does not trigger the reload question. On
-    ' failure it is switched on here; on success Infos_Setzen switches it on.
+    ' The watcher is switched off so that our own write does not trigger the reload question. It
+    ' is switched on again afterwards: by Infos_Setzen when the modified flag is reset, directly
+    ' after a copy to another file. A copy over the window's own file (the scan's INC swap) leaves
+    ' it off until the scan has put the file back.
     Filewatcher_Ausschalten()
     If DateiInfo.Datei_SpeichernAls(Dateiname, DateiTyp, Modified_zuruecksetzen) Then
       ' Alles wurde gespeichert, also kann die Anzeige wieder updated werden
 
-      If Modified_zuruecksetzen Then Infos_Setzen(Dateiname)
+      If Modified_zuruecksetzen Then
+        Infos_Setzen(Dateiname)
+      ElseIf Not String.Equals(Dateiname, DateiInfo.DateiNameMitPfad(), StringComparison.OrdinalIgnoreCase) Then
+        Filewatcher_einstellen()
+      End If
     Else
       Filewatcher_einstellen()
       Return False
@@ -313,6 +319,7 @@ Public Class FEditorFenster
 
       Dim sWriter As StreamWriter
       sWriter = New StreamWriter(Datei)
+      Try
 
       ' The header declares code page 1252 and one fallback character per Unicode escape, to match
       ' the escapes written below.
@@ -333,7 +340,9 @@ Public Class FEditorFenster
         Z += 1
       Loop
 
-      sWriter.Close()
+      Finally
+        sWriter.Close()
+      End Try
     Finally
       Parser.BenutzeCustomDraw = True
     End Try

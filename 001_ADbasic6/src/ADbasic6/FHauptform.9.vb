@@ -638,8 +638,11 @@ Partial Public Class FHauptform
             End Try
         Finally
             ' Queued deletions of temporary copies and the INC restores run here last, after the
-            ' usage has been computed.
+            ' usage has been computed. The restored INC windows watch their files again.
             Operationen.Ausfuehren()
+            For Each Fenster As FEditorFenster In Me.MdiChildren
+                If Fenster.Visible AndAlso Fenster.DateiInfo.DateiTyp = ClassDateiInfo.eDateityp.INC AndAlso Fenster.SyntaxEdit.Modified Then Fenster.Filewatcher_einstellen()
+            Next
         End Try
     End Sub
 
