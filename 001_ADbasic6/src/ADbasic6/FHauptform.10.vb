@@ -25,6 +25,7 @@ Partial Public Class FHauptform
 		Dim ProcessNamen() As Char = " 1234567890ABCDE".ToCharArray()
 		Dim RueckGabe As Boolean = True
 		Dim Zieldatei As String = ""
+		Dim BuildGestartet As Boolean = False
 
 		Const Save_Success As Boolean = True
 
@@ -96,8 +97,9 @@ Partial Public Class FHauptform
 			EF.Parser.Unmark_All()
 
 			' Pre-build runs only when the output is cleared and the file belongs to the project.
-			' The Finally runs the matching post-build under the same test, and a failed
-			' post-build turns the result False. CreateCallTreeInfoFile has neither step.
+			' The Finally runs the matching post-build under the same test once the pre-build has
+			' passed, and a failed post-build turns the result False. CreateCallTreeInfoFile has
+			' neither step.
 			If OutputLoeschen Then
 				CompilerOutput_Loeschen()
 				If FProject.IstDieDateiImProjekt(Editor.DateiInfo.DateiNameMitPfad()) Then
@@ -120,6 +122,8 @@ Partial Public Class FHauptform
 					End Select
 				End If
 			End If
+
+			BuildGestartet = True
 
 			Select Case TypErstellung
 				Case eTypErstellung.CreateCallTreeInfoFile
@@ -194,7 +198,7 @@ Partial Public Class FHauptform
 
 		Finally
 
-			If OutputLoeschen AndAlso Editor IsNot Nothing Then
+			If BuildGestartet AndAlso OutputLoeschen AndAlso Editor IsNot Nothing Then
 				If FProject.IstDieDateiImProjekt(Editor.DateiInfo.DateiNameMitPfad()) Then
 					Select Case TypErstellung
 						Case eTypErstellung.Compile
@@ -421,7 +425,9 @@ Fertig:
 			.Header.FontColor = Color.Black
 
 			' The footer path is shortened to a width of 600, measured in the print font.
-			Datei = PathShorten(Datei, 600, New Font(EF.SyntaxEdit.Font.FontFamily, CInt(FSettings.CobFontsize.Text), EF.SyntaxEdit.Font.Style))
+			Using DruckFont As New Font(EF.SyntaxEdit.Font.FontFamily, CInt(FSettings.CobFontsize.Text), EF.SyntaxEdit.Font.Style)
+				Datei = PathShorten(Datei, 600, DruckFont)
+			End Using
 
 			.Footer.LeftText = Datei
 
