@@ -452,6 +452,8 @@ Partial Public Class FHauptform
             ActionBuildCompile.Enabled = False
             ActionBuildMakeBin.Enabled = False
             ActionBuildMakeLib.Enabled = False
+            Me.ActionCreateCalltreeFile.Enabled = False
+            Me.ActionShowCalltree.Enabled = False
             ActionStart.Enabled = False
             ActionStopp.Enabled = False
         End If
