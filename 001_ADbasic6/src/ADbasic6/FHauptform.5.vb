@@ -300,8 +300,8 @@ Partial Public Class FHauptform
                 Else
                     'Hier nicht prüfen, ob Prozeß schon geladen ist oder nicht
                     clADwinTimer.ADwinDevice.Processes.Load(Datei, 1)
-                    ' The timestamp shown is the file's last access time.
-                    UcAusgaben.OutputFenster.NeueZeile("Load '" & Datei & "'        ( " & File.GetLastAccessTime(Datei).ToString & " )", False, True)
+                    ' The timestamp shown is the file's last write time.
+                    UcAusgaben.OutputFenster.NeueZeile("Load '" & Datei & "'        ( " & File.GetLastWriteTime(Datei).ToString & " )", False, True)
                     Anzahl += 1
                     ' With autostart, each process starts right after its own load, before the
                     ' next file is handled.
@@ -402,7 +402,7 @@ Partial Public Class FHauptform
 
         Geaenderte_Includes_Speichern() 'Speichern aller geänderten Include-Dateien
 
-        Geaenderte_BAS_Projektdateien_Speichern() 'Zunächst werden alle Fenster gespeichert, die dann bereits geladen werden können.
+        If Not Geaenderte_BAS_Projektdateien_Speichern() Then Exit Sub 'Zunächst werden alle Fenster gespeichert, die dann bereits geladen werden können.
 
         Geaendertes_Projekt_Speichern() 'erst nach den Fenstern, die eventuellen Error-Ausgaben überschreiben könnten.
 
