@@ -281,14 +281,19 @@ Partial Public Class FHauptform
 #Region "Load"
 
     Private Sub FHauptform_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Unsichtbar_Starten = True Then Me.Visible = False
+        ' Visible alone does not keep the form from being shown after Load, so a hidden start
+        ' also makes it transparent.
+        If Unsichtbar_Starten = True Then
+            Me.Visible = False
+            Me.Opacity = 0
+        End If
 
         IPC_Help = New cIPC(Me)
         If My.Application.CommandLineArgs.Count > 0 Then
             For i As Integer = 0 To My.Application.CommandLineArgs.Count - 1
                 If My.Application.CommandLineArgs.Item(i).ToUpper = "/MAKEHELP" Then
                     ' A trailing "/MAKEHELP" with no file after it still closes the form without
-                    ' generating anything. Any exception while generating is swallowed, and the
+                    ' generating anything. Any exception while generating is reported, and the
                     ' form closes anyway.
                     If i < My.Application.CommandLineArgs.Count - 1 Then
                         Try
@@ -298,7 +303,7 @@ Partial Public Class FHauptform
                                 MessageBox.Show("Datei nicht vorhanden!" & vbNewLine & My.Application.CommandLineArgs.Item(i + 1), "Fehler", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End If
                         Catch ex As Exception
-
+                            Fehlermeldung(ex, Me)
                         End Try
 
                     End If
@@ -518,6 +523,7 @@ Partial Public Class FHauptform
             'If Unsichtbar_Starten = True Then Fenster sichtbar machen (ist die Datei nicht vorhanden)
             If Unsichtbar_Starten = True Then
                 Unsichtbar_Starten = False
+                Me.Opacity = 1
                 Me.Visible = True
                 Me.WindowState = FormWindowState.Maximized
                 Me.ShowInTaskbar = True
