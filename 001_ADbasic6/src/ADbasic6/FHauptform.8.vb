@@ -489,7 +489,6 @@ a:
                 If se IsNot Nothing AndAlso Not se.Disposing AndAlso se.Visible Then
                 Else
                     recentActivatedMdis.Remove(se)
-                    se.Dispose()
                 End If
             Next
             Dim ret As Form = fMdiSwitcher.ShowMe(recentActivatedMdis, Me)
