@@ -132,7 +132,9 @@ Partial Public Class FHauptform
 
     Public Sub New()
         ' Dieser Aufruf ist für den Designer erforderlich.
-        DPIFaktor = Me.CreateGraphics.DpiX / 96
+        Using g As System.Drawing.Graphics = Me.CreateGraphics
+            DPIFaktor = g.DpiX / 96
+        End Using
         FormCallTree = New FCallTree()
         InitializeComponent()
         Groessen_an_DPIFaktor_anpassen()
@@ -233,7 +235,7 @@ Partial Public Class FHauptform
                 ' case-insensitive through ToUpper.
                 If Originaldateiname <> "" Then
                     Dim Index As Integer = sLine.ToUpper.IndexOf(ADBasicBasDatei.ToUpper)
-                    If Index > 0 Then
+                    If Index >= 0 Then
                         sLine = sLine.Remove(Index, ADBasicBasDatei.Length)
                         sLine = sLine.Insert(Index, Originaldateiname)
                     End If
@@ -347,7 +349,7 @@ Partial Public Class FHauptform
                             Case FDateiGeaendertDialog.eReturnwert.Laden
                                 Fenster.DateiInfo.Datei_Laden(Fenster.DateiInfo.DateiNameMitPfad, False)
                             Case FDateiGeaendertDialog.eReturnwert.Speichern
-                                Speichern(Fenster)
+                                If Not Speichern(Fenster) Then Geaenderte_BAS_Projektdateien_Speichern = False
                             Case FDateiGeaendertDialog.eReturnwert.Abbrechen
                                 Geaenderte_BAS_Projektdateien_Speichern = False
                         End Select
@@ -508,6 +510,7 @@ Partial Public Class FHauptform
 
         ' Include Dateien vom Benutzer abfragen und zwischen Speichern
         If Geaenderte_Inc_Dateien_Fuers_Scannen_zwischenSpeichern(Operationen) = False Then
+            Operationen.Ausfuehren()
             Exit Sub
         End If
 
