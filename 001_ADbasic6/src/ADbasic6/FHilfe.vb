@@ -57,6 +57,7 @@ Partial Public Class FHilfe
         ' The index is only reloaded when the file name differs from the one last loaded; the same
         ' name returns True at once.
         If Aktuelle_Hilfedatei <> Hilfedatei Then
+            RemoveHandler UcBrowser1.Navigating, AddressOf WB_Navigating
             AddHandler UcBrowser1.Navigating, AddressOf WB_Navigating
             Aktuelle_Hilfedatei = Hilfedatei
             Me.Text = "ADbasic help [" & Hilfedatei & "]"
