@@ -113,6 +113,7 @@ Public Class FStackTestAnalysis
             Dim AdWinGeraet As ADwinSystem = FHauptform.clADwinTimer.ADwinDevice
             For i = 1 To 10
                 LInfo(i - 1).UsedStackSize = ""
+                LInfo(i - 1).BMP = New Bitmap(16, 16)
             Next
             BS.ResetBindings(False)
 
@@ -125,6 +126,7 @@ Public Class FStackTestAnalysis
                 If pI.Status <> ProcessStatus.Undefined Then
                     If pI.TriggerSource = ProcessTriggerSource.Software Then
                         StackTest_Process(i)
+                        If Abbruch Then Exit Sub
                     End If
                 Else
                     LInfo(i - 1).UsedStackSize = "Process not loaded"
@@ -137,6 +139,7 @@ Public Class FStackTestAnalysis
                 If pI.Status <> ProcessStatus.Undefined Then
                     If pI.TriggerSource = ProcessTriggerSource.External Then
                         StackTest_Process(i)
+                        If Abbruch Then Exit Sub
                     End If
                 End If
             Next
