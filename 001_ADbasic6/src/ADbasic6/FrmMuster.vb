@@ -22,11 +22,13 @@ Public Class FrmMuster
       e.Graphics.DrawIcon(Me.Icon, New Rectangle(4, 4, 16, 16))
       p = 16
     End If
-    e.Graphics.DrawString(Me.Text, New Font(Me.Font, FontStyle.Bold), Brushes.Black, (p + 6), 6)
-    ' The description starts 10 px after the measured bold title. With the icon shown and a 50 px
-    ' title, it lands at x = 16 + 50 + 10 = 76.
-    p += CInt(e.Graphics.MeasureString(Me.Text, New Font(Me.Font, FontStyle.Bold)).Width())
-    e.Graphics.DrawString(Beschreibung, New Font(Me.Font, FontStyle.Regular), Brushes.Black, (p + 10), 6)
+    Using fntFett As New Font(Me.Font, FontStyle.Bold), fntNormal As New Font(Me.Font, FontStyle.Regular)
+      e.Graphics.DrawString(Me.Text, fntFett, Brushes.Black, (p + 6), 6)
+      ' The description starts 10 px after the measured bold title. With the icon shown and a 50 px
+      ' title, it lands at x = 16 + 50 + 10 = 76.
+      p += CInt(e.Graphics.MeasureString(Me.Text, fntFett).Width())
+      e.Graphics.DrawString(Beschreibung, fntNormal, Brushes.Black, (p + 10), 6)
+    End Using
   End Sub
 
   ''' <summary>
