@@ -80,7 +80,7 @@ Module ModulGlobal
         Try
             ' Values are upper-cased. Windows paths ignore case, so FileExists is unaffected.
             TiCoBasicCompilerExe = CStr(RegKey.GetValue("TiCoBasicDebug", "")).ToUpper
-            If FileExists(Application.StartupPath + "\ADbasicCompiler.exe") Then ADbasicCompilerExe = Application.StartupPath + "\TiCoBasicCompiler.exe"
+            If FileExists(Application.StartupPath + "\TiCoBasicCompiler.exe") Then TiCoBasicCompilerExe = Application.StartupPath + "\TiCoBasicCompiler.exe"
             If TiCoBasicCompilerExe = "" Then
                 TiCoBasicCompilerExe = CStr(RegKey.GetValue("TiCoBasic", "")).ToUpper
                 ' When the registry value is missing, GetDirectoryName("") throws, and the Catch
@@ -739,6 +739,7 @@ Module ModulGlobal
                         RPFAd.Close()
                     End If
                 Next
+                RegKey.Close()
             End If
         Next
 
