@@ -63,8 +63,9 @@ Public Class ClassInfoTexte
     End Sub
 
     Public Sub New(ByVal Text As String)
-        ' CChar keeps only the CR, so every piece after the first still begins with the LF.
-        Dim str = Text.Split(CChar(vbCrLf))
+        ' Lines end with CR-LF or, as in the built-in descriptions, with a lone CR; neither is left
+        ' in the pieces.
+        Dim str = Text.Split(New String() {vbCrLf, vbCr}, StringSplitOptions.None)
         For Each z In str
             Texte.Add(z)
         Next
@@ -139,7 +140,7 @@ Public Class ClassInfoTexte
             For i = 1 To Texte.Count - 1
                 zeileText = Texte(i).Trim
                 If zeileText.StartsWith("+") Then
-                    zeileText = Texte(i).Substring(1)
+                    zeileText = zeileText.Substring(1)
                 End If
                 s = s & "<br>" & zeileText
 
@@ -246,7 +247,7 @@ Public Class ToolSTripTextBoxEx
         MyBase.OnEnter(e)
     End Sub
     Protected Overrides Function ProcessCmdKey(ByRef m As System.Windows.Forms.Message, keyData As System.Windows.Forms.Keys) As Boolean
-        MyBase.ProcessCmdKey(m, keyData)
+        Dim Ergebnis As Boolean = MyBase.ProcessCmdKey(m, keyData)
         ESC_Gedrueckt = keyData = Keys.Escape
         Try
             If keyData = Keys.Escape Then
@@ -257,7 +258,7 @@ Public Class ToolSTripTextBoxEx
         Catch ex As Exception
 
         End Try
-
+        Return Ergebnis
     End Function
 
 End Class
