@@ -59,9 +59,10 @@ Public Class UCFindDocumentsOfProject
         Dim MatchCase As Boolean = (Options And TextSource.SearchOptions.MatchCase) > 0
         Dim MatchWholeWordOnly As Boolean = (Options And TextSource.SearchOptions.MatchWholeWorld) > 0
 
-        ' Whole-word matching wraps the pattern in \b. An invalid pattern is reported below and
-        ' returns False, which cancels the search for all remaining files.
-        Dim Pattern As String = If(MatchWholeWordOnly, "\b" & Text & "\b", Text)
+        ' Whole-word matching wraps the whole pattern, alternatives included, in \b. An invalid
+        ' pattern is reported below and returns False, which cancels the search for all remaining
+        ' files.
+        Dim Pattern As String = If(MatchWholeWordOnly, "\b(?:" & Text & ")\b", Text)
         Dim Regx As Regex
         Try
             Regx = New Regex(Pattern, If(MatchCase, RegexOptions.None, RegexOptions.IgnoreCase))
@@ -161,6 +162,10 @@ Public Class UCFindDocumentsOfProject
                 End If
                 If (Options And TextSource.SearchOptions.RegularExpression) > 0 Then
                     If Not Suche_Mit_Regex(Text, F, Options) Then
+                        If neu_geladen Then
+                            F.Filewatcher_Zerstoeren()
+                            F.Dispose()
+                        End If
                         Exit Sub
                     End If
                 Else
