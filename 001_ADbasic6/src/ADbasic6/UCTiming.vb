@@ -98,9 +98,9 @@ Public Class UCTiming
                     Try
                         ISize = ADwinDaten.TimingDaten(id * 15 + 2)
                         ' Reinterprets the first four bytes of the Long as a Single. Rounding to
-                        ' one decimal turns 12.34 into 123.9, then 124, then 12.4.
+                        ' one decimal turns 12.34 into 123.4, then 123, then 12.3.
                         Diff = BitConverter.ToSingle(BitConverter.GetBytes(ISize), 0)
-                        Diff = (Diff * 10) + 0.5
+                        Diff = (Diff * 10)
                         Diff = CInt(Diff) / 10
                     Catch ex As Exception
 
