@@ -23,6 +23,7 @@ Public Class cBackroundIconRead
 			Dim I As Icon = Icon.ExtractAssociatedIcon(A.Pfad)
 			If I IsNot Nothing Then
 				A.Img = I.ToBitmap
+				I.Dispose()
 			End If
 
 		Catch ex As Exception
