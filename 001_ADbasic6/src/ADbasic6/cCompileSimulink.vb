@@ -298,7 +298,7 @@ Public Class cCompileSimulink
             ' by one built from the patched source.
             Dim Files_demo() As String = System.IO.Directory.GetFiles(MODEL_CODE_DIR, "*.c")
 
-            patchModelFile(MODEL_NAME, MODEL_CODE_DIR)
+            If patchModelFile(MODEL_NAME, MODEL_CODE_DIR) <> 0 Then Return False
 
 
             ' make the object files 
@@ -359,7 +359,7 @@ Public Class cCompileSimulink
                     MsgBox("Error creating " + Name & ".TC1x" + vbCrLf & indent + ex.Message, MsgBoxStyle.Critical)
             End Select
 
-            Return True
+            Return False
         End Try
         Return True
     End Function
