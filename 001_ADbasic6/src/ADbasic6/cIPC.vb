@@ -24,6 +24,7 @@ Namespace ADbasic6
 				' This control is created only to check that Internet Explorer is available; the
 				' viewer is not started without it.
 				WebNavigator = New System.Windows.Forms.WebBrowser
+				WebNavigator.Dispose()
 			Catch ex As Exception
 				Fehlermeldung(eFehlermeldung.Kein_InternetExplorer, "")
 				Exit Sub
