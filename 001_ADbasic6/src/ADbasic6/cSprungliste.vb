@@ -47,9 +47,9 @@ Public Class cSprungliste
   Public Sub ADD(ByVal Datei As String, ByVal Pfad As String, ByVal DateiMitPfad As String, ByVal Position As Point, ByVal Fenster As FEditorFenster)
     If Pos > -1 Then
       Dim LastSprung As cSprungquelle = Liste(Pos)
-      ' Fenster Is Fenster also holds when both are Nothing, so two jumps from outside the editor
-      ' to the same line count as one.
-      If LastSprung.Fenster Is Fenster And LastSprung.Position.Y = Position.Y Then Return 'wenn zur selben Zeile gesprungen wird...
+      ' The window comparison applies only to jumps inside the editor; jumps from outside the
+      ' editor are compared by file below.
+      If Fenster IsNot Nothing AndAlso LastSprung.Fenster Is Fenster And LastSprung.Position.Y = Position.Y Then Return 'wenn zur selben Zeile gesprungen wird...
       If DateiMitPfad <> "" Then
         If LastSprung.DateiMitPfad = DateiMitPfad And LastSprung.Position.Y = Position.Y Then Exit Sub 'wenn zur selben Zeile in der selben Datei gesprungen wird.
       End If

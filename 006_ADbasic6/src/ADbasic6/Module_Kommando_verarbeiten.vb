@@ -245,9 +245,9 @@ Public Class cSprungliste
         'Prüfen, ob der neue Wert identisch zur letzten Position ist?
         If Pos > -1 Then
             With Liste(Pos)
-                ' An entry on the same line of the same window counts as the current one, whatever
-                ' the column, and is not added.
-                If .Fenster Is Fenster And .Position.Y = Position.Y Then 'bis auf die Spalte gleich
+                ' An entry on the same line of the same window, or of the same file for jumps from
+                ' outside the editor, counts as the current one, whatever the column, and is not added.
+                If Fenster IsNot Nothing AndAlso .Fenster Is Fenster And .Position.Y = Position.Y Then 'bis auf die Spalte gleich
                     Exit Sub
                 ElseIf DateiMitPfad <> "" AndAlso (.DateiMitPfad = DateiMitPfad) And .Position.Y = Position.Y Then 'bis auf die Spalte gleich
                     Exit Sub
