@@ -32,7 +32,9 @@ Public Class fMdiSwitcher
 
         me_.ShowDialog(parent)
 
-        Return lastActivatedMdis(me_.ListBox_LastActivatedMdis.SelectedIndex)
+        Dim auswahl As Form = lastActivatedMdis(me_.ListBox_LastActivatedMdis.SelectedIndex)
+        me_.Dispose()
+        Return auswahl
     End Function
 
     Protected Overrides Sub OnKeyUp(ByVal e As System.Windows.Forms.KeyEventArgs)
