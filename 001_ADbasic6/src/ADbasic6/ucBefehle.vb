@@ -53,7 +53,6 @@ Public Class ucBefehle
 
         Dim Seite As String = Seite_Extrahieren(e.Url)
         If Pinbelegung(e.Url) Then
-            Pinbelegung(e.Url)
             e.Cancel = True
             Exit Sub
         End If
@@ -104,6 +103,9 @@ Public Class ucBefehle
             Ending = "eng.htm"
         End If
         ' Clearing first lets Init run again without duplicating tabs or entries.
+        For i As Integer = TC.TabPages.Count - 1 To 0 Step -1
+            TC.TabPages(i).Dispose()
+        Next
         TC.TabPages.Clear()
         Eintraege.Clear()
 
