@@ -207,14 +207,15 @@ Public Class ucBrowser
 
 
     ''' <summary>
-    ''' Closing an unselected tab only detaches its browser. Otherwise the tab to the right is
-    ''' selected next, or the one to the left if it was last.
+    ''' Closing an unselected tab only detaches and disposes its browser. Otherwise the tab to the
+    ''' right is selected next, or the one to the left if it was last.
     ''' </summary>
     Public Sub doClose(ByVal sender As ClassBrowserButton)
         If Not sender.Checked Then
             ' The browser is taken out of the panel before its button leaves the strip, so its
             ' page no longer shows.
             sender.Webbrowser.Parent = Nothing
+            sender.Webbrowser.Dispose()
             Me.TSBrowser.Items.Remove(sender)
 
 
@@ -246,6 +247,7 @@ Public Class ucBrowser
                 End If
 
                 sender.Webbrowser.Parent = Nothing
+                sender.Webbrowser.Dispose()
                 Me.TSBrowser.Items.Remove(sender)
                 Me.doCheck(TSB)
                 Exit Sub

@@ -189,6 +189,7 @@ Public Class ucBrowser
     Public Sub doClose(ByVal sender As ClassBrowserButton)
         If sender.Checked = False Then
             sender.Webbrowser.Parent = Nothing
+            sender.Webbrowser.Dispose()
             TSBrowser.Items.Remove(sender)
             Dim It As ClassBrowserButton
             For Each It In TSBrowser.Items
@@ -206,14 +207,15 @@ Public Class ucBrowser
                 Else
                     If It Is sender Then
                         Dim ItLeft As ClassBrowserButton
-                        ' The check passes to the right neighbour, or to the left one if the
-                        ' closed tab is last, before the tab is removed.
-                        If I + 1 < TSBrowser.Items.Count Then
-                            ItLeft = TSBrowser.Items(I + 1)
-                        Else
-                            ItLeft = TSBrowser.Items(I - 1)
-                        End If
+                        ' The check passes to the right neighbour tab, or to the left one if the
+                        ' closed tab is last, before the tab is removed; the plus button is skipped.
+                        Dim J As Integer = I + 1
+                        If J < TSBrowser.Items.Count AndAlso CType(TSBrowser.Items(J), ClassBrowserButton).isPlusButton Then J += 1
+                        If J >= TSBrowser.Items.Count Then J = I - 1
+                        If J >= 0 AndAlso CType(TSBrowser.Items(J), ClassBrowserButton).isPlusButton Then J -= 1
+                        ItLeft = TSBrowser.Items(J)
                         It.Webbrowser.Parent = Nothing
+                        It.Webbrowser.Dispose()
                         TSBrowser.Items.Remove(It)
                         doCheck(ItLeft)
                         ' Stops the enumeration after Remove changed the collection.
