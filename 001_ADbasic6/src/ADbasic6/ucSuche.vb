@@ -138,6 +138,7 @@ Public Class ucSuche
             RaiseEvent getWebbrowser(WB)
             If WB Is Nothing Then Exit Sub
             'Reation anlegen auf WebbrowserFertig
+            RemoveHandler WB.DocumentCompleted, AddressOf WebbrowserAnzeige_DocumentCompleted
             AddHandler WB.DocumentCompleted, AddressOf WebbrowserAnzeige_DocumentCompleted
             WB.Navigate(Webaufruf_zusammenbauen(SInfo.HTMLDatei))
         End If
