@@ -41,6 +41,7 @@ Partial Public Class FHilfe
         ' The help file is reloaded only when the name changes. On a failed load the name is
         ' reset to "" so that the next request with the same name tries again.
         If Aktuelle_Hilfedatei <> Hilfedatei Then
+            RemoveHandler UcBrowser1.Navigating, AddressOf WB_Navigating
             AddHandler UcBrowser1.Navigating, AddressOf WB_Navigating
             Aktuelle_Hilfedatei = Hilfedatei
             UcSuche1.Suchergebnisse_Loeschen()
