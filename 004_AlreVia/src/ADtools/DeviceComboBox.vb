@@ -191,7 +191,8 @@ Namespace ADtools
             de = DirectCast(Me.Items(e.Index), DeviceEntry)
 
             ' Foreground color by default, gray when disabled, highlight text when selected.
-            Dim brush As Brush = New SolidBrush(Me.ForeColor) 'Textfarbe und Color übereinstimmen
+            Dim foreBrush As New SolidBrush(Me.ForeColor) 'Textfarbe und Color übereinstimmen
+            Dim brush As Brush = foreBrush
 
             If bDisabled Then
                 brush = Brushes.Gray
@@ -202,11 +203,12 @@ Namespace ADtools
 
 
                 ' Geräte_Nummer_Hintergund zeichnen
-                e.Graphics.FillRectangle(New SolidBrush(Color.White), New Rectangle(e.Bounds.Left + 1, e.Bounds.Top + 1, 30, 16))
+                e.Graphics.FillRectangle(Brushes.White, New Rectangle(e.Bounds.Left + 1, e.Bounds.Top + 1, 30, 16))
             End If
 
             'Geräte_Nummer  angeben
             e.Graphics.DrawString(Hex(de.DeviceNumber), Me.Font, brush, 40.0F, e.Bounds.Top + +2)
+            foreBrush.Dispose()
 
             ' Solid Ico Grauzufen
             Dim iaGrayDisabled As New Imaging.ImageAttributes
@@ -242,7 +244,9 @@ Namespace ADtools
                 ' When enabled, no matrix is set on the attributes, so the icon is drawn
                 ' unchanged.
                 e.Graphics.DrawImage(ico, bounds, 0, 0, ico.Width, ico.Height, pageUnit, iaGrayDisabled)
+                ico.Dispose()
             End If
+            iaGrayDisabled.Dispose()
         End Sub
 
         'many proerties would make no sense they are set by design to fix/default values
