@@ -95,8 +95,8 @@ Namespace AlreVia.ADtools
                 Case 2
                     Return (DeviceConnectionType.TcpIP)
                 Case 11
-                    ' Codes 1 and 11 both map to Usb, but IsUsbDeviceConnected accepts only 1.
-                    Return (DeviceConnectionType.Usb)
+                    ' Code 11 is a USB device that is not ready; IsUsbDeviceConnected accepts only 1.
+                    Return (DeviceConnectionType.UsbNotReady)
                 Case Else
                     Return (DeviceConnectionType.Unknown)
             End Select
@@ -184,10 +184,14 @@ Namespace AlreVia.ADtools
             ' ReadDevices fills Items.
             Dim entry As DeviceEntry = DirectCast(Items(e.Index), DeviceEntry)
 
+            Dim foreBrush As SolidBrush = Nothing
+            Dim attr As ImageAttributes = Nothing
+            Dim deviceImage As System.Drawing.Image = Nothing
             Try
 
 
-                Dim textBrush As Brush = New SolidBrush(Me.ForeColor)
+                foreBrush = New SolidBrush(Me.ForeColor)
+                Dim textBrush As Brush = foreBrush
 
                 If isDisabled Then
                     textBrush = Brushes.Gray
@@ -197,16 +201,15 @@ Namespace AlreVia.ADtools
                     End If
                     ' A white 30 x 16 box sits behind the icon, so the icon stays readable on the
                     ' selection highlight. The text starts at x = 40, right of this column.
-                    e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), New Rectangle(e.Bounds.Left + 1, e.Bounds.Top + 1, 30, 16))
+                    e.Graphics.FillRectangle(Brushes.White, New Rectangle(e.Bounds.Left + 1, e.Bounds.Top + 1, 30, 16))
                 End If
 
                 ' The number is shown in hexadecimal, for example 26 becomes "1A".
                 e.Graphics.DrawString(Hex(entry.DeviceNumber), Me.Font, textBrush, 40, e.Bounds.Top + 2)
 
-                Dim attr As ImageAttributes = New ImageAttributes()
+                attr = New ImageAttributes()
 
                 Dim g As System.Drawing.GraphicsUnit = GraphicsUnit.Pixel
-                Dim deviceImage As System.Drawing.Image = Nothing
 
                 Dim punkt As System.Drawing.PointF = New System.Drawing.PointF(2, e.Bounds.Top + 1)
                 If isDisabled Then
@@ -238,7 +241,9 @@ Namespace AlreVia.ADtools
                 End If
 
             Finally
-
+                If deviceImage IsNot Nothing Then deviceImage.Dispose()
+                If attr IsNot Nothing Then attr.Dispose()
+                If foreBrush IsNot Nothing Then foreBrush.Dispose()
             End Try
 
         End Sub
