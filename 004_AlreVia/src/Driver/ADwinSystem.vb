@@ -159,7 +159,7 @@ Namespace Driver
         Public Shared Function IsUsbDeviceConnected(ByVal deviceNumber As Int32) As Boolean
             Dim connectionType As Int32 = NativeMethods.GetConnectionType(deviceNumber)
             ' Only raw value 1 counts as connected here, so a device whose raw type is 11 returns
-            ' False even though GetConnectionType reports Usb.
+            ' False, as GetConnectionType reports it as UsbNotReady.
             If connectionType = 1 Then
                 Return True
             Else
@@ -181,10 +181,12 @@ Namespace Driver
             Select Case result
                 Case 0
                     Return DeviceConnectionType.Link
-                ' Raw values 1 and 11 both report Usb. Every value other than 0, 1, 2 and 11 maps
-                ' to Unknown.
-                Case 1, 11
+                ' Raw value 1 reports Usb and 11 reports UsbNotReady. Every value other than 0, 1,
+                ' 2 and 11 maps to Unknown.
+                Case 1
                     Return DeviceConnectionType.Usb
+                Case 11
+                    Return DeviceConnectionType.UsbNotReady
                 Case 2
                     Return DeviceConnectionType.TcpIP
                 Case Else
