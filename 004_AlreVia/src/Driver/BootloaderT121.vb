@@ -121,7 +121,7 @@ Namespace Driver
       Dim j As Integer = 0
       If fn.Length >= MAX_FILENAME_LENGTH Then j = fn.Length - MAX_FILENAME_LENGTH + 3
       'Find beginning of a UTF8-character
-      While fn(j) > 127
+      While j < fn.Length AndAlso (fn(j) And &HC0) = &H80
         j += 1
       End While
       Dim i As Integer = 0
