@@ -17,7 +17,7 @@ Namespace Driver
             Get
                 If _DebugErrorMap Is Nothing Then
                     ' initialize debug error map
-                    _DebugErrorMap = New Hashtable()
+                    Dim map As Hashtable = New Hashtable()
 
                     ' find debug error code text file (for current system language)
                     Dim debugErrorsFilename As String = FindDebugErrorCodeFilename()
@@ -38,9 +38,10 @@ Namespace Driver
 
                         ' Keys are the number followed by the language name, for example 42 gives
                         ' "42English" and "42German". A duplicate No makes Hashtable.Add throw.
-                        _DebugErrorMap.Add(debugErrorNumber.ToString() & "English", debugErrorEnglish)
-                        _DebugErrorMap.Add(debugErrorNumber.ToString() & "German", debugErrorGerman)
+                        map.Add(debugErrorNumber.ToString() & "English", debugErrorEnglish)
+                        map.Add(debugErrorNumber.ToString() & "German", debugErrorGerman)
                     Next
+                    _DebugErrorMap = map
                 End If
 
                 Return _DebugErrorMap
