@@ -90,6 +90,7 @@ Namespace Driver
 
         Protected Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
             MyBase.New(info, context)
+            _errorNumber = info.GetInt32("ErrorNumber")
         End Sub
 
         <SecurityPermission(SecurityAction.LinkDemand, Flags:=SecurityPermissionFlag.SerializationFormatter)> _
