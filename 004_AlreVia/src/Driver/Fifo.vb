@@ -393,7 +393,7 @@ Namespace Driver
       ByVal pcArray As Single(), _
       ByVal pcArrayIndex As Integer) As Single
         Dim fifoCount As Integer = Me.Count
-        Me.GetAsSingle(Me.Count, pcArray, pcArrayIndex)
+        Me.GetAsSingle(fifoCount, pcArray, pcArrayIndex)
         Return fifoCount
     End Function
     Public Sub GetAsSingle( _
@@ -438,7 +438,7 @@ Namespace Driver
       ByVal pcArray As Double(), _
       ByVal pcArrayIndex As Integer) As Double
         Dim fifoCount As Integer = Me.Count
-        Me.GetAsDouble(Me.Count, pcArray, pcArrayIndex)
+        Me.GetAsDouble(fifoCount, pcArray, pcArrayIndex)
         Return fifoCount
     End Function
     Public Sub GetAsDouble( _
