@@ -555,6 +555,11 @@ Namespace Driver
         Private Shared _Initialized As Boolean
 
         ''' <summary>
+        ''' Serializes the one-time driver binding done by InitIfNecessary.
+        ''' </summary>
+        Private Shared ReadOnly _InitLock As New Object()
+
+        ''' <summary>
         ''' Holds the value returned by Get_Version; supportsSanitize compares against it.
         ''' </summary>
         Private Shared _DllVersion As Integer
@@ -717,9 +722,12 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * index)
 
-            ret = GetParAllAnyCpu.Invoke(startParameter, count, pcArrayPointer, _ADwSys.DeviceNumber, errorNumber)
-            ' Pinning ends straight after the call, so the driver must not keep the pointer.
-            pcArr.Free()
+            Try
+                ret = GetParAllAnyCpu.Invoke(startParameter, count, pcArrayPointer, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                ' Pinning ends straight after the call, so the driver must not keep the pointer.
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -737,8 +745,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * index)
 
-            ret = GetFParAllAnyCpu.Invoke(startParameter, count, pcArrayPointer, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetFParAllAnyCpu.Invoke(startParameter, count, pcArrayPointer, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -756,8 +767,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * index)
 
-            ret = GetFParAllDoubleAnyCpu.Invoke(startParameter, count, pcArrayPointer, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetFParAllDoubleAnyCpu.Invoke(startParameter, count, pcArrayPointer, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -772,8 +786,12 @@ Namespace Driver
 
             Dim handle As GCHandle = GCHandle.Alloc(deviceNumbers, GCHandleType.Pinned)
             Dim ptr As IntPtr = handle.AddrOfPinnedObject()
-            Dim ret As Short = GetKnownDevicenoAnyCpu.Invoke(ptr, anzahl)
-            handle.Free()
+            Dim ret As Short
+            Try
+                ret = GetKnownDevicenoAnyCpu.Invoke(ptr, anzahl)
+            Finally
+                handle.Free()
+            End Try
 
             Return ret
         End Function
@@ -879,8 +897,11 @@ Namespace Driver
 
             ' The type code comes from the fixed TypeCode, so it always matches the pinned array's
             ' element size.
-            ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Byte), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Byte), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -904,8 +925,11 @@ Namespace Driver
             ' 2-byte elements: pcArrayIndex 10 starts 20 bytes into the array.
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 2 * index)
 
-            ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int16), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int16), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -923,8 +947,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * index)
 
-            ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int32), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int32), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -942,8 +969,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * index)
 
-            ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int64), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int64), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -961,8 +991,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * index)
 
-            ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Single), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Single), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -980,8 +1013,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * index)
 
-            ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Double), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Double), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -999,8 +1035,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 1 * pcArrayIndex)
 
-            ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Byte), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Byte), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1014,8 +1053,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 2 * pcArrayIndex)
 
-            ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int16), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int16), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1033,8 +1075,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * pcArrayIndex)
 
-            ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int32), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int32), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1052,8 +1097,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * pcArrayIndex)
 
-            ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int64), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int64), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1067,8 +1115,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * pcArrayIndex)
 
-            ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Single), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Single), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1082,8 +1133,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * pcArrayIndex)
 
-            ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Double), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetDataAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Double), dataNumber, start, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1101,8 +1155,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 1 * pcArrayIndex)
 
-            ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Byte), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Byte), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1116,8 +1173,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 2 * pcArrayIndex)
 
-            ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int16), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int16), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1131,8 +1191,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * pcArrayIndex)
 
-            ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int32), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int32), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1146,8 +1209,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * pcArrayIndex)
 
-            ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int64), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int64), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1161,8 +1227,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * pcArrayIndex)
 
-            ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Single), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Single), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1176,8 +1245,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * pcArrayIndex)
 
-            ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Double), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Double), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1194,8 +1266,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 1 * pcArrayIndex)
 
-            ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Byte), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Byte), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1209,8 +1284,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 2 * pcArrayIndex)
 
-            ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int16), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int16), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1224,8 +1302,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * pcArrayIndex)
 
-            ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int32), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int32), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1239,8 +1320,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * pcArrayIndex)
 
-            ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int64), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Int64), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1254,8 +1338,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * pcArrayIndex)
 
-            ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Single), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Single), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1269,8 +1356,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 8 * pcArrayIndex)
 
-            ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Double), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetFifoAnyCpu.Invoke(pcArrayPointer, TypeCodeToADwinSystemType(TypeCode.Double), dataNumber, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1370,8 +1460,11 @@ Namespace Driver
             Dim ret As Short
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + 4 * pcArrayIndex)
 
-            ret = GetMemoryDSPAnyCpu.Invoke(address, count, pcArrayPointer, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = GetMemoryDSPAnyCpu.Invoke(address, count, pcArrayPointer, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1389,8 +1482,11 @@ Namespace Driver
             Dim ret As Integer
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64() + pcArrayIndex)
 
-            ret = SetMemoryT12xAnyCpu.Invoke(address, pcArrayPointer, count, _ADwSys.DeviceNumber, errorNumber)
-            pcArr.Free()
+            Try
+                ret = SetMemoryT12xAnyCpu.Invoke(address, pcArrayPointer, count, _ADwSys.DeviceNumber, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1530,8 +1626,12 @@ Namespace Driver
 
             Dim pcArr As GCHandle = GCHandle.Alloc(pcArray, GCHandleType.Pinned)
             Dim pcArrayPointer As New IntPtr(pcArr.AddrOfPinnedObject().ToInt64())
-            Dim ret As Short = GetDevIdAnyCpu.Invoke(_ADwSys.DeviceNumber, pcArrayPointer, errorNumber)
-            pcArr.Free()
+            Dim ret As Short
+            Try
+                ret = GetDevIdAnyCpu.Invoke(_ADwSys.DeviceNumber, pcArrayPointer, errorNumber)
+            Finally
+                pcArr.Free()
+            End Try
 
             Return ret
         End Function
@@ -1550,14 +1650,13 @@ Namespace Driver
         End Function
 
         Private Shared Sub InitIfNecessary()
+            SyncLock _InitLock
             If _Initialized Then
                 Return
             End If
 
-            ' The flag is set before the driver is touched, so setup runs at most once per
-            ' AppDomain. If GetVersion throws, later calls find the flag set and skip binding, and
-            ' the handler fields stay Nothing.
-            _Initialized = True
+            ' The flag is set under the lock only after every handler is bound, so concurrent
+            ' callers wait for setup to finish, and a failed attempt is repeated on the next call.
             ' IntPtr.Size is 4 only in a 32-bit process. Both branches bind every handler field to
             ' the import from the matching DLL. The rest of the class then calls one field
             ' whatever the process width, and only the entry points of the matching library are
@@ -1684,6 +1783,8 @@ Namespace Driver
             If supportsSanitize() Then
                 SanitizeFloatingPointValuesAnyCpu.Invoke(_SanitizeFloatingPointValues)
             End If
+            _Initialized = True
+            End SyncLock
         End Sub
 
         ''' <summary>
