@@ -541,13 +541,14 @@ Namespace Driver
                         Me._HasTimingInfo = True
                         Dim processTiming(166) As Integer
                         ' Timing data comes from data array 250. It is read into slots 1 to 165 so
-                        ' that array positions match the one-based data numbers.
+                        ' that array positions match the one-based data numbers. The words hold
+                        ' records for processes 1 to 10 only.
                         Dim timingData As New Data(AlreViaSystem, 250)
                         timingData.GetAsInteger(1, 165, processTiming, 1)
-                        ' Statistics are taken only when the upper 16 bits of the word at the
-                        ' process number equal 4609. Otherwise TimingInfo stays Nothing even
-                        ' though HasTimingInfo is already True.
-                        If (processTiming(processNo) >> 16 = 4609) Then
+                        ' Statistics are taken only for processes 1 to 10 and when the upper 16
+                        ' bits of the word at the process number equal 4609. Otherwise TimingInfo
+                        ' stays Nothing even though HasTimingInfo is already True.
+                        If processNo <= 10 AndAlso (processTiming(processNo) >> 16 = 4609) Then
                             ' Offsets are listed in constructor parameter order, so +7 comes
                             ' before +6; for process 2 the record spans words 30 to 38. Word +2
                             ' holds the raw bits of a single-precision float and is reinterpreted,
