@@ -154,7 +154,7 @@ Partial Public Class J_frmMain
         SaveFileDialog.InitialDirectory = J_lblIncludePfadMerker.Text
         ' The title is cut before the setup path and rebuilt, so it ends with the current setup
         ' file name.
-        Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strSetupDatei))
+        If strSetupDatei <> "" AndAlso InStr(Me.Text, strSetupDatei) > 0 Then Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strSetupDatei) - 1)
         strSetupDatei = "        Setup file: " & Setup.Dateiname
         Me.Text = Me.Text & strSetupDatei
         ' The saved format is compared with the menu item's ToString text, so the label must hold

@@ -475,7 +475,7 @@ Partial Public Class J_frmMain
         If Not (UnitId = -1) Then
             For Each myUnitRow In tUnit.Rows
                 If CType(myUnitRow("UnitId"), Integer) = UnitId Then
-                    dgCANdb.NavigateTo(i, "UnitToMessage")
+                    dgCANdb.NavigateTo(Array.IndexOf(myUnitRow.GetParentRow("CANdbToUnit").GetChildRows("CANdbToUnit"), myUnitRow), "UnitToMessage")
                 End If
                 i += 1
             Next
@@ -485,7 +485,7 @@ Partial Public Class J_frmMain
         If Not (MessageId = -1) Then
             For Each myMessageRow In tMessage.Rows
                 If CType(myMessageRow("MessageId"), Integer) = MessageId Then
-                    dgCANdb.NavigateTo(i, "MessageToSignal")
+                    dgCANdb.NavigateTo(Array.IndexOf(myMessageRow.GetParentRow("UnitToMessage").GetChildRows("UnitToMessage"), myMessageRow), "MessageToSignal")
                 End If
                 i += 1
             Next
@@ -497,8 +497,9 @@ Partial Public Class J_frmMain
 
     ''' <summary>
     ''' Forward navigation records the ID of the row under the last mouse hit test, so
-    ''' DataGrid_MouseDown must have run first. myHitTest.Row indexes the whole table. Navigating
-    ''' back resets the ID of the level just left to -1.
+    ''' DataGrid_MouseDown must have run first. myHitTest.Row indexes the whole CANdb table, and
+    ''' below it the child rows of the current CANdb or unit. Navigating back resets the ID of the
+    ''' level just left to -1.
     ''' </summary>
     Private Sub DataGrid_Navigate(ByVal sender As Object, ByVal ne As System.Windows.Forms.NavigateEventArgs) Handles dgCANdb.Navigate
 
@@ -512,12 +513,12 @@ Partial Public Class J_frmMain
             End If
 
             If dgCANdb.DataMember = "CANdb.CANdbToUnit.UnitToMessage" Then
-                UnitId = CType(tUnit.Rows(myHitTest.Row)("UnitId"), Integer)
+                UnitId = CType(tCANdb.Select("CANdbId = " & CANdbId.ToString)(0).GetChildRows("CANdbToUnit")(myHitTest.Row)("UnitId"), Integer)
                 intMessagereihe = myHitTest.Row
             End If
 
             If dgCANdb.DataMember = "CANdb.CANdbToUnit.UnitToMessage.MessageToSignal" Then
-                MessageId = CType(tMessage.Rows(myHitTest.Row)("MessageId"), Integer)
+                MessageId = CType(tUnit.Select("UnitId = " & UnitId.ToString)(0).GetChildRows("UnitToMessage")(myHitTest.Row)("MessageId"), Integer)
                 intSignalreihe = myHitTest.Row
             End If
         Else
@@ -591,7 +592,7 @@ Partial Public Class J_frmMain
 
         ' Wenn in den leeren Bereich hineingeklickt wird, entsteht ein Fehler
         Try
-            strZelleninhalt = CStr(DirectCast(sender, datagrid_custom).Item(myHitTest.Row, 0))
+            strZelleninhalt = CStr(DirectCast(sender, datagrid_custom).Item(DirectCast(sender, datagrid_custom).HitTest(e.X, e.Y).Row, 0))
         Catch
             System.Windows.Forms.SendKeys.Send("{UP}")
         End Try
@@ -610,7 +611,7 @@ Partial Public Class J_frmMain
         J_lblSetupPfadMerker.Text = Setup.Dateiname
         ' Cuts the title at the previous setup suffix before appending the new one, so only one
         ' setup name is shown.
-        Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strSetupDatei))
+        If strSetupDatei <> "" AndAlso InStr(Me.Text, strSetupDatei) > 0 Then Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strSetupDatei) - 1)
         strSetupDatei = "        Setupdatei: " & Setup.Dateiname
         Me.Text = Me.Text & strSetupDatei
     End Sub
@@ -619,7 +620,7 @@ Partial Public Class J_frmMain
         Setup.SpeichereEinstellungen("", True)
         J_lblSetupPfadMerker.Text = Setup.Dateiname
         ' Same title handling as when loading a setup.
-        Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strSetupDatei))
+        If strSetupDatei <> "" AndAlso InStr(Me.Text, strSetupDatei) > 0 Then Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strSetupDatei) - 1)
         strSetupDatei = "        Setupdatei: " & Setup.Dateiname
         Me.Text = Me.Text & strSetupDatei
     End Sub
