@@ -79,7 +79,7 @@ Partial Public Class J_frmMain
         End If
 
         'Add the commentar for the parameter receive_msgbox
-        If InStr(strSendMsgboxHeader, "receive_msgbox") Then
+        If InStr(strReceiveMsgboxHeader, "receive_msgbox") Then
             ' Receive boxes run 1..15 while send boxes run 1..14. Keep the two ranges apart when
             ' editing either text.
             arlKommentarReceive.Add("''' receive_msgbox: number of the message box to receive (1..15) the message " & _
