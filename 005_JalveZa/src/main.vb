@@ -22,7 +22,11 @@ Module main
           ' The same handler runs twice; the sender passed decides which menu action it performs.
           frmMain.mnuAlleAktivieren_Click(frmMain.mnuAlleAktivieren, Nothing)
           frmMain.mnuAlleAktivieren_Click(frmMain.munAlleFloat, Nothing)
-          frmMain.Quellcode_erstellen(Environment.GetCommandLineArgs(3), False, False)
+          If Environment.GetCommandLineArgs.Length >= 4 Then
+            frmMain.Quellcode_erstellen(Environment.GetCommandLineArgs(3), False, False)
+          Else
+            Err.Add("Es wurde keine Zieldatei angegeben.")
+          End If
         Else
           Err.Add("Die angegebene CANdb existiert nicht. " + Environment.GetCommandLineArgs(2))
         End If
