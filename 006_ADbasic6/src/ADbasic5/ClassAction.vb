@@ -139,6 +139,7 @@ Namespace ADbasic5
             MenuItem.Text = _Text
             MenuItem.ShortcutKeyDisplayString = _ShortCutText
             MenuItem.Enabled = _Enabled
+            MenuItem.Checked = _Checked
             ' Unlike Neue_Einstellungen, a negative number here leaves the item's existing image
             ' as it is instead of clearing it.
             If _imageNr >= 0 Then
@@ -158,6 +159,7 @@ Namespace ADbasic5
                 Button.ToolTipText = _TooltipText
             End If
             Button.Enabled = _Enabled
+            Button.Checked = _Checked
             If _imageNr >= 0 Then
                 Button.Image = ImageList.Images(_imageNr)
             End If
