@@ -516,8 +516,9 @@ Public Class ClassDateiInfo
                         ' defined member.
                         TiCoOperation = Integer.Parse(ts)
                     End If
+                Else
+                    Wert = Integer.Parse(s.Trim())
                 End If
-                Wert = Integer.Parse(s.Trim())
             Catch ex As Exception
                 Return False
             End Try
@@ -848,6 +849,9 @@ Public Class ClassDateiInfo
                         Schreibe_Einstellung(SR, "Priority_Low_Level", PrioritaetLowLevel.ToString)
                     End If
                     Schreibe_Einstellung(SR, "Version", Version.ToString)
+                    Schreibe_Einstellung(SR, "Stacksize", Stacksize.ToString)
+                    Schreibe_Einstellung(SR, "Control_long_Delays_for_Stop", If(Faststop, "Yes", "No"))
+                    Schreibe_Einstellung(SR, "Number_of_Loops", NumberOfLoops.ToString)
 
                     Schreibe_Einstellung(SR, "TiCoBasic_Version", GetIDEVersion())
 
