@@ -34,9 +34,9 @@ Public Class ClassInfoTexte
 
     End Sub
     Public Sub New(ByVal Text As String)
-        ' Splits on CR only, so an LF stays inside the pieces. Parameter removes such leftovers.
+        ' Splits on CR and drops the LF that follows it at the start of each piece.
         For Each t As String In Text.Split(CChar(vbCr))
-            Texte.Add(t)
+            Texte.Add(t.TrimStart(CChar(vbLf)))
         Next
     End Sub
 #Region "Lesen"
@@ -88,7 +88,7 @@ Public Class ClassInfoTexte
                 Dim a As String = Texte(i).Trim
                 ' Unlike the descriptions, this takes every line in the block, not just the first
                 ' run of "+" lines.
-                If a.StartsWith("+") Then a = Texte(i).Substring(1)
+                If a.StartsWith("+") Then a = a.Substring(1)
                 b &= "<br>" & a
             Next
             Return b
