@@ -21,6 +21,7 @@ Public Class ClassSmartFormat
         ' Works on a copy so the caller's class array stays unchanged.
         Dim data() As Short = CType(textData.Clone, Short())
         Dim Operatoren() As Char = "+-=*/<>^".ToCharArray
+        Dim imString As Boolean = False
         For i As Integer = 0 To data.Length - 1
             Dim t As Short = data(i)
             ' A 0 entry aborts, and SmartFormatLine then leaves the line untouched.
@@ -31,6 +32,8 @@ Public Class ClassSmartFormat
             ' Characters inside a comment keep class 4, so their spaces, commas and brackets are
             ' never respaced.
             If t = 4 Then Continue For
+            If text.Chars(i) = """"c Then imString = Not imString
+            If imString OrElse text.Chars(i) = """"c Then data(i) = 1000 : Continue For
             Select Case text.Chars(i)
                 Case " "c
                     data(i) = 257
@@ -84,6 +87,7 @@ Public Class ClassSmartFormat
                 Exit For
             End If
         Next
+        If pos + 1 >= len Then Return
         einLeerzeichen(pos + 1, AnzahlLeerzeichen, operations)
     End Sub
     Private Sub keinLeerzeichenDanach(ByVal pos As Integer, ByVal Text As String, ByVal textData() As Short, ByRef operations As ITextUndoList)
