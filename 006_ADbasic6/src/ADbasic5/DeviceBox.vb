@@ -212,16 +212,17 @@ Public Class DeviceBox
     If focused Then e.DrawFocusRectangle()
     Dim O As Object = CType(Me.Items(e.Index), DeviceBox.DeviceEintrag)
 
+    Dim fb As Brush = New SolidBrush(Me.ForeColor)
     Try
       'Rahmen zeichnen
-      Dim b As Brush = New SolidBrush(Me.ForeColor)
+      Dim b As Brush = fb
       If disabled Then
         b = Brushes.Gray
       Else
         If selected Then b = SystemBrushes.HighlightText
 
         'Hintergrund kontrastumkehren == weiß auf farbe
-        e.Graphics.FillRectangle(New SolidBrush(Color.White), New Rectangle(2, e.Bounds.Top + 1, 30, 16))
+        e.Graphics.FillRectangle(Brushes.White, New Rectangle(2, e.Bounds.Top + 1, 30, 16))
 
       End If
 
@@ -244,7 +245,7 @@ Public Class DeviceBox
       End Select
 
     Finally
-
+      fb.Dispose()
     End Try
   End Sub
 
