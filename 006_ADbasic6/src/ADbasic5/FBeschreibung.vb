@@ -48,14 +48,17 @@ Public Class FBeschreibung
         Dim lst As List(Of ClassStrukturEintrag) = AP.Struktur.HT(Bez.ToLower)
         ' An unknown name leaves the source unchanged and shows no dialog.
         If (lst Is Nothing) Then Exit Sub
+        For i As Integer = TC.TabPages.Count - 1 To 0 Step -1
+            Dim altTab As TabPage = TC.TabPages(i)
+            TC.TabPages.RemoveAt(i)
+            altTab.Dispose()
+        Next
         TC.TabPages.Clear()
         Edits.Clear()
         For Each se1 As ClassStrukturEintrag In lst
-            If se1.InfoTexte IsNot Nothing Then
-                ' zeilen is the number of existing comment lines above the caret line that are
-                ' deleted before rewriting.
-                zeilen = se1.InfoTexte.AnzahlZeilen
-            End If
+            ' zeilen is the number of existing comment lines above the caret line that are
+            ' deleted before rewriting.
+            zeilen = If(se1.InfoTexte IsNot Nothing, se1.InfoTexte.AnzahlZeilen, 0)
             akt = se1.EintragTyp
             If se1.EintragTyp = eStrukturEintragTyp.Sub Or se1.EintragTyp = eStrukturEintragTyp.Function Then
                 ' Only the routine declared on the caret line is edited.
