@@ -620,8 +620,8 @@ Namespace ADbasic5
                     UcAusgaben.OutputFenster.NeueZeile("File '" & commonBin & "' not found !", False)
                 Else
                     clADwinTimer.ADwin.Load_Process(commonBin)
-                    ' The timestamp shown is the file's last access time, not its write time.
-                    UcAusgaben.OutputFenster.NeueZeile("Load '" & commonBin & "'        ( " & File.GetLastAccessTime(commonBin).ToString & " )", False)
+                    ' The timestamp shown is the file's last write time.
+                    UcAusgaben.OutputFenster.NeueZeile("Load '" & commonBin & "'        ( " & File.GetLastWriteTime(commonBin).ToString & " )", False)
                     CntGef += 1
 
                     ' With autostart on, each process starts right after its own load, before the
@@ -706,7 +706,7 @@ Namespace ADbasic5
             CompilerOutput_Loeschen()
 
             Geaenderte_Includes_Speichern()
-            Geaenderte_BAS_Projektdateien_Speichern()
+            If Not Geaenderte_BAS_Projektdateien_Speichern() Then Exit Sub
             Geaendertes_Projekt_Speichern()
 
             If NurSelected Then
