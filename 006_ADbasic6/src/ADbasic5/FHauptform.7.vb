@@ -214,7 +214,9 @@ Partial Public Class FHauptform
                         Case FDateiGeaendertDialog.eReturnwert.Laden 'nochmal laden
                             Fenster.DateiInfo.Datei_Laden(Fenster.DateiInfo.DateiNameMitPfad)
                         Case FDateiGeaendertDialog.eReturnwert.Speichern 'soll trotzdem gespeichert werden
-                            Speichern(Fenster)
+                            If Not Speichern(Fenster) Then
+                                Geaenderte_BAS_Projektdateien_Speichern = False
+                            End If
                         Case FDateiGeaendertDialog.eReturnwert.Abbrechen
                             Geaenderte_BAS_Projektdateien_Speichern = False
                     End Select
@@ -339,7 +341,10 @@ Partial Public Class FHauptform
 
         Pacht_oder_Lib_inProjekt = False
         CompilerOutput_Loeschen()
-        If Not Geaenderte_Inc_Dateien_Fuers_Scannen_zwischenSpeichern(Operationen) Then Exit Sub
+        If Not Geaenderte_Inc_Dateien_Fuers_Scannen_zwischenSpeichern(Operationen) Then
+            Operationen.Ausfuehren()
+            Exit Sub
+        End If
         Try
             Try
 
@@ -576,8 +581,8 @@ Partial Public Class FHauptform
 
 
     ''' <summary>
-    ''' Unlike BinDateiErstellen, True here means success; False means the project compiler call
-    ''' failed or an .ERR file was found.
+    ''' Unlike BinDateiErstellen, True here means success; False means a changed project file was
+    ''' not saved, the project compiler call failed or an .ERR file was found.
     ''' </summary>
     Private Function TiCoBinDateiErstellen(ByVal E As FEditorFenster, ByVal TypErstellung As eTypErstellung) As Boolean
         Dim CompilerDateiName As String = ""
@@ -586,7 +591,7 @@ Partial Public Class FHauptform
         Try
             AlleFehler_Loeschen(True)
             Geaenderte_Includes_Speichern()
-            Geaenderte_BAS_Projektdateien_Speichern()
+            If Not Geaenderte_BAS_Projektdateien_Speichern() Then Return False
             Geaendertes_Projekt_Speichern()
             Extension = ".TI" & FCompilerOptions.TiCoNr.Trim
             If TypErstellung = eTypErstellung.Compile Then
