@@ -205,7 +205,9 @@ Partial Public Class FHauptform
             .Header.FontColor = Color.Black
             ' The file path is shortened to fit 600 units in the print font, so long paths do not
             ' overflow the footer.
-            Datei = PathShorten(Datei, 600, New Font(EF.SyntaxEdit.Font.FontFamily, CInt(FSettings.CobFontsize.Text), EF.SyntaxEdit.Font.Style))
+            Using PrintFont As New Font(EF.SyntaxEdit.Font.FontFamily, CInt(FSettings.CobFontsize.Text), EF.SyntaxEdit.Font.Style)
+                Datei = PathShorten(Datei, 600, PrintFont)
+            End Using
             .Footer.LeftText = Datei
             .Footer.FontColor = Color.Black
 
@@ -750,6 +752,7 @@ Partial Public Class FHauptform
             activeForm = Me.ActiveMdiEditorFenster
             activeForm.Export_als_RTF()
         Catch ex As Exception
+            MsgBox(ex.Message.ToString)
         End Try
     End Sub
 
@@ -767,6 +770,7 @@ Partial Public Class FHauptform
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message.ToString)
         End Try
     End Sub
 
