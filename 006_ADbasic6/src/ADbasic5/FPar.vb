@@ -200,13 +200,17 @@ Public Class FPar
 
         Dim rect As Rectangle = e.CellBounds
         ' draw background
-        e.Graphics.FillRectangle(New SolidBrush(Farbe), New Rectangle(rect.X + 1, rect.Y, rect.Width - 1, rect.Height))
+        Using Pinsel As New SolidBrush(Farbe)
+            e.Graphics.FillRectangle(Pinsel, New Rectangle(rect.X + 1, rect.Y, rect.Width - 1, rect.Height))
+        End Using
         ' draw content of the cell
         e.PaintContent(e.CellBounds)
         ' draw frame
         rect = e.CellBounds
         rect.Offset(5, 0)
-        e.Graphics.DrawRectangle(New Pen(Me.DgvParameter.GridColor), e.CellBounds)
+        Using Stift As New Pen(Me.DgvParameter.GridColor)
+            e.Graphics.DrawRectangle(Stift, e.CellBounds)
+        End Using
         ' Suppresses the default painting, which would overdraw the background.
         e.Handled = True
     End Sub
@@ -214,7 +218,7 @@ Public Class FPar
     Private Sub DataGridView1_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles DgvParameter.RowPostPaint
         ' Overdraws the row header with the 1-based parameter number, so row 0 shows 1 as in
         ' PAR_1.
-        e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), New RectangleF(e.RowBounds.X + 2, e.RowBounds.Y + 2, 20, e.RowBounds.Height - 4))
+        e.Graphics.FillRectangle(SystemBrushes.Control, New RectangleF(e.RowBounds.X + 2, e.RowBounds.Y + 2, 20, e.RowBounds.Height - 4))
         e.Graphics.DrawString((e.RowIndex + 1).ToString, DgvParameter.Font, System.Drawing.Brushes.Black, _
                 e.RowBounds.X + 2, e.RowBounds.Y + 1)
     End Sub
@@ -261,9 +265,10 @@ Public Class FPar
     End Sub
 
     Private Sub DgvParameter_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DgvParameter.ColumnHeaderMouseClick
-        ' Clicking either header copies index 0 to all rows, so any per-row toggle from the row
+        ' Clicking the Par header copies index 0 to all rows, so any per-row toggle from the row
         ' headers is reset.
-        If e.ColumnIndex = 0 Then Par_Hexanzeige(0) = Not Par_Hexanzeige(0)
+        If e.ColumnIndex <> 0 Then Exit Sub
+        Par_Hexanzeige(0) = Not Par_Hexanzeige(0)
         For i As Integer = 1 To 80
 
             Par_Hexanzeige(i) = Par_Hexanzeige(0)
