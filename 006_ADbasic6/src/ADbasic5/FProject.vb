@@ -49,11 +49,13 @@ Public Class FProject
             FS = New FileStream(Dateiname, FileMode.Open)
             ProjektEinstellungen = SR.Deserialize(FS)
         Finally
-            FS.Close()
+            If FS IsNot Nothing Then FS.Close()
         End Try
 
         For Each Datei As String In ProjektEinstellungen.OtherFiles
-            AddOther(Path.GetFileName(Datei), Path.GetDirectoryName(Datei))
+            Dim VollerPfad As String = Datei
+            If Not Path.IsPathRooted(VollerPfad) Then VollerPfad = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(Dateiname)), VollerPfad))
+            AddOther(Path.GetFileName(VollerPfad), Path.GetDirectoryName(VollerPfad))
         Next
         ProjektEinstellungen.Nach_dem_Laden(FCompilerOptions, FHauptform)
     End Sub
@@ -248,7 +250,7 @@ Public Class FProject
             If Projekt <> " " Then
                 Dim ProjektPfad As String = IO.Path.GetDirectoryName(Projekt)
                 If ProjektPfad.Length <= Pfad.Length Then
-                    If Pfad.Substring(0, ProjektPfad.Length).ToUpper = ProjektPfad.ToUpper Then
+                    If Pfad.Substring(0, ProjektPfad.Length).ToUpper = ProjektPfad.ToUpper AndAlso (Pfad.Length = ProjektPfad.Length OrElse Pfad(ProjektPfad.Length) = "\"c) Then
                         Dim RelativerPfad As String = "." & Pfad.Substring(ProjektPfad.Length)
                         Pfad_ = RelativerPfad
                     End If
@@ -627,6 +629,7 @@ weiter:
                     frmHauptform.AddRecentProjectsEntry(strDateiname)
                 Else
                     Fehlermeldung(eFehlermeldung.Ungueltige_Projektdatei, strDateiname)
+                    Exit Sub
                 End If
 
                 sr.Close()
@@ -677,8 +680,8 @@ weiter:
         ' A window whose left edge lies past the right edge of its screen is moved back to that
         ' screen's left.
         If Left > SBNeg.X + SBNeg.Width Then
+            Right = SBNeg.X + Right - Left
             Left = SBNeg.X
-            Right = SBNeg.Y
         End If
         '#############################################################################
 
@@ -783,7 +786,9 @@ weiter:
         End Try
 
         For Each X As ListViewItem In ListView.Items
-            Dim PDF As String = System.IO.Path.Combine(X.SubItems(1).Text, X.Text)
+            Dim Anzeigepfad As String = X.SubItems(1).Text
+            If Not System.IO.Path.IsPathRooted(Anzeigepfad) AndAlso AktuellesProjekt.Trim <> "" Then Anzeigepfad = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(AktuellesProjekt), Anzeigepfad)
+            Dim PDF As String = System.IO.Path.Combine(Anzeigepfad, X.Text)
 
             Try
                 PDF = System.IO.Path.GetFullPath(PDF).ToUpper
