@@ -63,7 +63,7 @@ Public Class MySyntaxEdit
         ' This cast chain holds only because CreateCodeCompletionHint builds MyCodeCompletionHint,
         ' whose popup is MyCompletionHint painting with MyHintSyntaxPaint. Any other hint type
         ' throws InvalidCastException.
-        CType(CType(CType(h, ICodeCompletionWindow).PopupControl, MyCompletionHint).SyntaxPaint, MyHintSyntaxPaint).AlreviaParser = Me.Lexer
+        CType(CType(CType(h, ICodeCompletionWindow).PopupControl, MyCompletionHint).SyntaxPaint, MyHintSyntaxPaint).AlreviaParser = TryCast(Me.Lexer, AlreviaParser)
         ' Hint colouring follows the editor's current lexer, the same one given to the paint
         ' object above.
         CType(h, ISyntaxPaint).Lexer = Me.Lexer
