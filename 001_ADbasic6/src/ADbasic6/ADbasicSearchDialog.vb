@@ -155,6 +155,7 @@ Public Class ADbasicSearchDialog
                 If replace <> String.Empty Then
                     s = s.Insert(index - 1, replace)
                 End If
+                index -= 1
             End If
             index -= 1
         Loop
@@ -521,9 +522,12 @@ Public Class ADbasicSearchDialog
         If index > 0 Then
             s = s.Substring(0, index)
         End If
-        ' Overwrites the selection remembered from the last click or key-up in the combo.
-        cbFindWhat.Text = cbFindWhat.Text.Remove(SelFindWhat.Start, SelFindWhat.Laenge)
-        cbFindWhat.Text = cbFindWhat.Text.Insert(SelFindWhat.Start, s)
+        ' Overwrites the selection remembered from the last click or key-up in the combo, clipped to
+        ' the current text.
+        Dim selStart As Integer = Math.Min(SelFindWhat.Start, cbFindWhat.Text.Length)
+        Dim selLen As Integer = Math.Min(SelFindWhat.Laenge, cbFindWhat.Text.Length - selStart)
+        cbFindWhat.Text = cbFindWhat.Text.Remove(selStart, selLen)
+        cbFindWhat.Text = cbFindWhat.Text.Insert(selStart, s)
     End Sub
 
     ''' <summary>
@@ -605,8 +609,10 @@ Public Class ADbasicSearchDialog
         If index > 0 Then
             s = s.Substring(0, index)
         End If
-        cbReplaceWith.Text = cbReplaceWith.Text.Remove(SelReplaceWith.Start, SelReplaceWith.Laenge)
-        cbReplaceWith.Text = cbReplaceWith.Text.Insert(SelReplaceWith.Start, s)
+        Dim selStart As Integer = Math.Min(SelReplaceWith.Start, cbReplaceWith.Text.Length)
+        Dim selLen As Integer = Math.Min(SelReplaceWith.Laenge, cbReplaceWith.Text.Length - selStart)
+        cbReplaceWith.Text = cbReplaceWith.Text.Remove(selStart, selLen)
+        cbReplaceWith.Text = cbReplaceWith.Text.Insert(selStart, s)
     End Sub
 
     Private myClearBookmarks As Boolean

@@ -148,6 +148,7 @@ Public Class ADbasicSearchDialog
                 If replace <> String.Empty Then
                     s = s.Insert(i - 1, replace)
                 End If
+                i -= 1
             End If
             i -= 1
         End While
@@ -409,7 +410,7 @@ Public Class ADbasicSearchDialog
                         ' Raised so the host can bring the editor being changed to the front.
                         RaiseEvent FoundText(Me, mySearch)
 
-                        If (mySearch.ReplaceAll(cbFindWhat.Text, cbReplaceWith.Text, Options, GetExpression, replaces, stopped)) Then
+                        If (NextSyntaxEdit IsNot firstSyntaxEdit) AndAlso (mySearch.ReplaceAll(cbFindWhat.Text, cbReplaceWith.Text, Options, GetExpression, replaces, stopped)) Then
                             overall += replaces
                         End If
                     End While
@@ -479,9 +480,11 @@ Public Class ADbasicSearchDialog
             text = text.Substring(0, position)
         End If
         ' Replaces the range remembered by saveSelection, which is refreshed only on click and
-        ' key-up in the box. That range must still lie within the current text.
-        cbFindWhat.Text = cbFindWhat.Text.Remove(SelFindWhat.Start, SelFindWhat.Laenge)
-        cbFindWhat.Text = cbFindWhat.Text.Insert(SelFindWhat.Start, text)
+        ' key-up in the box. That range is clipped to the current text.
+        Dim selStart As Integer = Math.Min(SelFindWhat.Start, cbFindWhat.Text.Length)
+        Dim selLen As Integer = Math.Min(SelFindWhat.Laenge, cbFindWhat.Text.Length - selStart)
+        cbFindWhat.Text = cbFindWhat.Text.Remove(selStart, selLen)
+        cbFindWhat.Text = cbFindWhat.Text.Insert(selStart, text)
     End Sub
 
     Private Sub Init()
@@ -552,13 +555,15 @@ Public Class ADbasicSearchDialog
         If position > 0 Then
             text = text.Substring(0, position)
         End If
-        cbReplaceWith.Text = cbReplaceWith.Text.Remove(SelReplaceWith.Start, SelReplaceWith.Laenge)
-        cbReplaceWith.Text = cbReplaceWith.Text.Insert(SelReplaceWith.Start, text)
+        Dim selStart As Integer = Math.Min(SelReplaceWith.Start, cbReplaceWith.Text.Length)
+        Dim selLen As Integer = Math.Min(SelReplaceWith.Laenge, cbReplaceWith.Text.Length - selStart)
+        cbReplaceWith.Text = cbReplaceWith.Text.Remove(selStart, selLen)
+        cbReplaceWith.Text = cbReplaceWith.Text.Insert(selStart, text)
     End Sub
 
     ''' <summary>
-    ''' Forward and WholeScope have no control here; like EntireScope they are carried over from the
-    ''' last value assigned.
+    ''' Forward and WholeScope have no control here; they are carried over from the last value
+    ''' assigned, and so is EntireScope unless From Cursor is selected.
     ''' </summary>
     Public Property Options() As SearchOptions
         Get
@@ -574,7 +579,7 @@ Public Class ADbasicSearchDialog
                 IIf(chbPromptOnReplace.Checked, SearchOptions.PromptOnReplace, 0) Or _
                 IIf((myOptions And SearchOptions.Forward) <> 0, SearchOptions.Forward, 0) Or _
                 IIf((myOptions And SearchOptions.WholeScope) <> 0, SearchOptions.WholeScope, 0) Or _
-                IIf((myOptions And SearchOptions.EntireScope) <> 0, SearchOptions.EntireScope, 0), SearchOptions)
+                IIf((myOptions And SearchOptions.EntireScope) <> 0 And Not rbFromCursor.Checked, SearchOptions.EntireScope, 0), SearchOptions)
         End Get
         Set(ByVal value As SearchOptions)
             myOptions = value
