@@ -1189,7 +1189,7 @@ Public Class AdwinParser
             If Indents Is Nothing Then Return 0
             Dim length As Integer = Indents.GetLength(0)
             If (index >= length OrElse Indents(index) Is Nothing) Then
-                For i As Integer = index - 1 To 0 Step -1
+                For i As Integer = Math.Min(index, length) - 1 To 0 Step -1
                     If Indents(i) IsNot Nothing Then
                         Return Indents(i).NextLevel
                     End If
@@ -3488,7 +3488,7 @@ Public Class AdwinParser
                         End Select
                     End If
                 Case ADLexerToken.Zahl
-                    If index = -1 Then Integer.TryParse(Me.TokenString, index)
+                    If index = -1 AndAlso Not Integer.TryParse(Me.TokenString, index) Then index = -1
 
                 Case ADLexerToken.[Rem]
                     If (par.Count > 0) AndAlso (index <> -1) Then
