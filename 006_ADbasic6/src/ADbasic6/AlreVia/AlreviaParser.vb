@@ -934,7 +934,7 @@ Public Class AlreviaParser
     Protected Overrides Function GetLexerStyle(ByVal token As Integer) As Integer
         Try
             ' Lexing normal text closes any visible quick info hint as a side effect.
-            If token = AlreviaParser.ADLexerToken.NormalerText AndAlso Syntaxedit.CodeCompletionHint.Visible AndAlso Not (Syntaxedit.CodeCompletionHint.Provider Is Nothing) AndAlso TypeOf Syntaxedit.CodeCompletionHint.Provider Is QWhale.Syntax.CodeCompletion.QuickInfo Then
+            If token = AlreviaParser.ADLexerToken.NormalerText AndAlso pSyntaxedit IsNot Nothing AndAlso Syntaxedit.CodeCompletionHint.Visible AndAlso Not (Syntaxedit.CodeCompletionHint.Provider Is Nothing) AndAlso TypeOf Syntaxedit.CodeCompletionHint.Provider Is QWhale.Syntax.CodeCompletion.QuickInfo Then
                 pSyntaxedit.CodeCompletionHint.Close(False)
             End If
             Return CType(Stylestable(token), Integer)
@@ -1090,7 +1090,7 @@ Public Class AlreviaParser
             ' For lines past the table or without a record, the NextLevel of the nearest earlier
             ' record is used; with none, 0.
             If index >= StringLaenge OrElse Indents(index) Is Nothing Then
-                For i As Integer = index - 1 To 0 Step -1
+                For i As Integer = Math.Min(index, StringLaenge) - 1 To 0 Step -1
                     If Not Indents(i) Is Nothing Then
                         Return Indents(i).NextLevel
                     End If
@@ -2023,7 +2023,8 @@ Name, CurrentPosition.Y + 1, array))
     Public Function ParseCompilerDirectiveElse() As Boolean
         Dim Prozessoren As String
         ' The top entry is replaced by its complement within "TR T9 T10 T11 T12". Example: "T9
-        ' T10" becomes "TR T11 T12". If the complement is empty, the top entry is left as it is.
+        ' T10" becomes "TR T11 T12". If the top entry or the complement is empty, the top entry is
+        ' left as it is.
         Dim Ergebnis As Boolean
         Dim Pt As Point
         Dim Rest As String
@@ -2035,14 +2036,14 @@ Name, CurrentPosition.Y + 1, array))
         Prozessoren = "TR T9 T10 T11 T12 "
         Dim Teile() As String
         Dim Anzahl As Integer
-        Teile = AktuelleProzessoren.Split(" "c)
+        Teile = AktuelleProzessoren.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Anzahl = 0
         For Each Teil As String In Teile
             Prozessoren = Prozessoren.Replace(Teil.Trim() & " ", "")
             Anzahl += 1
         Next
         Prozessoren = Prozessoren.Trim()
-        If Prozessoren <> "" Then
+        If Prozessoren <> "" AndAlso AktuelleProzessoren <> "" Then
             If DefineProzessorStack.Count > 0 Then
                 DefineProzessorStack.Pop()
             End If
