@@ -218,7 +218,7 @@ Public Class ClassStruktur
                         Return res
                     End If
                     If Array Then
-                        S = "Dim " & Name & "[]"
+                        S = "Dim " & Name & "[] "
                     Else
                         S = "Dim " & Name & " "
                     End If
@@ -491,9 +491,8 @@ Public Class ClassStruktur
     End Sub
 
     ''' <summary>
-    ''' Returns Nothing when no visible Function or Sub has this name. Otherwise it returns the
-    ''' whole list for the name, including hidden entries and other kinds, so callers must filter
-    ''' again, as FillParameterInfo does.
+    ''' Returns Nothing when no visible Function or Sub has this name. Otherwise it returns those
+    ''' visible Functions and Subs.
     ''' </summary>
     Public Function SucheFunktionSub(ByVal Name As String) As List(Of ClassStrukturEintrag)
         Dim listeVarListe As New List(Of ClassStrukturEintrag)
@@ -508,7 +507,7 @@ Public Class ClassStruktur
 
         Next
         If listeVarListe.Count <= 0 Then Return Nothing
-        Return L
+        Return listeVarListe
     End Function
     Public Sub FillParameterInfo(ByVal members As AlreviaParser.AlreViaParameterInfo,
                                   ByVal Text As String, ByVal Parameterindex As Integer, ByVal Zeile As Integer, Parser As AlreviaParser)
