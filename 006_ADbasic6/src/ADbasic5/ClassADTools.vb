@@ -395,6 +395,7 @@ Namespace ADbasic5
                 OD.Filter = "All files (*.*)|*.*"
                 If OD.ShowDialog = DialogResult.OK Then
                     Apps.Add(New ApplicationEintrag(OD.FileName, IL, Toolbar, Menu, StandardIconNr))
+                    Format_Icons()
                     geaendert = True
                 End If
                 Seperatoranzeige()
@@ -406,6 +407,7 @@ Namespace ADbasic5
                 If FD.ShowDialog = DialogResult.OK Then
                     Apps.Add _
                         (New ApplicationEintrag(FD.SelectedPath, IL, Toolbar, Menu, StandardIconNr, isFolder:=True))
+                    Format_Icons()
                     geaendert = True
                 End If
                 Seperatoranzeige()

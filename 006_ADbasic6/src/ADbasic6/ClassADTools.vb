@@ -253,6 +253,7 @@ Public Class ClassADTools
             Dialog.Description = "Select a folder to add a folder shortcut"
             If Dialog.ShowDialog = DialogResult.OK Then
                 Apps.Add(New ApplicationEintrag(Dialog.SelectedPath, IL, Toolbar, Menu, StandardIconNr, True))
+                Format_Icons()
                 geaendert = True
             End If
             Seperatoranzeige()
