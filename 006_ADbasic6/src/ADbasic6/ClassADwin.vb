@@ -45,10 +45,10 @@ Public Class ClassADwin
 	Private Declare Function Set_Fifo96F Lib "adwin32.dll" Alias "Set_Fifo" (ByRef arr As Single, ByVal typ As Short, ByVal nr As Short, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
 	Private Declare Function Set_Fifo96D Lib "adwin32.dll" Alias "Set_Fifo" (ByRef arr As Double, ByVal typ As Short, ByVal nr As Short, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
 
-	Private Declare Function Get_Data_packedI Lib "adwin32.dll" Alias "Get_Data_packedI" (ByVal arr As Integer, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
-	Private Declare Function Get_Data_packedF Lib "adwin32.dll" Alias "Get_Data_packedF" (ByVal arr As Single, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
-	Private Declare Function Get_Data_packedD Lib "adwin32.dll" Alias "Get_Data_packedD" (ByVal arr As Double, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
-	Private Declare Function Get_Data_packedS Lib "adwin32.dll" Alias "Get_Data_packedS" (ByVal arr As Short, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
+	Private Declare Function Get_Data_packedI Lib "adwin32.dll" Alias "Get_Data_packedI" (ByRef arr As Integer, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
+	Private Declare Function Get_Data_packedF Lib "adwin32.dll" Alias "Get_Data_packedF" (ByRef arr As Single, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
+	Private Declare Function Get_Data_packedD Lib "adwin32.dll" Alias "Get_Data_packedD" (ByRef arr As Double, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
+	Private Declare Function Get_Data_packedS Lib "adwin32.dll" Alias "Get_Data_packedS" (ByRef arr As Short, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
 
 	Private Declare Function Get_Data_String Lib "adwin32.dll" (ByRef arr As String, ByVal Count As Integer, ByVal nr As Integer, ByVal DeviceNo As Short) As Short
 	Private Declare Function Set_Data_String Lib "adwin32.dll" (ByRef arr As String, ByVal nr As Integer, ByVal DeviceNo As Short) As Short
