@@ -491,7 +491,7 @@ Public Class ClassDateiInfo
                         TiCoOperation = Int32.Parse(sop)
                     End If
                 End If
-                Wert = Int32.Parse(s.Trim)
+                Wert = Int32.Parse(split(0).Trim)
             Catch ex As Exception
                 Return False
             End Try
@@ -694,6 +694,7 @@ Public Class ClassDateiInfo
                     Next
 
             End Select
+            Return True
         Catch ex As Exception
             Return False
         End Try
@@ -786,6 +787,8 @@ Public Class ClassDateiInfo
                         Schreibe_Einstellung(SR, "Priority_Low_Level", PrioritaetLowLevel.ToString)
                     End If
                     Schreibe_Einstellung(SR, "Version", Version.ToString)
+                    Schreibe_Einstellung(SR, "Number_Of_Loops", NumberOfLoops.ToString)
+                    Schreibe_Einstellung(SR, "Control_Long_Delays_For_Stop", If(Faststop, "Yes", "No"))
                     Schreibe_Einstellung(SR, "TiCoBasic_Version", GetIDEVersion)
 
                     If Optimize Then
