@@ -71,12 +71,13 @@ Public Class ClassFeedbackAgent
 
     Private Sub SendEmail(ByVal Subject As String, ByVal Body As String)
         Try
-            _MailMsg.Subject = Subject
+            If Not _SendThread Is Nothing Then _SendThread.Join()
+            _MailMsg.Subject = Subject.Replace(vbCr, " ").Replace(vbLf, " ")
             _MailMsg.Body = Body
             Try
                 ' _SendThread is never reset after a send finishes, so every report after the
-                ' first waits one second, aborts the previous thread if it still runs, and then
-                ' starts a new one.
+                ' first waits for the previous send to finish, waits one second, discards the
+                ' previous thread, and then starts a new one.
                 If Not _SendThread Is Nothing Then Thread.Sleep(1000)
                 If Not _SendThread Is Nothing Then
                     _SendThread.Abort()
