@@ -71,7 +71,7 @@ Public Class ClassInfoTexte
     End Sub
 
     Public Sub New(ByVal Text As String)
-        Dim Lines() As String = Text.Split(vbCrLf)
+        Dim Lines() As String = Text.Split(New String() {vbCrLf, vbCr}, StringSplitOptions.None)
         For Each t As String In Lines
             Me.Texte.Add(t)
         Next
@@ -142,7 +142,7 @@ Public Class ClassInfoTexte
             For n As Integer = 1 To Texte.Count - 1
                 Dim zeileText As String = Texte(n).Trim
                 If zeileText.StartsWith("+") Then
-                    zeileText = Texte(n).Substring(1)
+                    zeileText = Texte(n).Substring(Texte(n).IndexOf("+"c) + 1)
                 End If
                 result &= "<br>" & zeileText
             Next
