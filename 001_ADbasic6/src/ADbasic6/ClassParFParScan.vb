@@ -60,7 +60,7 @@ Public Class ClassParFParScan
     End Function
 
     ''' <summary>
-    ''' Only Par and FPar line lists are sorted here; Data lists keep the order they were found in.
+    ''' Par, FPar and Data line lists are all sorted here.
     ''' </summary>
     Private Sub Sortieren()
         For t As Integer = 1 To 80
@@ -69,6 +69,11 @@ Public Class ClassParFParScan
             Next
             For Each f As DateiBenutzung In FParameter(t)
                 f.Zeilen.Sort(AddressOf Me.Sorter)
+            Next
+        Next
+        For t As Integer = 1 To 200
+            For Each d As DateiBenutzung In Datas(t)
+                d.Zeilen.Sort(AddressOf Me.Sorter)
             Next
         Next
     End Sub

@@ -161,10 +161,14 @@ Public Class ClassParFParScan
     ' $$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$$
     ' ###############################################
     Private Sub Sortieren()
-        ' Only parameter line lists are sorted; data array lists keep the order the lines were
-        ' found.
+        ' Parameter and data array line lists are both sorted.
         For Par As Integer = 1 To 80
             For Each DB As DateiBenutzung In Parameter(Par)
+                DB.Zeilen.Sort(AddressOf Sorter)
+            Next
+        Next
+        For Par As Integer = 1 To 200
+            For Each DB As DateiBenutzung In Datas(Par)
                 DB.Zeilen.Sort(AddressOf Sorter)
             Next
         Next
