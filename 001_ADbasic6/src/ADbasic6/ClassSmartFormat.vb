@@ -100,7 +100,9 @@ Public Class ClassSmartFormat
                 Exit For
             End If
         Next
-        ' pos now sits on the last space, so pos + 1 is the first character after the run.
+        ' pos now sits on the last space, so pos + 1 is the first character after the run. At the
+        ' line end no space is added.
+        If pos + 1 >= textlaenge Then Exit Sub
         einLeerzeichen(pos + 1, AnzahlLeerzeichen, operationen)
 
 
@@ -337,8 +339,9 @@ Public Class ClassSmartFormat
                 operationen.Add(New QWhale.Syntax.TextUndo(pos - AnzahlLeerzeichen, d, ""))
             End If
         Else
-            ' Before the column the gap is padded so the comment lands exactly on it.
-            operationen.Add(New QWhale.Syntax.TextUndo(pos, 0, New String(" "c, Kommentarspalte - pos2)))
+            ' Before the column the gap is padded so the comment lands exactly on it, but never to
+            ' fewer than two spaces.
+            operationen.Add(New QWhale.Syntax.TextUndo(pos, 0, New String(" "c, Math.Max(Kommentarspalte - pos2, 2 - AnzahlLeerzeichen))))
         End If
 
     End Sub

@@ -269,8 +269,9 @@ Public Class ClassSmartFormat
             End If
             Return
         End If
-        ' Pads up to the column. For example, newPos 30 with column 40 inserts 10 spaces.
-        operations.Add(New TextUndo(pos, 0, New String(" "c, Kommentarspalte - newPos)))
+        ' Pads up to the column, keeping at least two spaces. For example, newPos 30 with column 40
+        ' inserts 10 spaces.
+        operations.Add(New TextUndo(pos, 0, New String(" "c, Math.Max(Kommentarspalte - newPos, 2 - AnzahlLeerzeichen))))
     End Sub
     Private Function Formatiere_Tabs(ByVal pos As Integer, ByRef AnzahlLeerzeichen As Integer, ByVal text As String, ByVal textData() As Short, ByRef operations As ITextUndoList, ByVal Tabsize As Integer) As Integer
         Dim len As Integer = text.Length

@@ -89,6 +89,7 @@ Public Class ClassSmartFormat
                 Exit For
             End If
         Next
+        If pos + 1 >= imax Then Exit Sub
         einLeerzeichen(pos + 1, AnzahlLeerzeichen, operations)
     End Sub
 
@@ -282,7 +283,7 @@ Public Class ClassSmartFormat
             operations.Add(New QWhale.Syntax.TextUndo(pos - AnzahlLeerzeichen, AnzahlVerschieben, ""))
         Else
             'nach rechts verschieben
-            operations.Add(New QWhale.Syntax.TextUndo(pos, 0, Space(Kommentarspalte - endPos)))
+            operations.Add(New QWhale.Syntax.TextUndo(pos, 0, Space(Math.Max(Kommentarspalte - endPos, 2 - AnzahlLeerzeichen))))
         End If
     End Sub
 
