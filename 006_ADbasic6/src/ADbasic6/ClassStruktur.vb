@@ -359,7 +359,7 @@ Public Class ClassStruktur
                     Else
 
                         If Array Then
-                            text = "Dim " & Name & "[]"
+                            text = "Dim " & Name & "[] "
                         Else
                             text = "Dim " & Name & " "
                         End If
@@ -779,7 +779,7 @@ Public Class ClassStruktur
                 gefundene.Add(stve)
             End If
         Next
-        Return If(gefundene.Count > 0, st, Nothing)
+        Return If(gefundene.Count > 0, gefundene, Nothing)
     End Function
 
 
@@ -795,9 +795,8 @@ Public Class ClassStruktur
 
         Dim fktnm As String = Text
 
-        ' SucheFunktionSub hands back the whole list for the name, which can hold hidden entries
-        ' and entries of every kind. For that reason hide, processor and kind are tested again
-        ' below.
+        ' SucheFunktionSub hands back only the visible Functions and Subs of that name; processor
+        ' and line range are tested below.
         Dim stl As List(Of ClassStrukturEintrag) = SucheFunktionSub(fktnm)
         If stl IsNot Nothing Then
             For Each st As ClassStrukturEintrag In stl
