@@ -438,7 +438,7 @@ Public Class ClassTiCo
                 If Ret <> retTyp.OK Then Return Ret
 
                 'Ergebnis abholen:
-                Ret = Ergebnis_Abholen(eBefehle.Start_Process, 0, cTimeout)
+                Ret = Ergebnis_Abholen(eBefehle.Reset, 0, cTimeout)
             Finally
                 Freigabe()
             End Try
@@ -479,7 +479,7 @@ Public Class ClassTiCo
             If Ret <> retTyp.OK Then Return Ret
             Try
                 'Befehl schreiben:
-                Ret = SchreibeBefehl(eBefehle.Set_Par, par_nr - 1, new_value)
+                Ret = SchreibeBefehl(eBefehle.Set_Par, par_nr, new_value)
                 If Ret <> retTyp.OK Then Return Ret
 
                 'Ergebnis Abholen:
@@ -507,6 +507,7 @@ Public Class ClassTiCo
             Finally
                 Freigabe()
             End Try
+            If Ret <> retTyp.OK Then Return Ret
 
             AdwinDaten.TiCoVorhanden = (Ergebnis(10) > 0)
 
@@ -721,10 +722,10 @@ Public Class ClassTiCo
         Dim Fehlertext As String = ""
         Dim Zeit As Integer
 
+        Dim Reader As IO.FileStream = Nothing
         Try
             If Not FileExists(Dateiname) Then Return retTyp.Fehler
 
-            Dim Reader As IO.FileStream
             Dim BinReader As IO.BinaryReader
             Reader = New IO.FileStream(Dateiname, IO.FileMode.Open, IO.FileAccess.Read)
             BinReader = New IO.BinaryReader(Reader)
@@ -739,6 +740,7 @@ Public Class ClassTiCo
             BinReader.Close()
             Reader.Close()
         Catch
+            If Reader IsNot Nothing Then Reader.Close()
             Return retTyp.Fehler
         End Try
 
