@@ -225,14 +225,16 @@ Public Class ClassRendererToolstripOben
 
 		If Not TypeOf e.ToolStrip Is ToolStripDropDownMenu Then
 			' The gradient length is fixed at 50 pixels whatever the strip height.
-			Dim gb As New LinearGradientBrush(New PointF(0, 0), New PointF(0, 50), Color.White, ADwinRenderFarbe)
-			e.Graphics.FillRectangle(gb, e.AffectedBounds)
+			Using gb As New LinearGradientBrush(New PointF(0, 0), New PointF(0, 50), Color.White, ADwinRenderFarbe)
+				e.Graphics.FillRectangle(gb, e.AffectedBounds)
+			End Using
 		Else
-			Dim gb As New LinearGradientBrush(New PointF(0, 0), New PointF(50, 0), Color.White, ADwinRenderFarbe)
-			Dim r As RectangleF = CType(e.AffectedBounds, RectangleF)
-			e.Graphics.FillRectangle(Brushes.White, r)
-			r.Width = 25
-			e.Graphics.FillRectangle(gb, r)
+			Using gb As New LinearGradientBrush(New PointF(0, 0), New PointF(50, 0), Color.White, ADwinRenderFarbe)
+				Dim r As RectangleF = CType(e.AffectedBounds, RectangleF)
+				e.Graphics.FillRectangle(Brushes.White, r)
+				r.Width = 25
+				e.Graphics.FillRectangle(gb, r)
+			End Using
 		End If
 	End Sub
 End Class

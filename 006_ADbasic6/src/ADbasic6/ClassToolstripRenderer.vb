@@ -22,6 +22,7 @@ Public Class ClassRendererToolstripOben
             Los.Width = 25
             e.Graphics.FillRectangle(farb, Los)
         End If
+        farb.Dispose()
     End Sub
 End Class
 #Region "Renderer für die ProcessStrip rechst vom Code"
@@ -31,7 +32,7 @@ Public Class ClassRendererProcessStrip
         MyBase.OnRenderToolStripBackground(e)
         Dim los As RectangleF = e.AffectedBounds
         los.Height = los.Height + 2
-        e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), los)
+        e.Graphics.FillRectangle(SystemBrushes.Control, los)
     End Sub
     ''' <summary>
     ''' Empty so no border line is drawn.
