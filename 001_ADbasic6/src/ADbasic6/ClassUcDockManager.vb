@@ -407,7 +407,7 @@ Public Class ClassUcDockManager
         End If
 
         ' White title while focus is inside the control, matching the dark header set in Enter.
-        If Me.ActiveControl IsNot Nothing Then
+        If Me.ContainsFocus Then
             e.Graphics.DrawString(Me.Titel, Me.Font, Brushes.White, 4 + Abstand, 4.0!)
         Else
             e.Graphics.DrawString(Me.Titel, Me.Font, Brushes.Black, 4 + Abstand, 4.0!)
@@ -472,7 +472,7 @@ Public Class ClassUcDockManager
             Reg.SetValue("InfoColumnWidth" & ACH.Index, ACH.Width)
         Next
 
-        Reg.SetValue("OutputWindowHeight", FHauptform.UcAusgaben.OutputFenster.Height)
+        Reg.SetValue("OutputWindowHeight", FHauptform.UcAusgaben.Height)
         Reg.SetValue("ProjektSpalteDatei", FProject.CHDatei.Width)
         Reg.SetValue("ProjektSpaltePfad", FProject.CHPfad.Width)
 

@@ -48,8 +48,8 @@ Public Class ClassUcDockManager
     Inherits ToolStripRenderer
     Protected Overrides Sub OnRenderToolStripBackground(ByVal e As System.Windows.Forms.ToolStripRenderEventArgs)
       MyBase.OnRenderToolStripBackground(e)
-      e.Graphics.FillRectangle(New SolidBrush(SystemColors.ControlLight), e.AffectedBounds)
-      e.Graphics.DrawLine(New Pen(SystemColors.ControlDark), e.AffectedBounds.Width - 1, 0, e.AffectedBounds.Width - 1, e.AffectedBounds.Height - 1)
+      e.Graphics.FillRectangle(SystemBrushes.ControlLight, e.AffectedBounds)
+      e.Graphics.DrawLine(SystemPens.ControlDark, e.AffectedBounds.Width - 1, 0, e.AffectedBounds.Width - 1, e.AffectedBounds.Height - 1)
     End Sub
 
     Protected Overrides Sub OnRenderButtonBackground(ByVal e As System.Windows.Forms.ToolStripItemRenderEventArgs)
@@ -61,9 +61,9 @@ Public Class ClassUcDockManager
       Dim Punkte = New Point() {New Point(0, 0), New Point(CInt(Rechteck.Width) - 3, 0), New Point(CInt(Rechteck.Width - 1), 2), New Point(CInt(Rechteck.Width) - 1, CInt(Rechteck.Height) - 3), New Point(CInt(Rechteck.Width) - 3, CInt(Rechteck.Height) - 1), New Point(0, CInt(Rechteck.Height) - 1)}
       If CType(e.Item, ToolStripButton).Selected Then
         e.Item.BackColor = SystemColors.ControlLightLight
-        e.Graphics.FillRectangle(New SolidBrush(SystemColors.ControlLightLight), e.Item.Bounds)
+        e.Graphics.FillRectangle(SystemBrushes.ControlLightLight, e.Item.Bounds)
       End If
-      e.Graphics.DrawLines(New Pen(SystemColors.ControlDark), Punkte)
+      e.Graphics.DrawLines(SystemPens.ControlDark, Punkte)
 
     End Sub
 
@@ -225,7 +225,7 @@ Public Class ClassUcDockManager
     Try
       Dim Frm = CType(CType(sender, ToolStripButton).Tag, FrmMuster)
       Dim ParentPan = CType(Frm.PanMain.Parent, Panel)
-      If Frm IsNot ParentPan.Controls(0) Then
+      If Frm.PanMain IsNot ParentPan.Controls(0) Then
         Dim Traffer As Boolean = False
         ' If the call sets Traffer to True, the selected panel is not brought to the front.
         CType(ParentPan.Controls(0), PanelEx).doEventInDenHintergrund(Traffer)
@@ -388,7 +388,7 @@ Public Class ClassUcDockManager
       Versatz = 16
     End If
     ' White text when focus is inside, matching the blue header set on Enter. Black otherwise.
-    If Me.ActiveControl IsNot Nothing Then
+    If Me.ContainsFocus Then
       e.Graphics.DrawString(Titel, Me.Font, Brushes.White, 4 + Versatz, 4)
     Else
       e.Graphics.DrawString(Titel, Me.Font, Brushes.Black, 4 + Versatz, 4)
@@ -443,7 +443,7 @@ Public Class ClassUcDockManager
         Reg.SetValue("InfoColumnWidth" & C.Index, C.Width)
       Next
     End With
-    Reg.SetValue("OutputWindowHeight", FHauptform.UcAusgaben.OutputFenster.Height)
+    Reg.SetValue("OutputWindowHeight", FHauptform.UcAusgaben.Height)
 
     Reg.SetValue("ProjektSpalteDatei", FProject.CHDatei.Width)
     Reg.SetValue("ProjektSpaltePfad", FProject.CHPfad.Width)
@@ -461,12 +461,14 @@ Public Class ClassUcDockManager
     For i As Integer = 0 To 3
       Wert = Reg.getValue("ToolboxWindow" & i.ToString, "")
       If Wert = "" Then
+        Reg.close()
         Return False
       End If
       ' Each value is "Name Position" split at the space, e.g. "FPar Oben" gives {"FPar", "Oben"}.
       ' A window name containing a space fails the two-part check.
       Daten(i) = Wert.Split(" "c)
       If Daten(i).GetLength(0) <> 2 Then
+        Reg.close()
         Return False
       End If
     Next
@@ -567,7 +569,7 @@ Public Class ClassUcDockManager
       If Rect.Width > 0 Then
         Dim Screen As Rectangle = System.Windows.Forms.Screen.FromControl(FHauptform).WorkingArea
 
-        If Rect.X < Screen.Right Or Rect.Y < Screen.Bottom Then
+        If Rect.X < Screen.Right And Rect.Y < Screen.Bottom Then
           With FHauptform
             .Location = New Point(Rect.X, Rect.Y)
             .Size = New Size(Rect.Width, Rect.Height)
