@@ -50,7 +50,11 @@ Public Class FBeschreibung
         If Ls Is Nothing Then Exit Sub
 
         ' Clearing also drops the designer's placeholder pages and any tabs from an earlier call.
-        Me.TC.TabPages.Clear()
+        For iSeite As Integer = Me.TC.TabPages.Count - 1 To 0 Step -1
+            Dim AlteSeite As TabPage = Me.TC.TabPages(iSeite)
+            Me.TC.TabPages.RemoveAt(iSeite)
+            AlteSeite.Dispose()
+        Next
         Me.Edits.Clear()
 
 

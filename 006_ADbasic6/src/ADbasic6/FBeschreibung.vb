@@ -64,24 +64,28 @@ Public Class FBeschreibung
         ' Struktur laden starten
         Dim om As List(Of ClassStruktur.ClassStrukturEintrag) = DirectCast(AP.Struktur.HT(strName.ToLower), List(Of ClassStruktur.ClassStrukturEintrag))
         If Not om Is Nothing Then
-            TC.TabPages.Clear()
+            For iSeite As Integer = TC.TabPages.Count - 1 To 0 Step -1
+                Dim AlteSeite As TabPage = TC.TabPages(iSeite)
+                TC.TabPages.RemoveAt(iSeite)
+                AlteSeite.Dispose()
+            Next
             Edits.Clear()
 
             For Each Eintrag As ClassStruktur.ClassStrukturEintrag In om
 
                 ' Offset is the number of existing comment lines above the cursor that will be
                 ' replaced. Zero means nothing is deleted and the block is collapsed afterwards.
-                If Not Eintrag.InfoTexte Is Nothing Then offset = Eintrag.InfoTexte.AnzahlZeilen
+                offset = If(Eintrag.InfoTexte Is Nothing, 0, Eintrag.InfoTexte.AnzahlZeilen)
                 typ = Eintrag.EintragTyp
 
                 If Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub Or _
                     Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Function Then
                     'in Prozedur Dim Globale Variable
-                    If Eintrag.VonZeile = intZeile Then
+                    If Eintrag.VonZeile = -1 Then
                         Dim beschreibung As String = ""
                         If Not Eintrag.InfoTexte Is Nothing Then _
                             beschreibung = Eintrag.InfoTexte.Beschreibung
-                        neuerTab(Se, If(Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub, "Sub " + strName, "Fucnction "), "", beschreibung)
+                        neuerTab(Se, If(Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub, "Sub " + strName, "Function " + strName), "", beschreibung)
 
                         ' Parameter descriptions are indexed from 1.
                         i = 1
