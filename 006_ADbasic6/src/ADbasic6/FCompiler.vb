@@ -259,7 +259,7 @@ Public Class FCompiler
                             Select Case Option_
                                 Case "Timer".ToUpper
                                     EditorOptions.EventSource = "/ET "
-                                Case "Event".ToUpper
+                                Case "Extern".ToUpper, "Event".ToUpper
                                     EditorOptions.EventSource = "/EE "
                                 Case "None".ToUpper
                                     EditorOptions.EventSource = "/EN "
@@ -290,7 +290,7 @@ Public Class FCompiler
 
                             End Select
                         Case "Processnumber".ToUpper
-                            EditorOptions.Processnumber = "/P" & Zahl & " "
+                            EditorOptions.Processnumber = "/PN" & Zahl & " "
                         Case "Priority".ToUpper
                             Select Case Option_
                                 Case "HI".ToUpper
@@ -350,9 +350,9 @@ Public Class FCompiler
                         Case "TimingAnalyzer".ToUpper
                             Select Case Option_
                                 Case "Ja".ToUpper, "J", "YES", "Y"
-                                    EditorOptions.ExtOutput = "/T "
+                                    EditorOptions.TimingAnalyzer = "/T "
                                 Case "Nein".ToUpper, "N", "NO"
-                                    EditorOptions.ExtOutput = " "
+                                    EditorOptions.TimingAnalyzer = " "
                                 Case Else
                                     OptionsMeldung.Add(String.Format("@@@ Fehler in Zeile {0} : {1} ", j, Parameter))
                                     Exit For
@@ -395,8 +395,8 @@ Public Class FCompiler
 
     End Sub
     ''' <summary>
-    ''' Overwrites the file with the text as one line in ISO-8859-1. Any exception gives False.
-    ''' Close sits in Finally so the handle is released even when the write fails.
+    ''' Overwrites the file with the text as one line in ISO-8859-1. Any exception is reported and
+    ''' gives False. Close sits in Finally so the handle is released even when the write fails.
     ''' </summary>
     Private Function Makedatei_anlegen(ByVal Datei As String, ByVal Text As String) As Boolean
         Dim ok As Boolean = False
@@ -410,6 +410,7 @@ Public Class FCompiler
                 MY_File.Close()
             End Try
         Catch ex As Exception
+            Fehlermeldung(ex, Me)
         End Try
 
         Return ok
@@ -574,11 +575,11 @@ Public Class FCompiler
                 Dim pos As Integer = s.IndexOf("%")
                 If pos > 0 Then
                     Try
-                        s = s.Substring(0, pos)
                         ' The progress bar keeps its default range of 0..100.
-                        BackgroundWorker.ReportProgress(Integer.Parse(s))
+                        BackgroundWorker.ReportProgress(Integer.Parse(s.Substring(0, pos)))
                         Application.DoEvents()
                     Catch ex As Exception
+                        A.CompilerText.Add(s)
                     End Try
 
 
@@ -588,11 +589,10 @@ Public Class FCompiler
             End If
         End While
 
-        ' Drains what is still buffered after exit. Lines with '%' are dropped, and an empty line
-        ' stops the loop just as end of stream does.
+        ' Drains what is still buffered after exit. Lines with '%' and empty lines are dropped.
         s = A.P.StandardOutput.ReadLine
-        While s <> vbNullString
-            If s.IndexOf("%") < 0 Then A.CompilerText.Add(s)
+        While s IsNot Nothing
+            If s <> "" AndAlso s.IndexOf("%") < 0 Then A.CompilerText.Add(s)
             s = A.P.StandardOutput.ReadLine()
         End While
         e.Result = True
@@ -689,7 +689,7 @@ Public Class FCompiler
             P.Start()
         Catch ex As Exception
             Fehlermeldung(ex, Me)
-
+            Return False
         End Try
         BackgroundWorker.RunWorkerAsync(IP)
         ProgressBar.Value = 0
@@ -755,7 +755,7 @@ Public Class FCompiler
             P.Start()
         Catch ex As Exception
             Fehlermeldung(ex, Me)
-
+            Return False
         End Try
         BackgroundWorker.RunWorkerAsync(IP)
         ProgressBar.Value = 0
