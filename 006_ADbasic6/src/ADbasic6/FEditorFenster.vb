@@ -178,13 +178,15 @@ Public Class FEditorFenster
 
     Public Function Datei_SpeichernAls(ByVal Dateiname As String, ByVal DateiTyp As ClassDateiInfo.eDateityp, Optional ByVal Modified_zuruecksetzen As Boolean = True) As Boolean 'False bei Abbruch
         ' The watcher is off so this save does not raise the reload question. On success it is
-        ' switched back on only through Infos_Setzen, so with Modified_zuruecksetzen False it
-        ' stays off.
+        ' switched back on through Infos_Setzen, or directly after a copy to another file with
+        ' Modified_zuruecksetzen False. A copy over the own file (the scan's INC swap) leaves it off.
         Filewatcher_Ausschalten()
 
         If DateiInfo.Datei_SpeichernAls(Dateiname, DateiTyp, Modified_zuruecksetzen) Then
             If Modified_zuruecksetzen Then
                 Infos_Setzen(Dateiname)
+            ElseIf Not String.Equals(Dateiname, DateiInfo.DateiNameMitPfad, StringComparison.OrdinalIgnoreCase) Then
+                Filewatcher_einstellen()
             End If
         Else
             Filewatcher_einstellen()
@@ -285,7 +287,7 @@ Public Class FEditorFenster
             Me.SyntaxEdit.SaveStream(ms, New Serialization.RtfExport)
             Dim barr As Byte() = ms.ToArray
             Dim Stri As String = Encoding.UTF8.GetString(barr)
-            Dim w As New IO.StreamWriter(Datei)
+            Using w As New IO.StreamWriter(Datei)
             Dim Stri2 As String = Stri.Replace("\rtf1\ansi", "\rtf1\ansicpg1252\uc1")
             For Each c As Char In Stri2
                 ' Characters above 127 are written as \'hex of their ANSI code, so the file holds
@@ -297,6 +299,7 @@ Public Class FEditorFenster
                 End If
             Next
             w.Close()
+            End Using
         Finally
             Parser.BenutzeCustomDraw = True
         End Try
