@@ -347,7 +347,7 @@ Partial Public Class FHauptform
         Dim MyActiveEditor As FEditorFenster = Me.ActiveMdiEditorFenster
         ' The file name comparison ignores case. A file that no longer exists ends the jump after
         ' only the origin has been recorded.
-        If Datei.ToUpper <> MyActiveEditor.DateiInfo.DateiNameMitPfad.ToUpper AndAlso Not IstDieDateiBereitsOffenUndSIchtbar(Datei) Then
+        If (MyActiveEditor Is Nothing OrElse Datei.ToUpper <> MyActiveEditor.DateiInfo.DateiNameMitPfad.ToUpper) AndAlso Not IstDieDateiBereitsOffenUndSIchtbar(Datei) Then
             If FileExists(Datei) Then
                 neues_Editorfenster(Datei, True, False)
             Else
@@ -357,6 +357,9 @@ Partial Public Class FHauptform
         ' The active editor is read again here because opening a new editor window changes which
         ' window is active.
         MyActiveEditor = Me.ActiveMdiEditorFenster
+        If MyActiveEditor Is Nothing Then
+            Exit Sub
+        End If
         MyActiveEditor.SyntaxEdit.Focus()
         MyActiveEditor.SyntaxEdit.MoveToLine(ZeileNr - 1)
         'merken nach stoppen
@@ -368,11 +371,11 @@ Partial Public Class FHauptform
 
 
     Private Sub doRTFExport()
-        ' Any exception from the export is caught and discarded, so this menu item never reports
-        ' an error.
+        ' Any exception from the export is caught and shown to the user in a message box.
         Try
             Me.ActiveMdiEditorFenster.Export_als_RTF()
         Catch ex As Exception
+            MessageBox.Show(oberstes_Fenster(), ex.Message, "RTF export", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub doRTFExport_mit_gleichem_Dateinamen(ByVal Dokument_schliessen As Boolean)
@@ -386,6 +389,7 @@ Partial Public Class FHauptform
                 Fenster.Close()
             End If
         Catch ex As Exception
+            MessageBox.Show(oberstes_Fenster(), ex.Message, "RTF export", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
