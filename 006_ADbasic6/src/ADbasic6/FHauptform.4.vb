@@ -127,6 +127,7 @@ Partial Public Class FHauptform ' CodeDokumStart Hauptform (Variablendeklaration
                     clADwinTimer.Timer_ist_an = True
                     ActionEnableTimer.Checked = True
                 Catch ex As ADwinSystemException
+                    ToolStripStatusLabel.Text = "ADwin is not initialized"
                     ADwinFehlermeldung(ex, "Boot " & StringCode, Me)
                     tslNetwork.Text = "Error"
                     tslNetwork.ToolTipText = ex.Message
