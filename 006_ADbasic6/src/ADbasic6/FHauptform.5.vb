@@ -66,7 +66,7 @@ Partial Public Class FHauptform
             UcAusgaben.OutputFenster.NeueZeile("File '" & BinDatei & "' not found !", False, True)
           Else
             clADwinTimer.ADwinDevice.Processes.Load(BinDatei, 1)
-            UcAusgaben.OutputFenster.NeueZeile("Load '" & BinDatei & "'        ( " & System.IO.File.GetLastAccessTime(BinDatei).ToString & " )", False, True)
+            UcAusgaben.OutputFenster.NeueZeile("Load '" & BinDatei & "'        ( " & System.IO.File.GetLastWriteTime(BinDatei).ToString & " )", False, True)
             count = count + 1
             If My.Forms.FCompilerOptions.blnAutostart Then
               ' Starten
@@ -163,7 +163,7 @@ Partial Public Class FHauptform
     ' Changed includes, BAS files and the project are saved first, because the build reads every
     ' file from disk through a new editor.
     Geaenderte_Includes_Speichern()
-    Geaenderte_BAS_Projektdateien_Speichern()
+    If Not Geaenderte_BAS_Projektdateien_Speichern() Then Exit Sub
     Geaendertes_Projekt_Speichern()
     '### Vorbereiten
     If My.Forms.FProject.PreBuild(UcAusgaben.OutputFenster, If(NurSelected, "MSB", "MAB")) = False Then Exit Sub
