@@ -20,9 +20,11 @@ Partial Public Class FHauptform
         '------------------------------------------------------------------------------------------
         'Start des Programms, startet im Hintergrund, dabei das Fenster nicht anzeigen
         If Unsichtbar_Starten = True Then
-            ' The form is hidden before it is first shown, so a background start never shows the
-            ' window.
+            ' The form is hidden, made transparent and kept off the taskbar before it is first
+            ' shown, so a background start never shows the window.
             Me.Visible = False
+            Me.Opacity = 0
+            Me.ShowInTaskbar = False
         End If
         '------------------------------------------------------------------------------------------
 
@@ -410,9 +412,6 @@ Partial Public Class FHauptform
                                 clADwinTimer.ADwinDevice.Processes(Zaehler).Start()
                             End If
                         Next Zaehler
-
-                        MessageBox.Show("Error in Parameter " + Parameter, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        Return False
                     '----------------------------------------------------------------
 
                     Case "/P"
