@@ -225,7 +225,9 @@ Partial Public Class FHauptform
 
     Public Sub New()
         'Wurde von mir eingefügt.
-        DPIFaktor = Me.CreateGraphics.DpiX / 96
+        Using G As System.Drawing.Graphics = Me.CreateGraphics
+            DPIFaktor = G.DpiX / 96
+        End Using
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
 
@@ -347,7 +349,7 @@ Partial Public Class FHauptform
                 ' point at the name the user knows. Only the first match in a line is replaced.
                 If Originaldateiname <> "" Then
                     Dim pos As Integer = EinzeilenText.ToUpper.IndexOf(ADBasicBasDatei.ToUpper)
-                    If pos > 0 Then
+                    If pos >= 0 Then
                         EinzeilenText = EinzeilenText.Remove(pos, ADBasicBasDatei.Length)
                         EinzeilenText = EinzeilenText.Insert(pos, Originaldateiname)
                     End If
@@ -516,7 +518,9 @@ Partial Public Class FHauptform
                             Case FDateiGeaendertDialog.eReturnwert.Laden
                                 EF.DateiInfo.Datei_Laden(EF.DateiInfo.DateiNameMitPfad, False)
                             Case FDateiGeaendertDialog.eReturnwert.Speichern
-                                Speichern(EF)
+                                If Speichern(EF) = False Then
+                                    SpeichernOK = False
+                                End If
                             Case FDateiGeaendertDialog.eReturnwert.Abbrechen
                                 SpeichernOK = False
                         End Select
@@ -603,14 +607,14 @@ Partial Public Class FHauptform
                     If FileExists(TempDateiname) Then
                         System.IO.File.Delete(TempDateiname)
                     End If
-                    ' The restore steps are queued before any file is touched, so they exist even
-                    ' if the copy, delete or save below fails.
+                    System.IO.File.Copy(Originaldateiname, TempDateiname)
+                    ' The restore steps are queued once the backup exists, so they exist even
+                    ' if the delete or save below fails.
                     Operationen.Neue_Operation(ClassDateiOperationen.eOperation.Loeschen, Originaldateiname, "")
                     Operationen.Neue_Operation(ClassDateiOperationen.eOperation.Kopieren, TempDateiname, Originaldateiname)
                     Operationen.Neue_Operation(ClassDateiOperationen.eOperation.Loeschen, TempDateiname, "")
 
 
-                    System.IO.File.Copy(Originaldateiname, TempDateiname)
                     System.IO.File.Delete(Originaldateiname)
                     If EF.Datei_SpeichernAls(Originaldateiname, EF.DateiInfo.DateiTyp, False) = False Then
                         Return False
