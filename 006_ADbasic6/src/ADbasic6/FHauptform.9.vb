@@ -128,7 +128,7 @@ Partial Public Class FHauptform
 
                                             If Not (EWOG.DateiInfo.DateiTyp = ClassDateiInfo.eDateityp.BAS) Then Exit Sub
 
-                                            If EWOG.DateiInfo.Geaendert Or Editor.DateiInfo.Hat_sich_die_Quelldatei_geaendert Then
+                                            If EWOG.DateiInfo.Geaendert Or EWOG.DateiInfo.Hat_sich_die_Quelldatei_geaendert Then
                                                 OutputDatei = Path.ChangeExtension(EWOG.DateiInfo.DateiNameMitPfad, ".sav.bas")
                                                 dat.Neue_Operation(ClassDateiOperationen.eOperation.Loeschen, OutputDatei, "")
                                                 EWOG.Datei_SpeichernAls(OutputDatei, ClassDateiInfo.eDateityp.BAS, False)
@@ -169,10 +169,12 @@ Partial Public Class FHauptform
                     ParFParScan.Benutzung_Berechnen(Editor, FPar, True, UcAusgaben.ParameterScan.LVDetails)
                 End Try
             Finally
-                ' Queued deletions of temporary copies run only here, after the usage has been
+                ' Queued deletions of temporary copies run here, after the usage has been
                 ' computed from them, including after every Exit Sub above.
                 dat.Ausfuehren()
             End Try
+        Else
+            dat.Ausfuehren()
         End If
 
     End Sub
@@ -217,8 +219,8 @@ Partial Public Class FHauptform
     End Sub
 
     ''' <summary>
-    ''' Finally runs on every exit, so PostBuild runs even after a failed PreBuild, a compiler error
-    ''' or an early Return False. A failed PostBuild only changes the result when the Try block
+    ''' Finally runs on every exit, so PostBuild runs after a compiler error too, but only once the
+    ''' PreBuild step has passed. A failed PostBuild only changes the result when the Try block
     ''' reached its end, because an earlier Return has already fixed the value.
     ''' </summary>
     Public Function BinDateiErstellen(ByVal Editor As FEditorFenster, ByVal OutputLoeschen As Boolean, ByVal TypErstellung As eTypErstellung, Optional ByVal ADwinCLib As Boolean = False) As Boolean
@@ -231,6 +233,7 @@ Partial Public Class FHauptform
         Dim Ergebnis As Boolean
         Dim CompilerDatei As String = "TiCoBasic.bas".ToLower
         Dim CompilerConfigFile As String = ""
+        Dim BuildGestartet As Boolean = False
 
         OutputDatei = ""
         DummyString = ""
@@ -302,6 +305,7 @@ Partial Public Class FHauptform
                     End Select
                 End If
             End If
+            BuildGestartet = True
 
             Select Case TypErstellung
                 Case eTypErstellung.CreateCallTreeInfoFile
@@ -353,7 +357,7 @@ Partial Public Class FHauptform
                 Ergebnis = False
             End If
         Finally
-            If OutputLoeschen AndAlso Editor IsNot Nothing Then
+            If BuildGestartet AndAlso OutputLoeschen AndAlso Editor IsNot Nothing Then
                 If FProject.IstDieDateiImProjekt(Editor.DateiInfo.DateiNameMitPfad) Then
                     Select Case TypErstellung
                         Case eTypErstellung.Compile
@@ -391,6 +395,7 @@ Partial Public Class FHauptform
         Dim OutputDatei As String
         Dim Endung As String
         Dim Ergebnis As Boolean
+        Dim BuildGestartet As Boolean = False
 
         OutputDatei = ""
         Ergebnis = True
@@ -398,7 +403,7 @@ Partial Public Class FHauptform
         Try
             AlleFehler_Loeschen(True)
             Geaenderte_Includes_Speichern()
-            Geaenderte_BAS_Projektdateien_Speichern()
+            If Not Geaenderte_BAS_Projektdateien_Speichern() Then Return False
             Geaendertes_Projekt_Speichern()
 
             Endung = ".TI" & FCompilerOptions.TiCoNr.Trim
@@ -431,6 +436,7 @@ Partial Public Class FHauptform
                         End If
                 End Select
             End If
+            BuildGestartet = True
 
             UcAusgaben.OutputFenster.Refresh()
 
@@ -464,7 +470,7 @@ Partial Public Class FHauptform
 
             If Not FCompiler.isExtOutput Then ADbasic_Zusatzdateien_Loeschen(OutputDatei)
         Finally
-            If FProject.IstDieDateiImProjekt(E.DateiInfo.DateiNameMitPfad) Then
+            If BuildGestartet AndAlso FProject.IstDieDateiImProjekt(E.DateiInfo.DateiNameMitPfad) Then
                 Select Case TypErstellung
                     Case eTypErstellung.Compile
                         ' PostBuild results are ignored here and do not change the return value.
