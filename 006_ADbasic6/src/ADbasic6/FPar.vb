@@ -268,12 +268,16 @@ Partial Public Class FPar
 
         Dim r As System.Drawing.Rectangle = e.CellBounds
 
-        e.Graphics.FillRectangle(New System.Drawing.SolidBrush(Farbe), New Rectangle(r.X + 1, r.Y, r.Width - 1, r.Height))
+        Using b As New System.Drawing.SolidBrush(Farbe)
+            e.Graphics.FillRectangle(b, New Rectangle(r.X + 1, r.Y, r.Width - 1, r.Height))
+        End Using
         e.PaintContent(e.CellBounds)
 
         e.CellBounds.Offset(5, 0)
 
-        e.Graphics.DrawRectangle(New Pen(Me.DgvParameter.GridColor), e.CellBounds)
+        Using p As New Pen(Me.DgvParameter.GridColor)
+            e.Graphics.DrawRectangle(p, e.CellBounds)
+        End Using
 
 
         ' Handled stops the default painting, so the fill, content and border above are all that
@@ -284,7 +288,9 @@ Partial Public Class FPar
     End Sub
     Private Sub DataGridView1_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles DgvParameter.RowPostPaint
         ' Paints over the row header and writes a 1-based number, so row 0 shows "1".
-        e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), New RectangleF(e.RowBounds.X + 2, e.RowBounds.Y + 2, 20, e.RowBounds.Height - 4))
+        Using b As New SolidBrush(SystemColors.Control)
+            e.Graphics.FillRectangle(b, New RectangleF(e.RowBounds.X + 2, e.RowBounds.Y + 2, 20, e.RowBounds.Height - 4))
+        End Using
         e.Graphics.DrawString((e.RowIndex + 1).ToString(), DgvParameter.Font, Brushes.Black, e.RowBounds.X + 2, e.RowBounds.Y + 1)
     End Sub
     Public Function Eingabe_Pruefen(ByVal Text As String) As Boolean
@@ -336,12 +342,14 @@ Partial Public Class FPar
         Datagrid_enabled = False
     End Sub
     Private Sub DgvParameter_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DgvParameter.ColumnHeaderMouseClick
-        ' Only the Par header flips the global state, but any header click copies it to every row,
-        ' which discards all single-row settings.
-        If e.ColumnIndex = 0 Then Par_Hexanzeige(0) = Not Par_Hexanzeige(0)
-        For i = 1 To 80
-            Par_Hexanzeige(i) = Par_Hexanzeige(0)
-        Next
+        ' Only the Par header flips the global state and copies it to every row,
+        ' which replaces all single-row settings.
+        If e.ColumnIndex = 0 Then
+            Par_Hexanzeige(0) = Not Par_Hexanzeige(0)
+            For i = 1 To 80
+                Par_Hexanzeige(i) = Par_Hexanzeige(0)
+            Next
+        End If
     End Sub
     Private Sub DgvParameter_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DgvParameter.RowHeaderMouseClick
         ' The new format only shows on the next Werte_anzeigen call, because no repaint happens
