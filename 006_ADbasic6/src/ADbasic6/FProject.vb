@@ -42,12 +42,12 @@ Public Class FProject : Inherits FrmMuster
             Dim deserializer As New XmlSerializer(ProjektEinstellungen.GetType)
             Dim Stream As FileStream = Nothing
             Try
-                Stream = New FileStream(Dateiname, FileMode.Open)
+                Stream = New FileStream(Dateiname, FileMode.Open, FileAccess.Read)
                 ' Assigning the WithEvents field rebinds EinstellungenGeaendert to the
                 ' deserialized object.
                 ProjektEinstellungen = deserializer.Deserialize(Stream)
             Finally
-                Stream.Close()
+                If Stream IsNot Nothing Then Stream.Close()
             End Try
             For Each sEintrag As String In ProjektEinstellungen.OtherFiles
                 Dim sOtherFile As String = sEintrag.Replace("\"c, Path.DirectorySeparatorChar)
@@ -278,6 +278,7 @@ Public Class FProject : Inherits FrmMuster
             ProzessNr = FE.DateiInfo.Processnumber
             Hi = FE.DateiInfo.PrioritaetHi
             EventSource = FE.DateiInfo.Eventsource
+            If FE IsNot EditorFenster Then FE.Dispose()
         End Sub
 
         Public Shared Sub ClearSelected()
@@ -694,6 +695,7 @@ Public Class FProject : Inherits FrmMuster
                     frmHauptform.AddRecentProjectsEntry(strDateiname)
                 Else
                     Fehlermeldung(eFehlermeldung.Ungueltige_Projektdatei, strDateiname)
+                    Exit Sub
                 End If
                 sr.Close()
             End Using
@@ -814,7 +816,7 @@ Public Class FProject : Inherits FrmMuster
         End Try
 
         For Each LVI As ListViewItem In ListView.Items
-            Dim D2 As String = Path.Combine(LVI.SubItems(1).Text, LVI.Text)
+            Dim D2 As String = LVI.ToolTipText
             Try
                 D2 = Path.GetFullPath(D2).ToUpper
             Catch ex As Exception
@@ -950,7 +952,7 @@ Public Class FProject : Inherits FrmMuster
                     p1 = s.Split(New Char() {" "c}, 2)
                 End If
                 Try
-                    Dim p As New Process()
+                    Using p As New Process()
                     If p1.GetLength(0) > 1 Then
                         p.StartInfo.Arguments = p1(1)
                     End If
@@ -966,12 +968,13 @@ Public Class FProject : Inherits FrmMuster
                     Loop Until p.HasExited
                     ' A non-zero exit code stops the remaining commands and returns False.
                     If p.ExitCode <> 0 Then Output.NeueZeile("Error: Exitcode=" & p.ExitCode.ToString & " file: " & p1(0), False, True) : Return False
+                    End Using
                 Catch ex As Exception
                     Output.NeueZeile("Error: " & ex.Message & " file: " & p1(0), False, True) : Return False
                 End Try
             Next
         Catch ex As Exception
-            Output.NeueZeile("Error: " & ex.Message & " file: ", False, True)
+            Output.NeueZeile("Error: " & ex.Message & " file: ", False, True) : Return False
         End Try
         Return True
     End Function
@@ -1002,11 +1005,12 @@ Public Class FProject : Inherits FrmMuster
                     Else
                         Dim E1() As String = P.Split(New Char() {","c})
                         e.Graphics.DrawImage(IL.Images(If(E1(0) = "T", 3, 4)), e.Bounds.Location)
-                        Dim B As New SolidBrush(If(E1(2) = "H", Color.Red, Color.Blue))
+                        Using B As New SolidBrush(If(E1(2) = "H", Color.Red, Color.Blue))
                         Dim p0 As Point = e.Bounds.Location
                         p0.X += 20
                         p0.Y += 2
                         e.Graphics.DrawString(E1(1), ListView.Font, B, p0)
+                        End Using
                     End If
                 End If
             Else
