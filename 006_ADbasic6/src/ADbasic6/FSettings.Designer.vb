@@ -1155,7 +1155,7 @@ Partial Class FSettings
         'CBTGraph
         '
         Me.CBTGraph.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-        Me.CBTGraph.ImageIndex = 6
+        Me.CBTGraph.ImageIndex = 1
         Me.CBTGraph.ImageList = Me.ILADtools
         Me.CBTGraph.Location = New System.Drawing.Point(18, 60)
         Me.CBTGraph.Name = "CBTGraph"
@@ -1168,7 +1168,7 @@ Partial Class FSettings
         'CBADtools
         '
         Me.CBADtools.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-        Me.CBADtools.ImageIndex = 11
+        Me.CBADtools.ImageIndex = 0
         Me.CBADtools.ImageList = Me.ILADtools
         Me.CBADtools.Location = New System.Drawing.Point(18, 19)
         Me.CBADtools.Name = "CBADtools"
