@@ -41,13 +41,15 @@ Public Class FrmMuster
             intStartpunkt = 16
         End If
 
-        e.Graphics.DrawString(Me.Text, New Font(Me.Font, FontStyle.Bold), Brushes.Black, 6 + intStartpunkt, 6)
+        Using fntFett As New Font(Me.Font, FontStyle.Bold), fntNormal As New Font(Me.Font, FontStyle.Regular)
+        e.Graphics.DrawString(Me.Text, fntFett, Brushes.Black, 6 + intStartpunkt, 6)
 
-        intStartpunkt += CInt(e.Graphics.MeasureString(Me.Text, New Font(Me.Font, FontStyle.Bold)).Width)
+        intStartpunkt += CInt(e.Graphics.MeasureString(Me.Text, fntFett).Width)
 
         ' Description starts 10 px after the bold title; with icon and a 60 px title: 10+16+60 =
         ' 86.
-        e.Graphics.DrawString(Me.Beschreibung, New Font(Me.Font, FontStyle.Regular), Brushes.Black, 10 + intStartpunkt, 6)
+        e.Graphics.DrawString(Me.Beschreibung, fntNormal, Brushes.Black, 10 + intStartpunkt, 6)
+        End Using
 
 
     End Sub
