@@ -85,7 +85,7 @@ Module ModulGlobal
             Try
                 Wert = RegKey.GetValue("TiCoBasicDebug", "")
                 TiCoBasicCompilerExe = CStr(Wert).ToUpper
-                If FileExists(Application.StartupPath & "\ADbasicCompiler.exe") Then ADbasicCompilerExe = Application.StartupPath & "\TiCoBasicCompiler.exe"
+                If FileExists(Application.StartupPath & "\TiCoBasicCompiler.exe") Then TiCoBasicCompilerExe = Application.StartupPath & "\TiCoBasicCompiler.exe"
                 If (TiCoBasicCompilerExe = "") Then
                     Wert = RegKey.GetValue("TiCoBasic", "")
                     TiCoBasicCompilerExe = CStr(Wert).ToUpper
@@ -250,10 +250,11 @@ Module ModulGlobal
 
         If (FileExists(ADbasic)) Then
             'Umlaute u.a. werden durch die Argumente nicht erkannt, trotz Encoding.Default oder Unicode (Win XP default) -> Kommandozeilenargument fnfnam
-            Dim Box As New System.Diagnostics.Process()
-            Box.StartInfo.FileName = ADbasic
-            Box.StartInfo.Arguments = Chr(34) & Dateiname & Chr(34)
-            Box.Start()
+            Using Box As New System.Diagnostics.Process()
+                Box.StartInfo.FileName = ADbasic
+                Box.StartInfo.Arguments = Chr(34) & Dateiname & Chr(34)
+                Box.Start()
+            End Using
         End If
 
     End Sub
