@@ -52,7 +52,7 @@ Public Class DeviceBox
       ADIO_vorhanden = 0
     End Try
 
-    If ADIO_vorhanden = 1 Then
+    If ADIO_vorhanden = 1 AndAlso bekannte_adressen > 0 Then
       ' The array is sized from the first call's count. DeviceNrs(0) is passed by reference as the
       ' start of the buffer.
       Dim DeviceNrs(bekannte_adressen - 1) As Short

@@ -446,10 +446,10 @@ Partial Public Class DeviceBox
         Catch ex As Exception
             sresult = 0
         End Try
-        If sresult = 1 Then
+        If sresult = 1 AndAlso Anzahl > 0 Then
             Dim Liste(0 To Anzahl - 1) As Short
-            ' Passing the first element ByRef lets the native call fill the whole array; a count
-            ' of 0 gives an empty array.
+            ' Passing the first element ByRef lets the native call fill the whole array; the count
+            ' is at least 1 here.
             Get_Known_Deviceno(Liste(0), Anzahl)
             Array.Sort(Liste)
             Dim Ergebnis As Integer
@@ -515,7 +515,8 @@ Partial Public Class DeviceBox
         Dim DI_Selected As Boolean = (e.State And DrawItemState.Selected) <> 0
         If DI_Focus Then e.DrawFocusRectangle()
         Dim DV As DeviceEintrag = CType(Items(e.Index), DeviceEintrag)
-        Dim BF As Brush = New SolidBrush(ForeColor)
+        Using FB As New SolidBrush(ForeColor)
+        Dim BF As Brush = FB
 
         If DI_Disabled Then
             BF = Brushes.Gray
@@ -523,7 +524,7 @@ Partial Public Class DeviceBox
 
             If DI_Selected Then BF = SystemBrushes.HighlightText
             ' White box behind the icon; white is the image list's transparent color.
-            e.Graphics.FillRectangle(New SolidBrush(Color.White), New Rectangle(2, e.Bounds.Top + 1, 30, 16))
+            e.Graphics.FillRectangle(Brushes.White, New Rectangle(2, e.Bounds.Top + 1, 30, 16))
 
         End If
         ' The number is shown in hex, for example 10 as "A".
@@ -541,6 +542,7 @@ Partial Public Class DeviceBox
             Case Else
 
         End Select
+        End Using
 
     End Sub
 
