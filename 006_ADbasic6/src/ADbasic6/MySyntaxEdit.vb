@@ -152,8 +152,8 @@ Public Class MySyntaxEdit
         With CodeCompletionHint
             ' The casts hold because CreatePopupControl returns MyCompletionHint; the lexer is
             ' copied on every show, since the constructor copied it only once.
-            CType(CType(.PopupControl, MyCompletionHint).SyntaxPaint, MyHintSyntaxPaint).AdwinParser = CType(Me.Lexer, AdwinParser)
-            DirectCast(CodeCompletionHint, QWhale.Editor.ISyntaxPaint).Lexer = Me.Lexer
+            CType(CType(.PopupControl, MyCompletionHint).SyntaxPaint, MyHintSyntaxPaint).AdwinParser = TryCast(Me.Lexer, AdwinParser)
+            CType(.PopupControl, MyCompletionHint).SyntaxPaint.Lexer = Me.Lexer
             .Provider = provider
             .StartPos = startPoint
             .DisplayPos = displayPoint
