@@ -42,6 +42,7 @@ Friend Class TSDataGridView
 
     Protected Overrides Sub OnEditingControlShowing(ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs)
         e.CellStyle.BackColor = Color.Yellow
+        RemoveHandler e.Control.PreviewKeyDown, AddressOf EditControl_PreviewKeyDown
         AddHandler e.Control.PreviewKeyDown, AddressOf EditControl_PreviewKeyDown
         MyBase.OnEditingControlShowing(e)
 
@@ -64,6 +65,7 @@ Friend Class TSDataGridView
             Case Keys.Up, Keys.Down, Keys.Left, Keys.Right
                 ' durch diese Tasten soll nicht zur letzten Zelle zurückgesprungen werden.
                 If EditingControl IsNot Nothing Then Return False
+                SpringeZurLetztenZelle = False
 
             Case Else ' Keine dieser Tasten
                 ' Any other key cancels a pending jump-back.
