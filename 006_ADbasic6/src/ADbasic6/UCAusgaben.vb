@@ -2,6 +2,8 @@ Namespace ADbasic6
 Public Class UCAusgaben
 
     Private Const DefaultHoehe As Integer = 150 ' Dpi wird weiter unten umgerechnet
+    Private FontBold As Font
+    Private FontReg As Font
 
     Public Sub New()
 
@@ -42,8 +44,8 @@ Public Class UCAusgaben
 
     Private Sub TSInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSInfo.Click, TSToDo.Click, TSFind.Click, TSParameterScan.Click, TSDeclarations.Click, TSDebug.Click, TSTiming.Click
         ' Nach dem Aufrufen einer Fehlermeldung muss das Fenster wieder zu sehen sein
-        Dim FontBold As New Font(Me.Font, FontStyle.Bold)
-        Dim FontReg As New Font(Me.Font, FontStyle.Regular)
+        If FontBold Is Nothing Then FontBold = New Font(Me.Font, FontStyle.Bold)
+        If FontReg Is Nothing Then FontReg = New Font(Me.Font, FontStyle.Regular)
         ' Every switch hides the timing pane and its button and shows the debug button; nothing in
         ' this class shows them again.
         TimingFenster.Visible = False
