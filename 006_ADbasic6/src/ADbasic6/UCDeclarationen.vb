@@ -131,7 +131,12 @@ Public Class UCDeclarationen
         Next
 
         ListViews.Clear()
+        Dim altePages(TC.TabPages.Count - 1) As TabPage
+        CType(TC.TabPages, ICollection).CopyTo(altePages, 0)
         TC.TabPages.Clear()
+        For Each TP As TabPage In altePages
+            TP.Dispose()
+        Next
     End Sub
 
     Private Sub doUpdate()
