@@ -94,7 +94,7 @@ Public Class UCFindDocumentsOfProject
 
         Dim Pattern As String
         If WordOnly Then
-            Pattern = "\b" & Text & "\b"
+            Pattern = "\b(?:" & Text & ")\b"
         Else
             Pattern = Text
         End If
@@ -227,6 +227,10 @@ Public Class UCFindDocumentsOfProject
                     ' An invalid pattern is reported once and ends the whole search, since the
                     ' regex is built again for every file.
                     If Not Suche_Mit_Regex(Text, F, Options) Then
+                        If geoeffnet Then
+                            F.Filewatcher_Zerstoeren()
+                            F.Dispose()
+                        End If
                         Exit Sub
                     End If
                 ElseIf Not Suche(Text, F, Options) Then
@@ -267,6 +271,7 @@ Public Class UCFindDocumentsOfProject
             Dim F As FEditorFenster = Nothing
             If Not FHauptform.IstDieDateiBereitsOffenUndSIchtbar(memorized, F) Then
                 If Not ModulGlobal.FileExists(memorized) Then
+                    RaiseEvent NachEinemSprung(Me)
                     Exit Sub
                 End If
                 F = FHauptform.neues_Editorfenster(memorized, True, False)
