@@ -111,9 +111,9 @@ Public Class UCTiming
                         ' The integer at offset 2 holds the bits of a Single and is reinterpreted,
                         ' not converted.
                         ThreadTimingAverage = BitConverter.ToSingle(BitConverter.GetBytes(ADwinDaten.TimingDaten(Prozess * 15 + 2)), 0)
-                        ' This rounds to one decimal, e.g. 12.34 -> 123.9 -> CInt 124 -> 12.4. If
+                        ' This rounds to one decimal, e.g. 12.34 -> 123.4 -> CInt 123 -> 12.3. If
                         ' an exception occurs, the value stays 0 and "0.0" is shown.
-                        ThreadTimingAverage = ThreadTimingAverage * 10 + 0.5
+                        ThreadTimingAverage = ThreadTimingAverage * 10
                         ThreadTimingAverage = CInt(ThreadTimingAverage) / 10
                     Catch ex As Exception
                     End Try
