@@ -205,7 +205,7 @@ Namespace ADbasic6
           Exit Property
         End If
         Dim teile() As String = Beschreibung.Trim.Split(" ")
-        If teile.GetLength(0) >= 2 Then
+        If teile.GetLength(0) >= 3 Then
           If teile(1).ToUpper = "No:".ToUpper Or teile(1).ToUpper = "Nr:".ToUpper Then
             Dim Zeilennummer As Integer = 0
             If Integer.TryParse(teile(2), Zeilennummer) Then
@@ -285,12 +285,13 @@ Namespace ADbasic6
         For Each StrINI As String In oKey.GetValueNames
           Dim Name As String = oKey.GetValue(StrINI).ToString
           Dim NamePlatzhalter As String = Name
-          ' A single '&' would mark a mnemonic; doubled, the menu shows it as text. The i += 1
-          ' steps over the inserted copy so it is not doubled again.
+          ' A single '&' would mark a mnemonic; doubled, the menu shows it as text. Versatz counts
+          ' the copies already inserted, so each position in Name maps into NamePlatzhalter.
+          Dim Versatz As Integer = 0
           For i As Integer = 0 To Name.Length - 1
-            If NamePlatzhalter(i) = "&" Then
-              NamePlatzhalter = NamePlatzhalter.Insert(i, "&")
-              i += 1
+            If Name(i) = "&" Then
+              NamePlatzhalter = NamePlatzhalter.Insert(i + Versatz, "&")
+              Versatz += 1
             End If
           Next
           ' Only one digit fits after the mnemonic marker: entries 1 to 9 get "&1".."&9", and
@@ -472,6 +473,7 @@ Namespace ADbasic6
           ADwinRenderFarbe)
 
       e.Graphics.FillRectangle(lgb, e.AffectedBounds)
+      lgb.Dispose()
 
       With CType(e.AffectedBounds, RectangleF)
         Dim LinienBrush As Brush
@@ -483,6 +485,8 @@ Namespace ADbasic6
         e.Graphics.FillRectangle(LinienBrush, 0, .Height - 3, .Width, .Height)
 
         e.Graphics.DrawLine(LinienPen, 0, .Height - 3, .Width, .Height - 3)
+        LinienBrush.Dispose()
+        LinienPen.Dispose()
       End With
       MyBase.OnRenderToolStripBackground(e)
     End Sub
@@ -533,7 +537,7 @@ Namespace ADbasic6
           If Button.Checked Then
             e.Graphics.FillRegion(lgb, MyRegion)
           End If
-          e.Graphics.DrawLines(New Pen(SystemColors.ControlDark), Punkte)
+          e.Graphics.DrawLines(SystemPens.ControlDark, Punkte)
         Else
           Dim Breite As Integer = .Width
           Punkte = New Point() { _
@@ -552,31 +556,39 @@ Namespace ADbasic6
           If Button.Checked Then
             e.Graphics.FillRegion(lgb, MyRegion)
           End If
-          e.Graphics.DrawLines(New Pen(SystemColors.ControlDark), Punkte)
+          e.Graphics.DrawLines(SystemPens.ControlDark, Punkte)
 
         End If
+        MyRegion.Dispose()
+        GP.Dispose()
+        lgb.Dispose()
       End With
     End Sub
 
 
     Protected Overrides Sub OnRenderItemText(ByVal e As ToolStripItemTextRenderEventArgs)
       With CType(e.Item.Bounds, RectangleF)
+        Dim Schrift As Font = Nothing
         If Not CType(e.Item, ClassExToolSTripButton).Checked Then
           e.TextColor = Color.FromArgb(0, 100, 100, 100)
-          e.TextFont = New Font(e.TextFont, FontStyle.Regular)
+          Schrift = New Font(e.TextFont, FontStyle.Regular)
+          e.TextFont = Schrift
         End If
         ' NoPrefix makes '&' show as text instead of marking a mnemonic.
         e.TextFormat = TextFormatFlags.HorizontalCenter Or _
                         TextFormatFlags.NoPrefix Or _
                         TextFormatFlags.VerticalCenter
         MyBase.OnRenderItemText(e)
+        If Schrift IsNot Nothing Then Schrift.Dispose()
       End With
     End Sub
     Protected Overrides Sub OnRenderOverflowButtonBackground(ByVal e As ToolStripItemRenderEventArgs)
       If OverFlowButton IsNot Nothing Then
         e.Graphics.DrawImage(OverFlowButton, New PointF(0, 5))
       Else
-        e.Graphics.DrawString("v", New Font("Microsoft Sans Serif", 10, FontStyle.Bold), Brushes.Black, 0, 0)
+        Using Schrift As New Font("Microsoft Sans Serif", 10, FontStyle.Bold)
+          e.Graphics.DrawString("v", Schrift, Brushes.Black, 0, 0)
+        End Using
       End If
       MyBase.OnRenderOverflowButtonBackground(e)
     End Sub
@@ -590,6 +602,7 @@ Namespace ADbasic6
       If Not (TypeOf (e.ToolStrip) Is ToolStripDropDownMenu) Then
         Dim brush As New SolidBrush(SystemColors.Control)
         e.Graphics.FillRectangle(brush, e.AffectedBounds)
+        brush.Dispose()
         Exit Sub
       End If
       ' The brush is 50 px wide but only a 25 px margin is filled, so the margin shows only the
@@ -603,6 +616,7 @@ Namespace ADbasic6
       e.Graphics.FillRectangle(Brushes.White, Bereich)
       Bereich.Width = 25
       e.Graphics.FillRectangle(lgb, Bereich)
+      lgb.Dispose()
     End Sub
     Protected Overrides Sub OnRenderSeparator(ByVal e As ToolStripSeparatorRenderEventArgs)
       Dim p As New Pen(SystemColors.ControlDark)
@@ -628,6 +642,7 @@ Namespace ADbasic6
       If Not (TypeOf (e.ToolStrip) Is ToolStripDropDownMenu) Then
         Dim brush As New SolidBrush(SystemColors.Control)
         e.Graphics.FillRectangle(brush, e.AffectedBounds)
+        brush.Dispose()
         Exit Sub
       End If
       Dim lgb As New Drawing2D.LinearGradientBrush( _
@@ -639,6 +654,7 @@ Namespace ADbasic6
       e.Graphics.FillRectangle(Brushes.White, Bereich)
       Bereich.Width = 25
       e.Graphics.FillRectangle(lgb, Bereich)
+      lgb.Dispose()
     End Sub
   End Class
 
@@ -652,6 +668,7 @@ Namespace ADbasic6
           Color.White, _
           SystemColors.Control)
       e.Graphics.FillRectangle(lgb, e.AffectedBounds)
+      lgb.Dispose()
 
       With CType(e.AffectedBounds, RectangleF)
         Dim LinienBrush As Brush
@@ -663,6 +680,8 @@ Namespace ADbasic6
 
         ' Mirrors the top toolbar: the light band and the dark line sit along the top edge.
         e.Graphics.DrawLine(LinienPen, 0, 2, .Width, 2)
+        LinienBrush.Dispose()
+        LinienPen.Dispose()
       End With
       MyBase.OnRenderToolStripBackground(e)
     End Sub
@@ -696,9 +715,12 @@ Namespace ADbasic6
               SystemColors.ControlLight)
 
           e.Graphics.FillRegion(lgb, MyRegion)
+          lgb.Dispose()
+          MyRegion.Dispose()
+          GP.Dispose()
 
 
-          e.Graphics.DrawLines(New Pen(SystemColors.ControlDark), Punkte)
+          e.Graphics.DrawLines(SystemPens.ControlDark, Punkte)
         Else
           Dim Punkte() As Point = New Point() { _
           New Point(0, 1), _
@@ -712,9 +734,10 @@ Namespace ADbasic6
           ' Create GraphicsPath
           Dim GP As New Drawing2D.GraphicsPath
           GP.AddPolygon(Punkte)
+          GP.Dispose()
 
 
-          e.Graphics.DrawLines(New Pen(SystemColors.ControlDark), Punkte)
+          e.Graphics.DrawLines(SystemPens.ControlDark, Punkte)
         End If
       End With
     End Sub
