@@ -18,6 +18,7 @@ Public Class cBackroundIconRead
             Dim Icon As Icon = Icon.ExtractAssociatedIcon(Daten.Pfad)
             If Not Icon Is Nothing Then
                 Daten.Img = Icon.ToBitmap
+                Icon.Dispose()
             End If
         Catch ex As Exception
         End Try
