@@ -20,6 +20,7 @@ Public Class cIPC
             ' If a browser control cannot be created, an error is shown and the viewer is not
             ' started.
             Dim TestProgramm As Windows.Forms.WebBrowser = New Windows.Forms.WebBrowser
+            TestProgramm.Dispose()
         Catch ex As Exception
             Fehlermeldung(eFehlermeldung.Kein_InternetExplorer, "")
             Exit Sub
