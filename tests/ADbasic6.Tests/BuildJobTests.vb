@@ -200,6 +200,31 @@ Public Class BuildJobTests
     End Sub
 
     <Fact>
+    Public Sub Compile_CancelledAtTheChangedOnDiskQuestion_RunsNoPostBuild()
+        Dim Projekt As ADbasic6.FProject = B.Standardinstanz(Of ADbasic6.FProject)("FProject")
+        B.Haupt.ProjectAktionen(ADbasic6.FHauptform.eProjectAction.[New])
+        Try
+            B.Antwort = Function(F As Form) Bedienung.IstMeldung(F) AndAlso Bedienung.Meldung(F).Contains("Save changed project?") AndAlso Bedienung.Beantworten(F, DialogResult.No)
+            Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen("Nach.bas", 4, 1000, Bedienung.Quelle)
+            Projekt.Addentry(Fenster)
+            Assert.True(Projekt.SpeichereProjekt(B.Haupt, Path.Combine(B.Ordner, "Nach.abp")))
+            Projekt.ProjektEinstellungen.PostBuild.Add("/usr/bin/touch nachher.txt")
+            ' The file changes on disk; the question whether to save the editor's text is cancelled.
+            File.SetLastWriteTimeUtc(Fenster.DateiInfo.DateiNameMitPfad(), Date.UtcNow.AddMinutes(5))
+            B.Ausgabe.ZeilenLoeschen()
+
+            B.Haupt.BuildAktionen(ADbasic6.FHauptform.eBuildAction.Compile)
+
+            Assert.DoesNotContain(B.Ausgabezeilen(), Function(z) z.StartsWith("Postbuild"))
+            Assert.False(File.Exists(Path.Combine(B.Ordner, "nachher.txt")))
+        Finally
+            Projekt.ProjektEinstellungen.PostBuild.Clear()
+            Projekt.ProjektWurdeGeaendert = False
+            B.Haupt.ProjectAktionen(ADbasic6.FHauptform.eProjectAction.Close)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DebugAndTimingModes_ReachCompilerAndDevice()
         B.Booten()
         B.Oeffnen("Debug.bas", 3, 1000, Bedienung.Quelle)
