@@ -206,6 +206,28 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub ZurZeileSpringen_OhneOffenesFenster_OeffnetDieDatei()
+        Dim Datei As String = Path.Combine(Ordner(), "sprung.bas")
+        Quelle(Datei, 5)
+        For Each Offen As ADbasic6.FEditorFenster In Haupt.MdiChildren.OfType(Of ADbasic6.FEditorFenster).Where(Function(f) f.Visible).ToArray()
+            Offen.DateiInfo.Geaendert = False
+            Offen.Close()
+        Next
+        Application.DoEvents()
+        ' What a double click in the parameter scan or the declarations list does.
+        Haupt.JumpToLine(Datei, 4)
+        Application.DoEvents()
+        Dim Neu As ADbasic6.FEditorFenster = Fenster(Haupt, Datei)
+        Try
+            Assert.Same(Neu, Haupt.ActiveMdiChild)
+            Assert.Equal(3, CInt(FileTests.Editor(Neu).Position.Y))
+        Finally
+            If Neu IsNot Nothing Then Neu.Close()
+            Application.DoEvents()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ToDoListe_ZeigtDieTodosUndSpringt()
         Dim Datei As String = Path.Combine(Ordner(), "todo.bas")
         Quelle(Datei, 4)
