@@ -45,6 +45,12 @@ Public Class EditRegelnTests
     End Sub
 
     <Fact>
+    Public Sub SmartFormat_KommentarEineSpalteVorDerSpalte_BehaeltZweiLeerzeichen()
+        ' Code ending one column left of the comment column, comment right after it.
+        Assert.Equal("  x = 1  'c", Formatiert("  x=1'c", 8))
+    End Sub
+
+    <Fact>
     Public Sub Sprungliste_ZurueckVorUndAbschneiden()
         Dim Zurueck As New ClassActionMitEintrag, Vor As New ClassActionMitEintrag
         Dim Liste As New ADbasic6.cSprungliste(Zurueck.Action, Vor.Action)
@@ -75,6 +81,21 @@ Public Class EditRegelnTests
             Liste.ADD("a.bas", "/p", "/p/a.bas", New Point(0, Zeile), Nothing)
         Next
         Assert.Equal(19, Liste.Pos)
+    End Sub
+
+    <Fact>
+    Public Sub Sprungliste_SpruengeVonAussen_InAndereDateiAufGleicheZeile()
+        Dim Zurueck As New ClassActionMitEintrag, Vor As New ClassActionMitEintrag
+        Dim Liste As New ADbasic6.cSprungliste(Zurueck.Action, Vor.Action)
+        Dim Ziele As New List(Of String)
+        AddHandler Liste.Springe, Sub(s, Ziel) Ziele.Add(Ziel.DateiMitPfad)
+
+        ' Two jumps from outside the editor (no window), same line, different files: both count.
+        Liste.ADD("a.bas", "/p", "/p/a.bas", New Point(0, 5), Nothing)
+        Liste.ADD("b.bas", "/p", "/p/b.bas", New Point(0, 5), Nothing)
+        Assert.Equal(1, Liste.Pos)
+        Zurueck.Eintrag.PerformClick()
+        Assert.Equal({"/p/a.bas"}, Ziele.ToArray())
     End Sub
 
     ''' <summary>An action bound to a menu entry, as FHauptform binds Jump backward/forward.</summary>
