@@ -83,6 +83,28 @@ Public Class EditTests
     End Sub
 
     <Fact>
+    Public Sub Suchen_RegulaererAusdruck_MitZeilenendeAmSchluss()
+        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen(Haupt, B.Quelltext)
+        Dim SE As ADbasic6.MySyntaxEdit = B.Editor(Fenster)
+        Dim Dialog As ADbasic6.ADbasicSearchDialog = CType(B.Feld(Haupt, "ADbasicSearch"), ADbasic6.ADbasicSearchDialog)
+        Try
+            Programm.Boxen.Clear()
+            SE.Position = New Point(0, 0)
+            B.Klicken(Haupt, "FindToolStripMenuItem")
+            CType(B.Feld(Dialog, "chbUseRegularExpressions"), CheckBox).Checked = True
+            ' A pattern ending in \r is valid: the \r is dropped before matching.
+            CType(B.Feld(Dialog, "cbFindWhat"), ComboBox).Text = "Verdop+le\r"
+            CType(B.Feld(Dialog, "btFindNext"), Button).PerformClick()
+            Assert.Empty(Programm.Boxen)
+            Assert.Equal(2, SE.Position.Y)
+        Finally
+            CType(B.Feld(Dialog, "chbUseRegularExpressions"), CheckBox).Checked = False
+            Dialog.Hide()
+            B.Schliessen(Fenster)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GeheZuZeile_UndZurueckSpringen()
         Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen(Haupt, B.Quelltext)
         Dim SE As ADbasic6.MySyntaxEdit = B.Editor(Fenster)
