@@ -312,16 +312,18 @@ Public Class DeviceJobTests
         Try
             Laden("Zeit.bas", 2, 1000)
             ' What the device keeps for the timing analyser in Data_250: the marker of process 2 and
-            ' its block at 2 * 15 (word n of Data_250 is Worte(n - 1)).
+            ' its block at 2 * 15 (word n of Data_250 is Worte(n - 1)); word 3 of the block holds the
+            ' bits of the Single average: 12.34 shows as 12.3.
             Dim Worte(164) As Integer
             Worte(1) = 4609 << 16
-            Worte(29) = 120 : Worte(30) = 80
+            Worte(29) = 120 : Worte(30) = 80 : Worte(31) = BitConverter.ToInt32(BitConverter.GetBytes(12.34F), 0)
             B.Geraet.Datas(250).SetAsInt32(Worte)
 
             Dim Timing As Object = Bedienung.Wert(Bedienung.Wert(B.Haupt, "UcAusgaben"), "TimingFenster")
             Dim Raster As DataGridView = CType(Bedienung.Wert(Timing, "DGV"), DataGridView)
             Assert.True(Bedienung.Warten(Function() CStr(Raster(1, 0).Value) = "120"), CStr(Raster(1, 0).Value))
             Assert.Equal("80", CStr(Raster(1, 1).Value))
+            Assert.Equal((12.3).ToString("0.0"), CStr(Raster(1, 2).Value))
             Assert.Equal("", CStr(Raster(0, 0).Value))
         Finally
             If Not Vorher Then B.Haupt.DebugAktionen(ADbasic6.FHauptform.eDebugAction.EnableTimingAnalyser)
