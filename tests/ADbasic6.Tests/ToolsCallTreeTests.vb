@@ -47,4 +47,21 @@ Public Class ToolsCallTreeTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Aufrufbaum_ZeileOhneCodegroesse_WirdGeladen()
+        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen("Kurz.bas", 1, 1000, "Event:", "  Par_1 = 0")
+        ' A routine row with six fields: no code size and no source fields.
+        Dim Datei As String = IO.Path.Combine(B.Ordner, "Kurz.T9T.CallTree")
+        IO.File.WriteAllLines(Datei, {"0;S;EVENT;DM_LOCAL;;x", "1;MS;zuruecksetzen;10;" & Fenster.DateiInfo.DateiNameMitPfad() & ";0"})
+        Dim Baum As ADbasic6.FCallTree = CType(Bedienung.Wert(B.Haupt, "FormCallTree"), ADbasic6.FCallTree)
+        Try
+            Baum.Anzeigen(B.Haupt, Datei, Fenster.Parser)
+            Dim Ereignis As TreeNode = Assert.Single(CType(Bedienung.Wert(Baum, "TV"), TreeView).Nodes.Cast(Of TreeNode))
+            Dim Aufruf As ADbasic6.FCallTree.myTreeNode = Assert.Single(Ereignis.Nodes.Cast(Of ADbasic6.FCallTree.myTreeNode))
+            Assert.Equal(10, Aufruf.Eintrag.Zeile)
+        Finally
+            Baum.Close()
+        End Try
+    End Sub
+
 End Class
