@@ -291,4 +291,19 @@ Public Class JobTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AlreVia_LiestGepackteDatenInsFeld()
+        ' The device object reads a Data array into the caller's array from the given index on.
+        Dim werte(4) As Integer
+        Run(Sub()
+                With Variablen.AlreVia
+                    .Boot(Path.Combine(Testordner, "adwin11.btl"), 0)
+                    .Create_IntDataExtern(3, 5)
+                    .SetData_Integer(3, 1, 4, {0, 11, 22, 33, 44}, 1)
+                    .GetData_Packed_Integer(3, 1, 4, werte, 1)
+                End With
+            End Sub)
+        Assert.Equal({0, 11, 22, 33, 44}, werte)
+    End Sub
+
 End Class
