@@ -95,6 +95,18 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub ZuletztGeoeffnet_VerdoppeltJedesUndZeichen()
+        Dim Liste As String = "Test " & Guid.NewGuid().ToString("N")
+        Dim Eintrag As New ToolStripMenuItem()
+        Try
+            Call New ADbasic6.ClassRecentFiles(Eintrag, Liste).WriteValues("/daten/a&b/c&")
+            Assert.Equal("&1 /daten/a&&b/c&&", Eintrag.DropDownItems(0).Text)
+        Finally
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKey("Software\Pelrolin Meßtechnik GmbH\ADwin\Recent " & Liste & " List", False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Dateitypen_NachEndungUndKopf()
         Dim O As String = ProjectTests.Ordner()
         Dim Bestimme As MethodInfo = GetType(ADbasic6.FHauptform).Assembly.GetType("ADbasic6.ModulGlobal").GetMethod("Bestimme_Dateityp", Alle)
@@ -149,6 +161,30 @@ Public Class FileTests
             F.DateiInfo.Geaendert = False
             F.Close()
             Application.DoEvents()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AltesFormat_BehaeltAusgeschalteteOptimierung()
+        Dim O As String = ProjectTests.Ordner()
+        Dim Datei As String = Path.Combine(O, "opt.bas")
+        Dim Ziel As String = Path.Combine(O, "opt_alt.bas")
+        ProjectTests.Quelle(Datei, 3)
+        Dim F As New ADbasic6.FEditorFenster(False)
+        Dim G As New ADbasic6.FEditorFenster(False)
+        Try
+            ' Optimization switched off while the level stays 1, saved in the old format and read back.
+            F.Datei_Laden(Datei, False, True)
+            F.DateiInfo.Optimize = False
+            F.Datei_SpeichernAlsADbasic4(Ziel)
+            G.Datei_Laden(Ziel, False, True)
+            Assert.Equal(ADbasic6.ClassDateiInfo.eDateityp.ADbasic4, G.DateiInfo.DateiTyp)
+            Assert.False(G.DateiInfo.Optimize)
+        Finally
+            F.Filewatcher_Zerstoeren()
+            F.Dispose()
+            G.Filewatcher_Zerstoeren()
+            G.Dispose()
         End Try
     End Sub
 End Class
