@@ -311,6 +311,30 @@ Public Class EditTests
     End Sub
 
     <Fact>
+    Public Sub Beschreibung_GleicherNameOhneText_LoeschtKeinenCode()
+        ' Two routines of one name: the first has a description, the one at the cursor has none.
+        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen(Haupt,
+            "'''Erste" & vbCrLf & "Sub Zwei()" & vbCrLf & "EndSub" & vbCrLf &
+            "Sub Zwei()" & vbCrLf & "EndSub" & vbCrLf & "Event:" & vbCrLf & "  Par_1 = 1" & vbCrLf)
+        Dim SE As ADbasic6.MySyntaxEdit = B.Editor(Fenster)
+        Try
+            B.Warten(600)
+            SE.Position = New Point(5, 3)
+            Assert.True(B.MitDialog(Programm, "Insert / Edit Description",
+                                    Sub(F)
+                                        B.Alle(Of TextBox)(F)(0).Text = "Zweite"
+                                        CType(B.Feld(F, "BOK"), Button).PerformClick()
+                                    End Sub,
+                                    Sub() B.Klicken(Haupt, "InsertEditDescrittionToolStripMenuItem")))
+            Assert.Equal("EndSub", SE.Lines(2).Trim())
+            Assert.Equal("'''Zweite", SE.Lines(3).Trim())
+            Assert.Equal("Sub Zwei()", SE.Lines(4).Trim())
+        Finally
+            B.Schliessen(Fenster)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Codevervollstaendigung_BeimTippen()
         Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen(Haupt, B.Quelltext)
         Dim SE As ADbasic6.MySyntaxEdit = B.Editor(Fenster)
