@@ -81,6 +81,16 @@ Public Class DeviceRuleTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnExceptionKeepsItsErrorNumberWhenSerialized()
+        Dim f As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        Using m As New MemoryStream()
+            f.Serialize(m, New ADwinSystemException(5))
+            m.Position = 0
+            Assert.Equal(5, CType(f.Deserialize(m), ADwinSystemException).ErrorNumber)
+        End Using
+    End Sub
+
 End Class
 
 Public Class DataTypeTests
