@@ -119,6 +119,29 @@ Public Class DeviceJobTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BootloaderKeepsTheUmlautsOfALongPathItShortens()
+        Dim Vorher As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = _Bin
+        Try
+            ' Stored are at most 256 bytes: "..." and the tail of the path, cut here among the umlauts.
+            Dim d As String = Path.Combine(_Dir, New String("ü"c, 127))
+            Directory.CreateDirectory(d)
+            Dim f As String = Path.Combine(d, "Start.TC10")
+            System.IO.File.WriteAllBytes(f, New Byte() {1, 2, 3, 4})
+            Dim c As New BootloaderInterface.BootloaderContent With {.Enabled = True, .ReadBackAllowed = True}
+            c.BootloaderItems(0).Filename = f
+            Dim b As BootloaderInterface = _Sys.Bootloader(ProcessorType.T12_1)
+            b.Program(c)
+
+            Dim name As String = b.Readback(False).BootloaderItems(0).Filename
+            Assert.StartsWith("...üüü", name)
+            Assert.EndsWith(name.Substring(3), f)
+        Finally
+            Environment.CurrentDirectory = Vorher
+        End Try
+    End Sub
+
 End Class
 
 <Collection("Device")>
