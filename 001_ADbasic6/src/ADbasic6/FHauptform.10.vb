@@ -600,7 +600,7 @@ Fertig:
 		Arr(0) = New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(IPC_ADwinHelp.IPC_ADwinHelp.cAufr.etyp.S, S)
 		Arr(1) = New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(IPC_ADwinHelp.IPC_ADwinHelp.cAufr.etyp.S, OriginalText)
 
-		Arr(2) = New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(131203)
+		Arr(2) = New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(HilfeseiteMD5Ungueltig)
 
 		IPC_Help.IPC_Hilfe_Aufrufen(Helpfile, Arr)
 
@@ -608,7 +608,7 @@ Fertig:
 
 	Public Sub FensterHilfe_Aufrufen(ByVal ID As Integer)
 		Dim Helpfile = Hilfedatei()
-		IPC_Help.IPC_Hilfe_Aufrufen(Helpfile, New IPC_ADwinHelp.IPC_ADwinHelp.cAufr() {New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(ID), New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(&H5E800)})
+		IPC_Help.IPC_Hilfe_Aufrufen(Helpfile, New IPC_ADwinHelp.IPC_ADwinHelp.cAufr() {New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(ID), New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(StandardHilfeSeite)})
 
 	End Sub
 
@@ -663,7 +663,7 @@ Fertig:
 
 				' An empty or whitespace word falls back to the general window help.
 				If OrginalText.Trim = "" Then
-					FensterHilfe_Aufrufen(131201)
+					FensterHilfe_Aufrufen(IDEStartHilfeSeite)
 					Exit Sub
 				End If
 
@@ -703,10 +703,10 @@ Fertig:
 
 				Hilfe_Topic(S, OrginalText)
 			Else
-				FensterHilfe_Aufrufen(131201)
+				FensterHilfe_Aufrufen(IDEStartHilfeSeite)
 			End If
 		Else
-			FensterHilfe_Aufrufen(131201)
+			FensterHilfe_Aufrufen(IDEStartHilfeSeite)
 		End If
 	End Sub
 
@@ -714,7 +714,7 @@ Fertig:
 		Dim Helpfile = Hilfedatei()
 		' With German selected, "xyz" becomes "xyzger.htm"; otherwise it becomes "xyzeng.htm".
 		Seite = Seite & If(FSettings.rbDeutsch.Checked, "ger.htm", "eng.htm")
-		IPC_Help.IPC_Hilfe_Aufrufen(Helpfile, New IPC_ADwinHelp.IPC_ADwinHelp.cAufr() {New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(IPC_ADwinHelp.IPC_ADwinHelp.cAufr.etyp.Seite, Seite), New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(&H5E800)})
+		IPC_Help.IPC_Hilfe_Aufrufen(Helpfile, New IPC_ADwinHelp.IPC_ADwinHelp.cAufr() {New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(IPC_ADwinHelp.IPC_ADwinHelp.cAufr.etyp.Seite, Seite), New IPC_ADwinHelp.IPC_ADwinHelp.cAufr(StandardHilfeSeite)})
 	End Sub
 
 #End Region
