@@ -17,8 +17,6 @@ Partial Public Class FHauptform
 	''' <returns>True, wenn erfolgreich</returns>
 	''' <remarks></remarks>
 	Public Function BinDateiErstellen(ByVal Editor As ADbasic6.FEditorFenster, ByVal OutputLoeschen As Boolean, ByVal TypErstellung As eTypErstellung, Optional ByVal ADwinCLib As Boolean = False) As Boolean
-		Dim ExtLib As String = "ADbasic.bas".ToLower
-		Dim DateiEx As String = ""
 		Dim Datei As String = ""
 		Dim EF As FEditorFenster = Nothing
 		Dim Ext As String = ""
@@ -698,8 +696,6 @@ Fertig:
 
 				Dim T As String = OrginalText & " "
 				Debug.WriteLine("T           : " & T)
-
-				Dim navig As HelpNavigator = HelpNavigator.TableOfContents
 
 				Hilfe_Topic(S, OrginalText)
 			Else
