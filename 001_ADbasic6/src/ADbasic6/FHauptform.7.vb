@@ -81,7 +81,6 @@ Partial Public Class FHauptform
             If SaveFileDialog1.ShowDialog(oberstes_Fenster) = Windows.Forms.DialogResult.OK Then
 
 
-                Dim strDatei As String = SaveFileDialog1.FileName
                 Dim eTyp As ClassDateiInfo.eDateityp
 
                 Select Case SaveFileDialog1.FilterIndex
@@ -430,8 +429,6 @@ Partial Public Class FHauptform
             ' If the working directory cannot be read, the dialogs start from the drive root.
             LetzterPfad = "c:\"
         End Try
-
-        Dim Start_Me_Files As Boolean = False
 
         If Unsichtbar_Starten = False Then
             ' Every argument that names an existing file is opened. Other arguments are ignored
