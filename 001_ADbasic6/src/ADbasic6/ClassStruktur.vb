@@ -290,7 +290,6 @@ Public Class ClassStruktur
                     Dim isRef As Boolean = o.C_isAusdruck(";P" + PNr.ToString + ":BR;")
 
                     Dim N As String = If(Parametergross, Name.ToUpper, Name)
-                    Dim CA As String = ""
 
                     '' File info für Funktions info in online hilfe
 
@@ -932,8 +931,6 @@ Public Class ClassStruktur
         Text = Text.ToLower
 
 
-        Dim TextLen As Integer = Text.Length
-
         Dim e As IDictionaryEnumerator = HT.GetEnumerator
 
 
@@ -1338,7 +1335,6 @@ Public Class ClassStruktur
             ' For a system include, SystemIncludeText is written before the declaration lines.
             If Me.isSystemInclude Then SR.WriteLine(SystemIncludeText)
 
-            Dim Zeilenanzahl As Integer = 0
             Dim ZeilenHI As Integer = 0
 
             Dim e As IDictionaryEnumerator = Me.HT.GetEnumerator
@@ -1432,7 +1428,6 @@ Public Class ClassStruktur
                     If S.isParameter = True Then Continue For
 
 
-                    Dim s1 As String = ""
                     Dim litem As System.Windows.Forms.ListViewItem = Nothing
                     Select Case S.EintragTyp
                         Case eStrukturEintragTyp.Function
