@@ -3,7 +3,6 @@ Public Class cCreateCFiles
 
   Private Parser As AdwinParser
 
-  Dim SBInfo As New System.Text.StringBuilder
   ' Variante das Neue Datei-Info-Objekt zu benutzen
   Dim AI As New cADwinC_Info
 
@@ -62,12 +61,9 @@ Public Class cCreateCFiles
           End If
           If (E.EintragTyp = ClassStruktur.eStrukturEintragTyp.Function) Or _
              (E.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub) Then
-            Dim ProcesoWheelCode As String = ""
             Select Case E.Name.ToUpper
               Case "SUB_BEGIN_CRITICAL_SECTION"
-                ProcesoWheelCode = "@1"
               Case "SUB_END_CRITICAL_SECTION"
-                ProcesoWheelCode = "@2"
 
                 ' Bei diesen Funktionen wird auf die Ausgabe verzichtet,
                 ' Campilerintern werden sie der Undefinierten Funktion zugeordnet.
