@@ -776,7 +776,6 @@ Public Class ClassDateiInfo
                 ' Lines are lowercased so keys and the end marker compare case-insensitively.
                 Zeile = Reader.ReadLine.ToLower
                 AnzahlHeaderZeilen += 1
-                Dim OK As Boolean = True
 
                 Dim Text As String = "<ADbasic Header, Headerversion".ToLower
                 ' For INC files the search text is shorter, so it also matches a first line that

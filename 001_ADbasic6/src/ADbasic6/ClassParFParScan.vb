@@ -90,7 +90,6 @@ Public Class ClassParFParScan
             FPar.DgvParameter.Refresh()
         Else
             Dim Datei As String = Editorfenster.DateiInfo.DateiNameMitPfad.ToUpper
-            Dim isINC As Boolean = (Editorfenster.DateiInfo.DateiTyp = ClassDateiInfo.eDateityp.Inc)
             Dim DateiImProjekt As Boolean = FProject.ClassProjektEintrag.Suche_Eintrag(Editorfenster.DateiInfo.DateiNameMitPfad) IsNot Nothing
 
             Dim Benutzung As FPar.eBenutzungTyp

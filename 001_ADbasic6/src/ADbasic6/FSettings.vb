@@ -125,7 +125,6 @@ down:
                 ' The match starts with the backslash, so Substring(2, 4) skips "\R" and takes the
                 ' year: "\R2021b" gives 2021.
                 Dim vNr As Integer = Integer.Parse(v.Substring(2, 4))
-                Dim vCHAR As String = v.Substring(v.Length - 1)
                 Dim ver As String = "R2013b_to_R2022b"
                 ' Years from 2023 on select the second folder name. Every earlier year, including
                 ' those before 2013, selects the first.

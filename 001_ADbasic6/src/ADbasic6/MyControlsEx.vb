@@ -163,7 +163,6 @@ Public Class ClassInfoTexte
             End If
             Dim zeilenNr As Integer = 0
             Dim s As String = ""
-            Dim Zweiter As Integer = 0
             For i = 0 To nr
                 s = CStr(Texte(zeilenNr))
                 zeilenNr += 1

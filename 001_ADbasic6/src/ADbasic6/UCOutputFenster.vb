@@ -62,7 +62,6 @@ Public Class UCOutputFenster
             Dim idx As Integer = Zeile.IndexOf(Moegliche)
             ' A marker at position 0 is ignored, so the line must have text before it.
             If idx > 0 Then
-                Dim LetztesLeer As Integer = Zeile.LastIndexOf(" ")
                 Try
                     ' The number must run to the end of the line; anything after it makes the
                     ' conversion throw, and the next marker is tried. Returns 0 if no marker

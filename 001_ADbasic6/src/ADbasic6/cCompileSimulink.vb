@@ -255,8 +255,6 @@ Public Class cCompileSimulink
             End If
 
 
-            Dim Targetlinkstr As String = ""
-
             ' compile the C-code generated model file
             If Not compile("arm-linux-gnueabihf-gcc.exe", _
                            Quote(Name + ".c"), " -o " + Quote(System.IO.Path.Combine(MODEL_CODE_DIR, "obj\" & Name + ".o")), _

@@ -29,7 +29,6 @@ Public Class cSprungliste
 
   Public Event Springe(ByVal sender As Object, ByVal Ziel As cSprungquelle)
   Public Sub Liste_Loeschen()
-    Dim X As New List(Of cSprungquelle)
     ' Liste itself is not emptied; only Pos is reset, and both actions are disabled.
     Me.Pos = -1
     ActionZurueck.Enabled = False
