@@ -25,7 +25,7 @@ Public Class FCallTree
     ''' when nothing matches it is reset to False and the name is returned as given.
     ''' </summary>
     Public Function SucheImParser(ByVal Typ As cEintrag.eTyp, ByVal Name As String, ByRef isSystemInclude As Boolean) As String
-        Dim Statuss As ClassStruktur.ClassStrukturEintrag
+        Dim Eintrag As ClassStruktur.ClassStrukturEintrag
 
         For Each Struktur As ClassStruktur In Parser.IncludeStrukturListe
             Dim T As List(Of ClassStruktur.ClassStrukturEintrag) = DirectCast(Struktur.HT(Name.ToLower), List(Of ClassStruktur.ClassStrukturEintrag))
@@ -34,18 +34,18 @@ Public Class FCallTree
             End If
             isSystemInclude = Struktur.isSystemInclude
 
-            For Each Statuss In T
-                If Statuss.isLIB Then
-                    If Typ = cEintrag.eTyp.tLibFunction And Statuss.EintragTyp = ClassStruktur.eStrukturEintragTyp.Function Then
-                        Return Statuss.Name
-                    ElseIf Typ = cEintrag.eTyp.tLibSub And Statuss.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub Then
-                        Return Statuss.Name
+            For Each Eintrag In T
+                If Eintrag.isLIB Then
+                    If Typ = cEintrag.eTyp.tLibFunction And Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Function Then
+                        Return Eintrag.Name
+                    ElseIf Typ = cEintrag.eTyp.tLibSub And Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub Then
+                        Return Eintrag.Name
                     End If
                 Else
-                    If Typ = cEintrag.eTyp.tFunction And Statuss.EintragTyp = ClassStruktur.eStrukturEintragTyp.Function Then
-                        Return Statuss.Name
-                    ElseIf Typ = cEintrag.eTyp.tSub And Statuss.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub Then
-                        Return Statuss.Name
+                    If Typ = cEintrag.eTyp.tFunction And Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Function Then
+                        Return Eintrag.Name
+                    ElseIf Typ = cEintrag.eTyp.tSub And Eintrag.EintragTyp = ClassStruktur.eStrukturEintragTyp.Sub Then
+                        Return Eintrag.Name
                     End If
                 End If
             Next
