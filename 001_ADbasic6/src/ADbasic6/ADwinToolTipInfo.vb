@@ -27,10 +27,10 @@ Public Class ADwinToolTipInfo
       Dim N(s.Length - 1) As Short
       ' Custom drawing is off only while ParseText fills N, then restored, so the parser's setting
       ' stays as it was.
-      Dim Bytealt As Boolean = P._BenutzeCustomDraw
+      Dim BenutzeCustomDrawAlt As Boolean = P._BenutzeCustomDraw
       P._BenutzeCustomDraw = False
       P.ParseText(0, 0, s, N)
-      P._BenutzeCustomDraw = Bytealt
+      P._BenutzeCustomDraw = BenutzeCustomDrawAlt
       Me.ColorData = N
       Me.Text = s
    End Sub
