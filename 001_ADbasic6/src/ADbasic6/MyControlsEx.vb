@@ -51,12 +51,12 @@ Public Class ClassInfoTexte
     End Sub
 
     Public Function Clone() As ClassInfoTexte
-        Dim her As New ClassInfoTexte
+        Dim Kopie As New ClassInfoTexte
         For Each z In Texte
-            her.Texte.Add(z)
+            Kopie.Texte.Add(z)
         Next
-        her.Zeile = Zeile
-        Return her
+        Kopie.Zeile = Zeile
+        Return Kopie
     End Function
 
     Public Sub New()
