@@ -153,8 +153,8 @@ Partial Public Class FHauptform
     Public Sub OpenProjectFile(ByVal strFileName As String)
 
         ' Close all Bas Files
-        For Each dummy As FEditorFenster In Me.MdiChildren
-            dummy.Close()
+        For Each Fenster As FEditorFenster In Me.MdiChildren
+            Fenster.Close()
         Next
 
         FProject.LadeProjekt(Me, strFileName)
