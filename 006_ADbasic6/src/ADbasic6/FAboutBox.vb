@@ -145,7 +145,7 @@ Public NotInheritable Class FAboutBox
     Private Sub Label_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles LabelLicenseADbasic.Paint, LabelLicenseTestkey.Paint, LabelLicenseMatlab.Paint, LabelLicenseSimulink.Paint, LabelLicenseTiCobasic.Paint, LabelLicenseAdwinC.Paint
         Dim L As Label = CType(sender, Label)
         e.Graphics.FillRectangle(New SolidBrush(Me.LabelLicenseADbasic.BackColor), e.ClipRectangle)
-        Dim Texte() As String = L.Text.Split(CType("#", Char))
+        Dim Texte() As String = L.Text.Split("#"c)
         Dim x As Integer = 2
         Dim i As Integer = 0
         For Each Text As String In Texte
