@@ -113,7 +113,6 @@ Public Class UCDebugFenster
                         'Ausgabe in Listview entsteht:
                         Fehler = Suche_DebugError(Daten.DebugInfo(ProzessNr))
                         If Fehler = "" Then Fehler = "Error No.: " & Daten.DebugInfo(ProzessNr).ToString & " - unknown"
-                        Dim Meldung As String = "Process " & ProzessNr.ToString & " : " & Fehler
                         Me.Neuer_Eintrag(ProzessNr, Fehler, Fehler_Zeit(ProzessNr))
 
                         Me.Timer.Enabled = True
