@@ -3394,12 +3394,10 @@ Public Class AdwinParser
             iEnd = True
             Dim s As String = "TR T9 T10 T11 T12 T121 "
             Dim ze As String() = Direktive.Split(" ".ToCharArray)
-            Dim ZeI As Integer = 0
             For Each z As String In ze
                 ' Each name is removed together with its trailing space, so removing "T12 " leaves
                 ' "T121 " intact.
                 s = s.Replace(z.Trim & " ", "")
-                ZeI += 1
             Next
             s = s.Trim
             If s <> "" Then
