@@ -417,18 +417,14 @@ Partial Public Class FHauptform
         Dim MyActiveEditor As FEditorFenster = Me.ActiveMdiEditorFenster
         If MyActiveEditor IsNot Nothing Then
             Dim Pp As Point = MyActiveEditor.SyntaxEdit.Position
-            Dim GettextName As String = MyActiveEditor.DateiInfo.Dateiname
-            Dim getPath As String = MyActiveEditor.DateiInfo.Pfad
-            Sprungliste.ADD(GettextName, getPath, MyActiveEditor.DateiInfo.DateiNameMitPfad, Pp, MyActiveEditor)
+            Sprungliste.ADD(MyActiveEditor.DateiInfo.Dateiname, MyActiveEditor.DateiInfo.Pfad, MyActiveEditor.DateiInfo.DateiNameMitPfad, Pp, MyActiveEditor)
         End If
     End Sub
     Private Sub Sprung_Merken()
         Dim MyActiveEditor As FEditorFenster = Me.ActiveMdiEditorFenster
         If MyActiveEditor IsNot Nothing Then
             Dim Pp As Point = MyActiveEditor.SyntaxEdit.Position
-            Dim GettextName As String = MyActiveEditor.DateiInfo.Dateiname
-            Dim getPath As String = MyActiveEditor.DateiInfo.Pfad
-            Sprungliste.Merken(GettextName, getPath, MyActiveEditor.DateiInfo.DateiNameMitPfad, Pp, MyActiveEditor)
+            Sprungliste.Merken(MyActiveEditor.DateiInfo.Dateiname, MyActiveEditor.DateiInfo.Pfad, MyActiveEditor.DateiInfo.DateiNameMitPfad, Pp, MyActiveEditor)
         End If
     End Sub
 
