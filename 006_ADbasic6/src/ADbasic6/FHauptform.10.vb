@@ -223,14 +223,14 @@ Partial Public Class FHauptform
         ' Clicks outside any item do nothing. The device, processor and system labels open the
         ' compiler options, the position label opens Goto Line, and the debug label runs the debug
         ' mode action.
-        Dim StBerg As Object = StatusStrip.GetItemAt(e.Location)
-        If StBerg Is Nothing Then
-        ElseIf StBerg Is ToolStripStatusLabelDeviceNo OrElse StBerg Is ToolStripStatusLabelProzessor _
-                                                                   OrElse StBerg Is ToolStripStatusLabelSystem Then
+        Dim Eintrag As Object = StatusStrip.GetItemAt(e.Location)
+        If Eintrag Is Nothing Then
+        ElseIf Eintrag Is ToolStripStatusLabelDeviceNo OrElse Eintrag Is ToolStripStatusLabelProzessor _
+                                                                   OrElse Eintrag Is ToolStripStatusLabelSystem Then
             Me.ActionOptionsCompiler.Execute()
-        ElseIf StBerg Is TSSLPos Then
+        ElseIf Eintrag Is TSSLPos Then
             Me.ActionGotoLine.Execute()
-        ElseIf StBerg Is STDebug Then
+        ElseIf Eintrag Is STDebug Then
             Me.ActionDebugDebugMode.Execute()
         End If
     End Sub
