@@ -51,7 +51,6 @@ Public Class ClassADwinTimer
         FalscherTreiber
     End Enum
     Private ErgebnisADwinDaten_lesen As eDatenErgebnis
-    Private TiCoFehlerzaehler As Integer = 0
 
     Private ADwin_DatenLesenTaskAktiv As Boolean = False
     Private Delegate Sub ADwinDaten_lesen_Task(ByVal DeviceNo As Integer, ByVal ModulNr As Integer)
