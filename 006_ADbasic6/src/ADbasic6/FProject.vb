@@ -722,8 +722,8 @@ Public Class FProject : Inherits FrmMuster
         Dim _Top As Integer = 10
         Dim _Right As Integer = 300
         Dim _Bottom As Integer = 200
-        ' 2 is FormWindowState.Maximized, used when the line is too short.
-        Dim _WindowState As Integer = 2
+        ' Maximized is used when the line is too short.
+        Dim _WindowState As Integer = FormWindowState.Maximized
         Dim Parameter() As String = Trim(strZeile).Split()
         If Parameter.Length > 10 Then
             Integer.TryParse(Parameter(intStartZeile), _WindowState)
