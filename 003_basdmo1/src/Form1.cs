@@ -1,7 +1,6 @@
 using System;
 using System.Drawing;
 using System.Windows.Forms;
-using System.Runtime.InteropServices;
 
 
 namespace bas_dmo1
@@ -338,7 +337,7 @@ namespace bas_dmo1
         //
         // Comment: This is the main Destructor for the Form1 class.
         //          Made as explicit Dispose to overwrite the OO-class (default) dispose event.
-        protected override void Dispose( [MarshalAs(UnmanagedType.U1)] bool disposing)
+        protected override void Dispose(bool disposing)
         {
             // Owned components are released only on an explicit Dispose. The finally block makes
             // sure the base form is disposed even if that release throws.
