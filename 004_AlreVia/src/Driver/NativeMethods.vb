@@ -635,7 +635,7 @@ Namespace Driver
             Dim processorType As Integer
             Dim btlVersion As Integer
             Dim cardType As Integer
-            GetProcessorInfoAnyCpu.Invoke(processorType, btlVersion, cardType, _ADwSys.DeviceNumber, errorNumber)
+            GetProcessorInfoAnyCpu.Invoke(processorType, cardType, btlVersion, _ADwSys.DeviceNumber, errorNumber)
             Return processorType
         End Function
 
