@@ -491,17 +491,17 @@ Namespace Driver
         ''' <exclude/>
         <Browsable(False), EditorBrowsableAttribute(EditorBrowsableState.Never)> _
         Public Function isADsimDeskBTL() As Boolean
-            Dim deviceType As Int32
-            Dim device2Type As Int32
+            Dim cardType As Int32
+            Dim btlVersion As Int32
             Dim processorType As Int32
             Dim errorNo As Int32
-            Me.NativeMethods.GetProcessorInfo(processorType, deviceType, device2Type, errorNo)
+            Me.NativeMethods.GetProcessorInfo(processorType, cardType, btlVersion, errorNo)
             If errorNo > 0 Then
                 Throw New ADwinSystemException(errorNo)
             End If
-            ' Of the three values returned, only deviceType is evaluated. A negative value means
+            ' Of the three values returned, only cardType is evaluated. A negative value means
             ' True.
-            If deviceType < 0 Then
+            If cardType < 0 Then
                 Return True
             Else
                 Return False
