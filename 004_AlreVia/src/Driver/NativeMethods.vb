@@ -1519,8 +1519,7 @@ Namespace Driver
                 Return 0
             End If
 
-            Dim ret As Short = GetDataTypeAnyCpu.Invoke(dataNumber, _ADwSys.DeviceNumber, errorNumber)
-            Return ret
+            Return GetDataTypeAnyCpu.Invoke(dataNumber, _ADwSys.DeviceNumber, errorNumber)
         End Function
 
         ''' <summary>
