@@ -329,7 +329,6 @@ Public Class ucBrowser
                     Dim [ParamArray]() As String = anchor.name.Split(" "c)
 
                     Dim links As mshtml.IHTMLElement = anchor.parentElement
-                    Dim istDiv As Boolean = TypeOf links Is mshtml.HTMLDivElementClass
 
                     ' Walks up to the nearest div around the link. Only a div with class "example"
                     ' is read.
