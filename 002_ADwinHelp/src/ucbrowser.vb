@@ -345,11 +345,11 @@ Public Class ucBrowser
                         ' followed by CRLF.
                         While xNode IsNot Nothing
                             If TypeOf xNode Is mshtml.HTMLBlockElement Then
-                                Dim test As mshtml.HTMLBlockElement = CType(xNode, mshtml.HTMLBlockElement)
-                                If test.nodeName = "PRE" Then
-                                    Console.WriteLine(test.innerText)
+                                Dim block As mshtml.HTMLBlockElement = CType(xNode, mshtml.HTMLBlockElement)
+                                If block.nodeName = "PRE" Then
+                                    Console.WriteLine(block.innerText)
 
-                                    code &= test.innerText & vbCrLf
+                                    code &= block.innerText & vbCrLf
 
                                 End If
                             End If
