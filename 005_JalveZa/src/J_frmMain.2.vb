@@ -11,7 +11,7 @@ Partial Public Class J_frmMain
     ''' Builds the tables, relations and grid styles, then restores settings, window title and view
     ''' state from init.set in the startup folder.
     ''' </summary>
-    Private Sub BUBU_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub J_frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         init()
         Me.Text = "JalveZa - CANdb configurator for ADwin-Systems         " & Me.Text & strSetupDatei
         Dim PK(1) As DataColumn
@@ -176,7 +176,7 @@ Partial Public Class J_frmMain
     ''' <summary>
     ''' Rebuilds the database tree from a loaded setup and resets the current selection ids to -1.
     ''' </summary>
-    Private Sub BUBU_NachLade(ByVal Verwaltung As J_Verwaltung) Handles Me.NachLade
+    Private Sub J_frmMain_NachLade(ByVal Verwaltung As J_Verwaltung) Handles Me.NachLade
 
         ' Rows are cleared child table first. The relations added at load create foreign-key
         ' constraints, so clearing a parent table while child rows still point at it throws.
@@ -188,7 +188,7 @@ Partial Public Class J_frmMain
         Dim Konsistent, Extendet, MessageAktiv, SignalAktiv, blnModeAnhaengig, barFloat, CANdbAktiv, UnitAktiv, internFormat As Boolean, i, CANdbRows, UnitRows, MessageRows, SignalRows, intCANdbId, intUnitCANdb, intUnitId, intMessageUnit, intMessageId, intSignalMessage, SignalId, StartBit, Length, internTyp, Mode, DLC As Integer, Faktor, Offset As Single
         Dim CANdbName, UnitName, MessageName, strId, ID_length, SignalName, Einheit As String
 
-        ' These keys must match the names written in BUBU_VorSpeichere exactly. Some differ from
+        ' These keys must match the names written in J_frmMain_VorSpeichere exactly. Some differ from
         ' the column names ("Signal_Länge" for Length, "Signal_Faktor" for Multiplier,
         ' "Signal_Einheit" for Physical unit), and "Konsistent", "ID_Length" and "Extendet" have
         ' no "Message_" prefix. Renaming either side stops existing setup files from loading those
@@ -282,7 +282,7 @@ Partial Public Class J_frmMain
     ''' <summary>
     ''' Writes the four tree tables to the setup as flat indexed keys plus a row count per table.
     ''' </summary>
-    Private Sub BUBU_VorSpeichere(ByVal Verwaltung As J_Verwaltung) Handles Me.VorSpeichere
+    Private Sub J_frmMain_VorSpeichere(ByVal Verwaltung As J_Verwaltung) Handles Me.VorSpeichere
         Dim i As Integer
 
         i = 0
