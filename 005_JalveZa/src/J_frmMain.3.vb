@@ -471,23 +471,19 @@ Partial Public Class J_frmMain
             Next
         End If
 
-        i = 0
         If Not (UnitId = -1) Then
             For Each myUnitRow In tUnit.Rows
                 If CType(myUnitRow("UnitId"), Integer) = UnitId Then
                     dgCANdb.NavigateTo(Array.IndexOf(myUnitRow.GetParentRow("CANdbToUnit").GetChildRows("CANdbToUnit"), myUnitRow), "UnitToMessage")
                 End If
-                i += 1
             Next
         End If
 
-        i = 0
         If Not (MessageId = -1) Then
             For Each myMessageRow In tMessage.Rows
                 If CType(myMessageRow("MessageId"), Integer) = MessageId Then
                     dgCANdb.NavigateTo(Array.IndexOf(myMessageRow.GetParentRow("UnitToMessage").GetChildRows("UnitToMessage"), myMessageRow), "MessageToSignal")
                 End If
-                i += 1
             Next
         End If
 
