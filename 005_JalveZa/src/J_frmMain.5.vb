@@ -827,7 +827,7 @@ Partial Public Class J_frmMain
                                     strPhysicalUnit = CStr(myMessageToSignal.Item("Physical unit"))
                                     ' FLOAT/double when the raw bits are a float (internTyp 2)
                                     ' or the signal is marked Float; otherwise LONG/int32.
-                                    If (CInt(myMessageToSignal.Item("internTyp")) = 2) Or (blnFloat = True) Then
+                                    If (CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float) Or (blnFloat = True) Then
                                         strRueckgabe = "FLOAT"
                                         If blnStringEin Then
                                             strRueckgabe = "double"
@@ -944,7 +944,7 @@ Partial Public Class J_frmMain
                                                     ' For internTyp 2 the scaled Fvalue is replaced by
                                                     ' value itself, and its float bit pattern is packed
                                                     ' through CAST_FLOATTOLONG.
-                                                    If (CInt(myMessageToSignal.Item("internTyp")) = 2) Then
+                                                    If (CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float) Then
                                                         myFunctionList.Add(strEinzug & "Fvalue = value")
                                                         myFunctionList.Add(strEinzug & "Ivalue = CAST_FLOATTOLONG(Fvalue)")
                                                     ElseIf (CStr(myMessageToSignal.Item("Offset")) = "0") And (CStr(myMessageToSignal.Item("Multiplier")) = "1") Then
@@ -1001,7 +1001,7 @@ Partial Public Class J_frmMain
                                                     ' 12, Length 8: 19 - 16 = 3.
                                                     myFunctionList.Add(strEinzug & "bit_high_byte = " & (CInt(myMessageToSignal.Item("StartBit")) + CInt(myMessageToSignal.Item("Length")) - 1 - Int((CInt(myMessageToSignal.Item("StartBit")) + CInt(myMessageToSignal.Item("Length")) - 1) / 8) * 8))
                                                     myFunctionList.Add(strEinzug & "Fvalue = ((value - " & CStr(myMessageToSignal.Item("Offset")).Replace(",", ".") & ") / " & CStr(myMessageToSignal.Item("Multiplier")).Replace(",", ".") & ") + 0.5")
-                                                    If (CInt(myMessageToSignal.Item("internTyp")) = 2) Then
+                                                    If (CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float) Then
                                                         myFunctionList.Add(strEinzug & "Fvalue = value")
                                                         myFunctionList.Add(strEinzug & "Ivalue = CAST_FLOATTOLONG(Fvalue)")
                                                     ElseIf (CStr(myMessageToSignal.Item("Offset")) = "0") And (CStr(myMessageToSignal.Item("Multiplier")) = "1") Then
@@ -1053,12 +1053,12 @@ Partial Public Class J_frmMain
                                                 'Konvertieren
                                                 mySetPhysicalList.Add(strEinzug & "Fvalue = ((double(" & strSignalname & ") - " & CStr(myMessageToSignal.Item("Offset")).Replace(",", ".") & ") / " & CStr(myMessageToSignal.Item("Multiplier")).Replace(",", ".") & ");")
                                                 If Not CBool(myMessageToSignal.Item("internFormat")) Then
-                                                    If (CInt(myMessageToSignal.Item("internTyp")) = 2) Then
+                                                    If (CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float) Then
                                                         ' typecast keeps the bit pattern: internTyp 2 is
                                                         ' packed as a single, 0 as int32 and everything else
                                                         ' as uint32, all viewed as uint32 for bitset.
                                                         mySetPhysicalList.Add(strEinzug & "Ivalue = typecast(single(Fvalue),'uint32');")
-                                                    ElseIf (CInt(myMessageToSignal.Item("internTyp")) = 0) Then
+                                                    ElseIf (CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Signed) Then
                                                         mySetPhysicalList.Add(strEinzug & "Ivalue = typecast(int32(Fvalue),'uint32');")
                                                     Else
                                                         mySetPhysicalList.Add(strEinzug & "Ivalue = typecast(uint32(Fvalue),'uint32');")
@@ -1078,9 +1078,9 @@ Partial Public Class J_frmMain
                                                     mySetPhysicalList.Add(strEinzug & "end")
                                                     mySetPhysicalList.Add("")
                                                 Else
-                                                    If (CInt(myMessageToSignal.Item("internTyp")) = 2) Then
+                                                    If (CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float) Then
                                                         mySetPhysicalList.Add(strEinzug & "Ivalue = typecast(single(Fvalue),'uint32');")
-                                                    ElseIf (CInt(myMessageToSignal.Item("internTyp")) = 0) Then
+                                                    ElseIf (CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Signed) Then
                                                         mySetPhysicalList.Add(strEinzug & "Ivalue = typecast(int32(Fvalue),'uint32');")
                                                     Else
                                                         mySetPhysicalList.Add(strEinzug & "Ivalue = typecast(uint32(Fvalue),'uint32');")
@@ -1228,7 +1228,7 @@ Partial Public Class J_frmMain
                                                 decEinzug()
                                                 myFunctionList.Add(strEinzug & "NEXT i")
 
-                                                If CInt(myMessageToSignal.Item("internTyp")) = 2 Then
+                                                If CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float Then
                                                     myFunctionList.Add(strEinzug & "Read_" & strSignalname & " = CAST_LONGTOFLOAT(ret) * " & CStr(myMessageToSignal.Item("Multiplier")).Replace(",", ".") & " + " & CStr(myMessageToSignal.Item("Offset")).Replace(",", "."))
                                                 Else
                                                     myFunctionList.Add(strEinzug & "Read_" & strSignalname & " = ret * " & CStr(myMessageToSignal.Item("Multiplier")).Replace(",", ".") & " + " & CStr(myMessageToSignal.Item("Offset")).Replace(",", "."))
@@ -1261,7 +1261,7 @@ Partial Public Class J_frmMain
                                                 decEinzug()
                                                 myFunctionList.Add(strEinzug & "NEXT i")
 
-                                                If CInt(myMessageToSignal.Item("internTyp")) = 2 Then
+                                                If CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float Then
                                                     myFunctionList.Add(strEinzug & "Read_" & strSignalname & " = CAST_LONGTOFLOAT(ret) * " & CStr(myMessageToSignal.Item("Multiplier")).Replace(",", ".") & " + " & CStr(myMessageToSignal.Item("Offset")).Replace(",", "."))
                                                 Else
                                                     myFunctionList.Add(strEinzug & "Read_" & strSignalname & " = ret * " & CStr(myMessageToSignal.Item("Multiplier")).Replace(",", ".") & " + " & CStr(myMessageToSignal.Item("Offset")).Replace(",", "."))
@@ -1271,7 +1271,7 @@ Partial Public Class J_frmMain
                                             End If
                                             'Überprüfung ob das letzte Bit ein Vorzeichen ist.
 
-                                            If (CInt(myMessageToSignal.Item("internTyp")) = 0) Then
+                                            If (CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Signed) Then
                                                 myFunctionList.Add(strEinzug & "buffer1 = 1")
                                                 myFunctionList.Add(strEinzug & "buffer1 = SHIFT_LEFT(buffer1, " & (CInt(myMessageToSignal.Item("Length")) - 1) & ")")
                                                 myFunctionList.Add(strEinzug & "buffer2 = 0")
@@ -1306,7 +1306,7 @@ Partial Public Class J_frmMain
                                                 myGetPhysicalList.Add(strEinzug & "ret = bitor(ret,buffer1);")
                                                 decEinzug()
                                                 myGetPhysicalList.Add(strEinzug & "end")
-                                                If CInt(myMessageToSignal.Item("internTyp")) = 2 Then
+                                                If CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float Then
                                                     ' Reinterprets the collected 32 bits as a single.
                                                     ' The result is double or int32 depending on the
                                                     ' signal's Float flag.
@@ -1336,7 +1336,7 @@ Partial Public Class J_frmMain
                                                 myGetPhysicalList.Add(strEinzug & "ret = bitor(ret,bitshift(buffer1," & (CInt(myMessageToSignal.Item("Length")) - 1) & "-k));")
                                                 decEinzug()
                                                 myGetPhysicalList.Add(strEinzug & "end")
-                                                If CInt(myMessageToSignal.Item("internTyp")) = 2 Then
+                                                If CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Float Then
                                                     myGetPhysicalList.Add(strEinzug & strSignalname & "1 = typecast(ret,'single');")
                                                     If blnFloat = True Then
                                                         myGetPhysicalList.Add(strEinzug & strSignalname & " = double(double(" & strSignalname & "1(1)) * " & CStr(myMessageToSignal.Item("Multiplier")).Replace(",", ".") & " + " & CStr(myMessageToSignal.Item("Offset")).Replace(",", ".") & ");")
@@ -1353,7 +1353,7 @@ Partial Public Class J_frmMain
                                                 decEinzug()
                                             End If
                                             '---------------------
-                                            If CInt(myMessageToSignal.Item("internTyp")) = 0 Then
+                                            If CInt(myMessageToSignal.Item("internTyp")) = gin_dll.DBCsignaltypes.DST_Signed Then
                                                 myGetPhysicalList.Add(strEinzug & "buffer1 = uint32(1);")
                                                 myGetPhysicalList.Add(strEinzug & "buffer1 = bitshift(buffer1, " & (CInt(myMessageToSignal.Item("Length")) - 1) & ");")
                                                 myGetPhysicalList.Add(strEinzug & "buffer2 = uint32(0);")
