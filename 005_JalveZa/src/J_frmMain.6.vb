@@ -222,7 +222,7 @@ Partial Public Class J_frmMain
             For halb = 1 To maxLong Step 2
                 If LongDaten(halb) = CInt(row.Item("SignalID")) Then
                     'Signal im Array gefunden
-                    If LongDaten(halb + 1) <> -2147483648 Then
+                    If LongDaten(halb + 1) <> Integer.MinValue Then
                         row.Item("Wert") = LongDaten(halb + 1)
                     Else
                         row.Item("Wert") = Nothing
@@ -236,7 +236,7 @@ Partial Public Class J_frmMain
             For halb = 1 To maxFloat Step 2
                 If Floatdaten(halb) = CInt(row.Item("SignalID")) Then
                     'Signal im Array gefunden
-                    If Floatdaten(halb + 1) > -2147483648 Then
+                    If Floatdaten(halb + 1) > Integer.MinValue Then
                         row.Item("Wert") = Floatdaten(halb + 1)
                     Else
                         row.Item("Wert") = Nothing
