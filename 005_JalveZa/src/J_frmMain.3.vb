@@ -565,7 +565,7 @@ Partial Public Class J_frmMain
 
     End Sub
 
-    Private Sub DataGrid_MouseDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgCANdb.Click
+    Private Sub DataGrid_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgCANdb.Click
 
         Dim myRow As DataRow
         Dim myMessageRowenarray() As DataRow
