@@ -348,15 +348,6 @@ Partial Public Class J_frmMain
         Dim quelMessage As Quellfelder.QuellMessage
         Dim quelSignal As Quellfelder.QuellSignal
 
-        Dim intMaxLength As Integer = 0
-        Dim tempstring As String
-
-        Dim quelQuellfile As Quellfelder.Quellfile
-        quelQuellfile = New Quellfelder.Quellfile
-
-        Dim quelUnit As Quellfelder.QuellUnit
-        quelUnit = New Quellfelder.QuellUnit
-
         If showdialog Then
             If OpenFileDialog.ShowDialog <> Windows.Forms.DialogResult.OK Then
                 Exit Function
@@ -391,8 +382,6 @@ Partial Public Class J_frmMain
 
                 'Über alle Messages 
 
-                quelMessage = New Quellfelder.QuellMessage
-
                 quelMessage = CType(CType(CType(DateiLesen.Candbfiles(0), Quellfelder.Quellfile).arlUnit(CInt(lngUnit)), Quellfelder.QuellUnit).arlMessage(CInt(lngMessage)), Quellfelder.QuellMessage)
 
                 ' Messages mit Extended Identifier identifizieren
@@ -412,8 +401,6 @@ Partial Public Class J_frmMain
 
                 For lngSignal = 0 To CType(CType(CType(DateiLesen.Candbfiles(0), Quellfelder.Quellfile).arlUnit(CInt(lngUnit)), Quellfelder.QuellUnit).arlMessage(CInt(lngMessage)), Quellfelder.QuellMessage).arlSignals.Count - 1
                     'Über alle Signals
-
-                    quelSignal = New Quellfelder.QuellSignal
 
                     quelSignal = CType(CType(CType(CType(DateiLesen.Candbfiles(0), Quellfelder.Quellfile).arlUnit(CInt(lngUnit)), Quellfelder.QuellUnit).arlMessage(CInt(lngMessage)), Quellfelder.QuellMessage).arlSignals(CInt(lngSignal)), Quellfelder.QuellSignal)
 
