@@ -819,7 +819,6 @@ Partial Public Class J_frmMain
                                     Call inc(intAnzSignal)
 
                                     If Not blnBeispiel Then frmQuellcode.PgbCreation.Value = 30
-                                    blnFloat = False
                                     blnFloat = CBool(myMessageToSignal.Item("Float"))
 
                                     'Setzt die Namen für die functions
