@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On 
 
 
-Imports JKomponente.gin_dll
 Imports System.Object
 Imports System
 
@@ -37,7 +36,7 @@ Public Module Zielfelder
     Public intBits As Integer
     Public blnMotorola As Boolean
     ''' <summary>
-    ''' DBCsignaltypes comes from JKomponente.gin_dll.
+    ''' DBCsignaltypes comes from gin_dll.
     ''' </summary>
     Public enmType As DBCsignaltypes
     Public sngFactor As Double
