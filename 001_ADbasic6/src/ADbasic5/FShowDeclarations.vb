@@ -181,12 +181,10 @@ Public Class FShowDeclarations
             LV = Nothing
         Next
         ListViews.Clear()
-        Dim Seiten(TC.TabPages.Count - 1) As TabPage
-        CType(TC.TabPages, ICollection).CopyTo(Seiten, 0)
-        TC.TabPages.Clear()
-        For Each Seite As TabPage In Seiten
-            Seite.Dispose()
+        For i As Integer = TC.TabPages.Count - 1 To 0 Step -1
+            TC.TabPages(i).Dispose()
         Next
+        TC.TabPages.Clear()
     End Sub
 
     Private Sub doUpdate()

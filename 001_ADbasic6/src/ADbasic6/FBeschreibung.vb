@@ -51,10 +51,9 @@ Public Class FBeschreibung
 
         ' Clearing also drops the designer's placeholder pages and any tabs from an earlier call.
         For iSeite As Integer = Me.TC.TabPages.Count - 1 To 0 Step -1
-            Dim AlteSeite As TabPage = Me.TC.TabPages(iSeite)
-            Me.TC.TabPages.RemoveAt(iSeite)
-            AlteSeite.Dispose()
+            Me.TC.TabPages(iSeite).Dispose()
         Next
+        Me.TC.TabPages.Clear()
         Me.Edits.Clear()
 
 

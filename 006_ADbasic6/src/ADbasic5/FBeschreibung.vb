@@ -49,9 +49,7 @@ Public Class FBeschreibung
         ' An unknown name leaves the source unchanged and shows no dialog.
         If (lst Is Nothing) Then Exit Sub
         For i As Integer = TC.TabPages.Count - 1 To 0 Step -1
-            Dim altTab As TabPage = TC.TabPages(i)
-            TC.TabPages.RemoveAt(i)
-            altTab.Dispose()
+            TC.TabPages(i).Dispose()
         Next
         TC.TabPages.Clear()
         Edits.Clear()

@@ -65,10 +65,9 @@ Public Class FBeschreibung
         Dim om As List(Of ClassStruktur.ClassStrukturEintrag) = DirectCast(AP.Struktur.HT(strName.ToLower), List(Of ClassStruktur.ClassStrukturEintrag))
         If Not om Is Nothing Then
             For iSeite As Integer = TC.TabPages.Count - 1 To 0 Step -1
-                Dim AlteSeite As TabPage = TC.TabPages(iSeite)
-                TC.TabPages.RemoveAt(iSeite)
-                AlteSeite.Dispose()
+                TC.TabPages(iSeite).Dispose()
             Next
+            TC.TabPages.Clear()
             Edits.Clear()
 
             For Each Eintrag As ClassStruktur.ClassStrukturEintrag In om

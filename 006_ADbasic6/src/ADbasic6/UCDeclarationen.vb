@@ -131,12 +131,10 @@ Public Class UCDeclarationen
         Next
 
         ListViews.Clear()
-        Dim altePages(TC.TabPages.Count - 1) As TabPage
-        CType(TC.TabPages, ICollection).CopyTo(altePages, 0)
-        TC.TabPages.Clear()
-        For Each TP As TabPage In altePages
-            TP.Dispose()
+        For i As Integer = TC.TabPages.Count - 1 To 0 Step -1
+            TC.TabPages(i).Dispose()
         Next
+        TC.TabPages.Clear()
     End Sub
 
     Private Sub doUpdate()
