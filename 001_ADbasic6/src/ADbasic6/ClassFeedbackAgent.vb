@@ -102,18 +102,10 @@ Public Class ClassFeedbackAgent
 
       Try
 
-        ' A previous send has finished before the message is changed; its reference is then
-        ' cleared, so only one thread reference is ever kept.
-        If Me._SendThread IsNot Nothing Then Thread.Sleep(1000)
-        If Me._SendThread IsNot Nothing Then
-          Me._SendThread.Abort()
-          Me._SendThread = Nothing
-        End If
-
-        If Me._SendThread Is Nothing Then
-          Me._SendThread = New Thread(AddressOf Me.SendEmailThread)
-          Me._SendThread.Start()
-        End If
+        ' A previous send has finished before the message is changed, so the new thread simply
+        ' replaces its reference.
+        Me._SendThread = New Thread(AddressOf Me.SendEmailThread)
+        Me._SendThread.Start()
 
       Catch Ex As Exception
 

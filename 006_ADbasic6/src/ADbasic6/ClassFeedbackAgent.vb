@@ -75,18 +75,10 @@ Public Class ClassFeedbackAgent
             _MailMsg.Subject = Subject.Replace(vbCr, " ").Replace(vbLf, " ")
             _MailMsg.Body = Body
             Try
-                ' _SendThread is never reset after a send finishes, so every report after the
-                ' first waits for the previous send to finish, waits one second, discards the
-                ' previous thread, and then starts a new one.
-                If Not _SendThread Is Nothing Then Thread.Sleep(1000)
-                If Not _SendThread Is Nothing Then
-                    _SendThread.Abort()
-                    _SendThread = Nothing
-                End If
-                If _SendThread Is Nothing Then
-                    _SendThread = New Thread(AddressOf SendEmailThread)
-                    _SendThread.Start()
-                End If
+                ' A previous send has finished before the message is changed, so the new thread
+                ' simply replaces its reference.
+                _SendThread = New Thread(AddressOf SendEmailThread)
+                _SendThread.Start()
             Catch sockEx As Exception
             End Try
         Catch ex As Exception
