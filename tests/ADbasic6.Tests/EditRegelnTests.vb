@@ -51,6 +51,14 @@ Public Class EditRegelnTests
     End Sub
 
     <Fact>
+    Public Sub SmartFormat_TabsVorOperatorUndKommentar()
+        ' Each tab counts as one space; surplus ones go as surplus spaces do.
+        Assert.Equal("  x = 1", Formatiert("  x" & vbTab & vbTab & "=1"))
+        Assert.Equal("  y = f(a)", Formatiert("  y = f(a" & vbTab & vbTab & ")"))
+        Assert.Equal("  x = 1  'c", Formatiert("  x=1" & vbTab & vbTab & vbTab & vbTab & "'c", 8))
+    End Sub
+
+    <Fact>
     Public Sub Sprungliste_ZurueckVorUndAbschneiden()
         Dim Zurueck As New ClassActionMitEintrag, Vor As New ClassActionMitEintrag
         Dim Liste As New ADbasic6.cSprungliste(Zurueck.Action, Vor.Action)

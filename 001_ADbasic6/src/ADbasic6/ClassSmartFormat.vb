@@ -286,6 +286,13 @@ Public Class ClassSmartFormat
             ' This compares only with the last kept edit, so only adjacent edits with the same
             ' start are merged. The first of each run stays and the later ones are removed.
             If operationDavor.Start = CType(operations(i), QWhale.Syntax.TextUndo).Start Then
+                ' Tabs that became as many spaces and the surplus whitespace deleted from their
+                ' start are one edit: two tabs before "=", one of them deleted, leave one space.
+                If operationDavor.Len = operationDavor.Text.Length AndAlso CType(operations(i), QWhale.Syntax.TextUndo).Text = "" Then
+                    Dim Anzahl As Integer = CType(operations(i), QWhale.Syntax.TextUndo).Len
+                    operationDavor.Text = New String(" "c, Math.Max(operationDavor.Len - Anzahl, 0))
+                    operationDavor.Len = Math.Max(operationDavor.Len, Anzahl)
+                End If
                 '<<< gleiche start poition --> löschen, da die löschung von einem neueren ersetzt wird 
                 operations.RemoveAt(i)
             Else

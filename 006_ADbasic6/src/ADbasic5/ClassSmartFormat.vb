@@ -222,7 +222,8 @@ Public Class ClassSmartFormat
     ''' <summary>
     ''' Two neighbouring tokens can ask for the same edit, for example the space after "," and the
     ''' space before "=" in "a,=". Both start at the same position, and only the first is kept so
-    ''' the space is added once. Only adjacent operations are compared.
+    ''' the space is added once. Only adjacent operations are compared. A deletion of surplus
+    ''' whitespace after tabs that became spaces shortens that replacement instead.
     ''' </summary>
     Public Sub Doppelte_Operations_Loeschen(ByRef operations As ITextUndoList)
         If operations.Count <= 1 Then Return
@@ -230,6 +231,8 @@ Public Class ClassSmartFormat
         Dim a As TextUndo = CType(operations(0), TextUndo)
         While i < operations.Count
             If a.Start = CType(operations(i), TextUndo).Start Then
+                Dim b As TextUndo = CType(operations(i), TextUndo)
+                If a.Len = a.Text.Length AndAlso b.Text = "" Then a.Text = New String(" "c, Math.Max(a.Len - b.Len, 0)) : a.Len = Math.Max(a.Len, b.Len)
                 operations.RemoveAt(i) : Continue While
             End If
             a = CType(operations(i), TextUndo) : i += 1

@@ -228,7 +228,7 @@ Public Class ClassSmartFormat
 
     ''' <summary>
     ''' Only neighbouring entries are compared, so equal starts must be adjacent. The first of them
-    ''' is kept.
+    ''' is kept; a deletion after tabs that became spaces shortens that replacement instead.
     ''' </summary>
     Public Sub Doppelte_Operations_Loeschen(ByRef operations As QWhale.Syntax.ITextUndoList)
         If operations.Count <= 1 Then Exit Sub
@@ -237,6 +237,11 @@ Public Class ClassSmartFormat
         Do While ID < operations.Count
             Dim thisTextUndo As QWhale.Syntax.TextUndo = DirectCast(operations(ID), QWhale.Syntax.TextUndo)
             If letzterTextUndo.Start = thisTextUndo.Start Then
+                ' Two tabs before "=", one of them deleted, leave one space.
+                If letzterTextUndo.Len = letzterTextUndo.Text.Length AndAlso thisTextUndo.Text = "" Then
+                    letzterTextUndo.Text = Space(Math.Max(letzterTextUndo.Len - thisTextUndo.Len, 0))
+                    letzterTextUndo.Len = Math.Max(letzterTextUndo.Len, thisTextUndo.Len)
+                End If
                 operations.RemoveAt(ID)
             Else
                 letzterTextUndo = thisTextUndo
@@ -363,7 +368,8 @@ Public Class ClassSmartFormat
             pos += 1
         Loop
         ' Two rules can add an edit at the same start, such as the space after a comma and the
-        ' space before an operator that directly follows it. Only the first of these is kept.
+        ' space before an operator that directly follows it. Only the first of these is kept, or
+        ' a tab replacement takes the deletion of surplus whitespace that follows it.
         Doppelte_Operations_Loeschen(operations)
     End Function
 
