@@ -270,4 +270,20 @@ Public Class ToolsTests
         Assert.DoesNotContain(ADbasic6.FProject.ClassProjektEintrag.OtherEintraege, Function(p) p.Dateiname = "m.rtw")
         Assert.False(CType(B.Feld(Haupt, "TSMADsim"), ToolStripItem).Available)
     End Sub
+
+    <Fact>
+    Public Sub Einstellungen_TabweiteOhneZahl_OKLaesstDenDialogOffen()
+        Dim Offen As Boolean
+        Dim Boxen As Integer = Programm.Boxen.Count
+        Assert.True(B.MitDialog(Programm, "Settings",
+                                Sub(F)
+                                    CType(B.Feld(F, "cobTabSize"), ComboBox).Text = "vier"
+                                    CType(B.Feld(F, "BOK"), Button).PerformClick()
+                                    Offen = F.DialogResult = DialogResult.None
+                                    CType(B.Feld(F, "BAbbruch"), Button).PerformClick()
+                                End Sub,
+                                Sub() B.Klicken(Haupt, "SettingsToolStripMenuItem")))
+        Assert.True(Offen)
+        Assert.Contains(Programm.Boxen.Skip(Boxen), Function(m) m.Contains("Please enter an integer!"))
+    End Sub
 End Class

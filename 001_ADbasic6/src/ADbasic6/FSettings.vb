@@ -105,6 +105,10 @@ down:
     End Sub
  
     Private Sub BOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BOK.Click
+        ' A tab size that is no whole number is refused before anything is saved, and the
+        ' dialog stays open.
+        Dim Tabweite As Integer
+        If Not Integer.TryParse(cobTabSize.Text, Tabweite) Then Fehlermeldung(eFehlermeldung.Integer_eingeben) : Me.DialogResult = DialogResult.None : Exit Sub
         ' Saving comes first, so a failed copy cannot lose settings. The copy uses the BTL and
         ' Matlab directories as shown in the controls.
         SaveRegistrySettings()

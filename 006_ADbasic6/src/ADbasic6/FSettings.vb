@@ -171,10 +171,13 @@ Public Class FSettings
     End Sub
 
     ''' <summary>
-    ''' BOK has DialogResult OK, so the form closes after this handler. The rescan picks up a
+    ''' BOK has DialogResult OK, so the form closes after this handler, unless the tab size is no
+    ''' whole number: then nothing is saved and the dialog stays open. The rescan picks up a
     ''' changed include directory.
     ''' </summary>
     Private Sub BOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BOK.Click
+        Dim Tabweite As Integer
+        If Not Integer.TryParse(cobTabSize.Text, Tabweite) Then Fehlermeldung(eFehlermeldung.Integer_eingeben) : Me.DialogResult = DialogResult.None : Exit Sub
         Me.SaveRegistrySettings()
         Scan_TiCoIncludeFiles()
     End Sub
@@ -216,7 +219,7 @@ Public Class FSettings
         Reg.OpenForWrite("Software\GaltaTor GmbH\ADwin\TiCo\Settings\General")
 
         If CBAutoindent.Checked Then Reg.SetValue("Indent", "auto") Else Reg.SetValue("Indent", "no")
-        ' cobTabSize accepts free text, and Integer.Parse requires it to hold a whole number.
+        ' cobTabSize accepts free text; BOK_Click lets only a whole number get here.
         Reg.SetValue("Tabsize", Integer.Parse(cobTabSize.Text))
         Reg.SetValue("ShowLineNumbers", cbShowLineNo.Checked)
         Reg.SetValue("IndentEvent", CBIndentSections.Checked)
