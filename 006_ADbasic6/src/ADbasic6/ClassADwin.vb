@@ -50,8 +50,8 @@ Public Class ClassADwin
 	Private Declare Function Get_Data_packedD Lib "adwin32.dll" Alias "Get_Data_packedD" (ByRef arr As Double, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
 	Private Declare Function Get_Data_packedS Lib "adwin32.dll" Alias "Get_Data_packedS" (ByRef arr As Short, ByVal typ As Short, ByVal nr As Short, ByVal Start As Integer, ByVal Count As Integer, ByVal DeviceNo As Short) As Short
 
-	Private Declare Function Get_Data_String Lib "adwin32.dll" (ByRef arr As String, ByVal Count As Integer, ByVal nr As Integer, ByVal DeviceNo As Short) As Short
-	Private Declare Function Set_Data_String Lib "adwin32.dll" (ByRef arr As String, ByVal nr As Integer, ByVal DeviceNo As Short) As Short
+	Private Declare Function Get_Data_String Lib "adwin32.dll" (ByVal arr As String, ByVal Count As Integer, ByVal nr As Integer, ByVal DeviceNo As Short) As Short
+	Private Declare Function Set_Data_String Lib "adwin32.dll" (ByVal arr As String, ByVal nr As Integer, ByVal DeviceNo As Short) As Short
 
 
 	Private Declare Function Get_ADBPar_All Lib "adwin32.dll" (ByVal Start As Short, ByVal Count As Short, ByRef arr As Integer, ByVal DeviceNo As Short) As Short
@@ -436,7 +436,7 @@ Public Class ClassADwin
 		Errorhandling("GetData_Float")
 	End Sub
 
-	Public Function GetData_String(ByVal DataNo As Short, ByVal MaxCount As Integer, ByVal data As String) As Integer
+	Public Function GetData_String(ByVal DataNo As Short, ByVal MaxCount As Integer, ByRef data As String) As Integer
 		Dim n As Integer
 		' The buffer holds MaxCount + 1 characters, which is also the count passed to the driver.
 		data = New String(" "c, MaxCount + 1)
