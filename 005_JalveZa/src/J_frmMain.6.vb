@@ -42,6 +42,8 @@ Partial Public Class J_frmMain
                 Dim drsBin As FileInfo
                 Dim drs As String
                 Dim drs2 As String
+                Dim prcCompiler As System.Diagnostics.Process 'gestarteter Compiler
+                Dim blnBeendet As Boolean 'Compiler beendet
 
                 ' The processor number is the combo text from its second character on. A combo
                 ' text of "x11" gives "P11", which picks the compiler switch and the binary
@@ -87,10 +89,10 @@ Partial Public Class J_frmMain
                 drsExplorer = New FileInfo(drsADBasicB)
                 drsCompiler = New FileInfo(drsADBasicC)
                 If drsCompiler.Exists Then
-                    Call System.Diagnostics.Process.Start(drsADBasicC, "/M /LG /" & p & " /SP """ & Application.StartupPath & "\Intern_msgadmin.bas"" /ET /O1 /PN" & frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString & " /PH /PD3000 /V1")
+                    prcCompiler = System.Diagnostics.Process.Start(drsADBasicC, "/M /LG /" & p & " /SP """ & Application.StartupPath & "\Intern_msgadmin.bas"" /ET /O1 /PN" & frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString & " /PH /PD3000 /V1")
                 Else
                     If drsExplorer.Exists Then
-                        Call System.Diagnostics.Process.Start(drsADBasicB, "/M " & Application.StartupPath & "\Intern.BAS /SP /" & p & "/ " & drs)
+                        prcCompiler = System.Diagnostics.Process.Start(drsADBasicB, "/M """ & Application.StartupPath & "\Intern.BAS"" /SP /" & p & "/ """ & drs & """")
                     Else
                         MsgBox("The file ADbasic.exe could not be found in the ADBasic directory. The Online mode will not be activated.", MsgBoxStyle.OkOnly, "Error")
                         Exit Sub
@@ -101,13 +103,15 @@ Partial Public Class J_frmMain
                 drsERR.Refresh()
 
                 ' Process.Start returns without waiting for the compiler. This loop polls until
-                ' either the binary or the error file appears, and it has no other exit.
-                Do While drsBin.Exists = False And drsERR.Exists = False
+                ' either the binary or the error file appears or the compiler has exited. The exit
+                ' is read before the files, so a file written just before it is still seen.
+                Do While drsBin.Exists = False And drsERR.Exists = False And blnBeendet = False
+                    blnBeendet = prcCompiler.HasExited
                     drsBin.Refresh()
                     drsERR.Refresh()
                 Loop
 
-                If drsERR.Exists Then
+                If drsERR.Exists Or drsBin.Exists = False Then
                     MsgBox("The compilation of a binary file was not possible. The Online mode will not be activated.", MsgBoxStyle.OkOnly, "Error")
                     Exit Sub
                 End If
