@@ -335,7 +335,7 @@ Partial Public Class J_frmMain
 
     ''' <summary>
     ''' Returns True after a load and False when the dialog is cancelled or the file does not
-    ''' exist. Only the first entry of DateiLesen.Candbfiles is transferred.
+    ''' exist or cannot be read. Only the first entry of DateiLesen.Candbfiles is transferred.
     ''' </summary>
     Public Function ladeCANdb(ByVal showdialog As Boolean, Optional ByVal strfile As String = "", Optional ByVal blnLinking As Boolean = False) As Boolean
 
@@ -367,6 +367,10 @@ Partial Public Class J_frmMain
         End If
 
         intLeseCANdbresult = DateiLesen.Lese_CANDb(strfile, DateiLesen.Candbfiles)
+        If intLeseCANdbresult <> 0 Then
+            MsgBox("The file " & strfile & " could not be read. The process will be stopped.", MsgBoxStyle.OkOnly, "Dateifehler")
+            Exit Function
+        End If
 
         ' The CANdb row is created first, so the units, messages and signals added below have a
         ' parent to attach to.

@@ -125,6 +125,19 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CANdbAktualisieren_UnlesbareDatei_WirdGemeldetUndBehaeltDieAuswahl()
+        Dim frm As J_frmMain = Haupt()
+        Dim dbc As String = Kopie("Fahrzeug.dbc")
+        Lade(frm, dbc)
+        Run(Sub() frm.mnuAlleAktivieren.PerformClick())
+        ' Another program holds the file open for itself.
+        Using sperre As New FileStream(dbc, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Assert.Contains(MitAntwort(Sub() frm.mnuCANdbUpdaten.PerformClick()), Function(t) t.Contains("could not be read"))
+        End Using
+        Assert.Equal(7, Ausgewaehlt(frm).Count)
+    End Sub
+
+    <Fact>
     Public Sub CANdbVerknuepfen_ErsetztDieDateiUndBehaeltGleicheNamen()
         Dim frm As J_frmMain = Haupt()
         Lade(frm, Kopie("Fahrzeug.dbc"))
