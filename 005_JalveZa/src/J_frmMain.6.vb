@@ -300,7 +300,7 @@ Partial Public Class J_frmMain
             Dim row1, row2, row3 As DataRow '1= Zeile in dataset "x" innerhalb der Prozedur; 2= Zeile in für toplevekevel
             ' In this handler intUnitreihe indexes CANdb rows, intMessagereihe indexes units, and
             ' intSignalreihe indexes messages.
-            myDataSet.Tables("CANdb").Rows.Item(intUnitreihe).Item("CandbAktiv") = setTo
+            If FieldName = "SignalAktiv" Then myDataSet.Tables("CANdb").Rows.Item(intUnitreihe).Item("CandbAktiv") = setTo
             For Each row1 In myDataSet.Tables("CANdb").Rows.Item(intUnitreihe).GetChildRows("CANdbToUnit")
                 If FieldName = "SignalAktiv" Then row1.Item("UnitAktiv") = setTo
                 For Each row2 In row1.GetChildRows("UnitToMessage")
@@ -313,7 +313,7 @@ Partial Public Class J_frmMain
         ElseIf MessageId = -1 Then
             '############################Abfrage für UintID######################################
             Dim row1(), row2, row3 As DataRow '1= Zeile in dataset "x" innerhalb der Prozedur; 2= Zeile in für toplevekevel
-            myDataSet.Tables("CANdb").Rows.Item(intUnitreihe).Item("CandbAktiv") = setTo
+            If setTo = True And FieldName = "SignalAktiv" Then myDataSet.Tables("CANdb").Rows.Item(intUnitreihe).Item("CandbAktiv") = setTo
 
             row1 = myDataSet.Tables("CANdb").Rows.Item(intUnitreihe).GetChildRows("CANdbToUnit")
 
