@@ -1281,7 +1281,7 @@ Partial Public Class J_frmMain
                                                 decEinzug()
                                                 myFunctionList.Add(strEinzug & "NEXT i")
 
-                                                myFunctionList.Add(strEinzug & "IF (ret AND buffer1 = buffer1) THEN")
+                                                myFunctionList.Add(strEinzug & "IF ((ret AND buffer1) = buffer1) THEN")
                                                 incEinzug()
                                                 myFunctionList.Add(strEinzug & "ret = ret XOR buffer2")
                                                 myFunctionList.Add(strEinzug & "ret = ret + 1")

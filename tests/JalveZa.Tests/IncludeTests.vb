@@ -114,6 +114,14 @@ Public Class IncludeTests
     End Sub
 
     <Fact>
+    Public Sub VorzeichenbehafteteSignale_PruefenNurDasVorzeichenbit()
+        Dim m As List(Of String) = Nothing
+        Dim text = File.ReadAllText(Erstelle(Fahrzeug, Sub() Return, m))
+        Assert.Contains("IF ((ret AND buffer1) = buffer1) THEN", text)
+        Assert.DoesNotContain("IF (ret AND buffer1 = buffer1) THEN", text)
+    End Sub
+
+    <Fact>
     Public Sub OhneUnit_GleicheNachrichtennamen_WerdenGemeldet()
         Dim dbc As String = "BU_: A B" & vbLf & "BO_ 1 Status: 1 A" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" B" & vbLf &
                             "BO_ 2 Status: 1 B" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" A" & vbLf
