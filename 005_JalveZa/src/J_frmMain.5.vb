@@ -735,11 +735,11 @@ Partial Public Class J_frmMain
                                     decEinzug()
                                     myFunctionList.Add(strEinzug & "NEXT i")
                                     myFunctionList.Add(strEinzug & "CAN_MSG[9] = " & CStr(myMsgRow.Item("DLC")))
-                                    ' The ID is passed only in dynamic mode, where
+                                    ' The ID is passed only in dynamic and online mode, where
                                     ' TRANSMIT_DYN needs it to pick a box. A comma is added
                                     ' only if an argument precedes it, e.g. "TRANSMIT_DYN(id)"
                                     ' on ADwinLight.
-                                    If (frmADwin.J_rtnMessageboxDynamisch.Checked = True) Then
+                                    If (frmADwin.J_rtnMessageboxDynamisch.Checked = True) Or (blnOnlinemode = True) Then
                                         If (strSendMsgboxRumpf <> "") Or (strmodulecan_noHeader <> "") Then
                                             strCANidMsg = "," & CStr(myMsgRow.Item("ID"))
                                         Else
@@ -759,7 +759,7 @@ Partial Public Class J_frmMain
                                     myFunctionList.Add(strEinzug & "")
 
                                     'Erstellt die Receive function Message
-                                    If (Not (frmADwin.J_rtnMessageboxDynamisch.Checked)) Then
+                                    If (Not (frmADwin.J_rtnMessageboxDynamisch.Checked Or blnOnlinemode)) Then
                                         myFunctionList.AddRange(myReceiveComments)
                                         myFunctionList.Add(strEinzug & "FUNCTION Receive_" & strMessagename & "(" & strmodulecan_noHeader & strTrennungmoduleMessageHeader & strReceiveMsgboxHeader & ") AS LONG")
                                         myinclude.Add("'" & vbTab & CStr(myFunctionList.Item(myFunctionList.Count - 1)))

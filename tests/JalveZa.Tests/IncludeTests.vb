@@ -122,6 +122,20 @@ Public Class IncludeTests
     End Sub
 
     <Fact>
+    Public Sub Onlinemodus_MitUebergebenenBoxen_SendetMitId()
+        Dim frm As J_frmMain = Haupt()
+        Dim d As String = Ordner()
+        Lade(frm, Kopie("Fahrzeug.dbc"))
+        MitAntwort(Sub()
+                       frm.mnuAlleAktivieren.PerformClick()
+                       frm.Quellcode_erstellen(Path.Combine(d, "Intern.INC"), True, False)
+                   End Sub)
+        Dim text = File.ReadAllText(Path.Combine(d, "Intern.INC"))
+        Assert.Contains("TRANSMIT_DYN(module,can_no,256)", text)
+        Assert.DoesNotContain("Read_Msg(module,can_no)", text)
+    End Sub
+
+    <Fact>
     Public Sub OhneUnit_GleicheNachrichtennamen_WerdenGemeldet()
         Dim dbc As String = "BU_: A B" & vbLf & "BO_ 1 Status: 1 A" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" B" & vbLf &
                             "BO_ 2 Status: 1 B" & vbLf & " SG_ X : 0|8@1+ (1,0) [0|255] """" A" & vbLf
