@@ -29,8 +29,9 @@ Partial Public Class J_frmMain
             "Start the bus monitor anyway?"
         End If
 
-        ' The title text decides between start and stop, not the menu caption.
-        If InStr(Me.Text, strOnline) = 0 Then
+        ' The menu caption decides between start and stop, not the title text, which loses the
+        ' online text while the device does not answer.
+        If Me.mnuOnline.Text = "Start bus monitor" Then
             If MsgBox(msg, MsgBoxStyle.YesNo, "Warning") = MsgBoxResult.Yes Then
                 Dim p As String 'Prozessor
                 Dim drsADBasicC As String 'Pfad des Compilers
@@ -170,7 +171,7 @@ Partial Public Class J_frmMain
                 End If
             End If
         Else
-            Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strOnline))
+            If InStr(Me.Text, strOnline) <> 0 Then Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strOnline))
             mnuDatei.Enabled = True
             mnuAnsicht.Enabled = True
             mnuErstellen.Enabled = True

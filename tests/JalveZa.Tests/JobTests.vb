@@ -285,18 +285,30 @@ Public Class JobTests
             ' The monitor process would fill the Long array DATA_2 with (signal id, value) pairs; the
             ' device stand-in runs no process code, so the test declares and fills it (4 elements).
             Dim drehzahl As Integer = CInt(Signal(frm, "Drehzahl")("SignalId"))
+            Dim tick As Reflection.MethodInfo = GetType(J_frmMain).GetMethod("tmrOnline_Tick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
             Run(Sub()
                     Variablen.AlreVia.Create_IntDataExtern(2, 5)
                     Variablen.AlreVia.SetData_Integer(2, 1, 4, {0, 999, 5, drehzahl, 1234}, 1)
                     frm.tmrOnline.Enabled = False
-                    Dim tick As Reflection.MethodInfo = GetType(J_frmMain).GetMethod("tmrOnline_Tick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
                     tick.Invoke(frm, {frm.tmrOnline, EventArgs.Empty})
                 End Sub)
             Dim zeile As DataRow = frm.tSelection.Select("SignalId = " & drehzahl).Single()
             Assert.Equal("1234", CStr(zeile("Wert")))
+            ' The device stops answering (a device number the stand-in does not know); the stop
+            ' menu still stops the monitor.
+            Run(Sub()
+                    Variablen.AlreVia.DeviceNo = &H151
+                    tick.Invoke(frm, {frm.tmrOnline, EventArgs.Empty})
+                End Sub)
+            Assert.Empty(MitAntwort(Sub() frm.mnuOnline.PerformClick(), Nothing, {"No", "OK"}))
+            Assert.Equal("Start bus monitor", frm.mnuOnline.Text)
+            Assert.True(frm.mnuDatei.Enabled)
         Finally
             If frm.mnuOnline.Text = "Stop bus monitor" Then MitAntwort(Sub() frm.mnuOnline.PerformClick(), Nothing, {"No", "OK"})
-            Run(Sub() main.frmOnlineModus.J_ChbOnlineZulassen.Checked = False)
+            Run(Sub()
+                    main.frmOnlineModus.J_ChbOnlineZulassen.Checked = False
+                    Variablen.AlreVia.DeviceNo = &H150
+                End Sub)
             ' The monitor's files are written beside the program (here: the test runner).
             For Each f As String In Directory.GetFiles(Application.StartupPath, "Intern*")
                 File.Delete(f)
