@@ -61,15 +61,16 @@ Partial Public Class J_frmMain
                 End If
 
                 'Pfad der Binärdatei festlegen
+                ' The last character of the extension is the process number; process 10 gives "0".
                 drs = ""
                 If p = "P9" Then
-                    drs = Application.StartupPath & "\Intern_msgadmin.T9" & frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString
+                    drs = Application.StartupPath & "\Intern_msgadmin.T9" & (frmOnlineModus.J_nmbProzessnummer.IntegerWert Mod 10).ToString
                 End If
                 If p = "P10" Then
-                    drs = Application.StartupPath & "\Intern_msgadmin.TA" & frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString
+                    drs = Application.StartupPath & "\Intern_msgadmin.TA" & (frmOnlineModus.J_nmbProzessnummer.IntegerWert Mod 10).ToString
                 End If
                 If p = "P11" Then
-                    drs = Application.StartupPath & "\Intern_msgadmin.TB" & frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString
+                    drs = Application.StartupPath & "\Intern_msgadmin.TB" & (frmOnlineModus.J_nmbProzessnummer.IntegerWert Mod 10).ToString
                 End If
 
                 'Pfad der Fehlerdatei festlegen

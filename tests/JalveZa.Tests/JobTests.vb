@@ -260,8 +260,10 @@ Public Class JobTests
         Assert.Contains("CANdb_CANdbName0=" & dbc, File.ReadAllText(Path.ChangeExtension(inc, "set")))
     End Sub
 
-    <Fact>
-    Public Sub Busmonitor_StartetDenProzessUndZeigtDieWerte()
+    <Theory>
+    <InlineData(2, "Intern_msgadmin.TB2")>
+    <InlineData(10, "Intern_msgadmin.TB0")>
+    Public Sub Busmonitor_StartetDenProzessUndZeigtDieWerte(ByVal intProzess As Integer, ByVal strBinaer As String)
         Dim frm As J_frmMain = Haupt()
         Lade(frm, Kopie("Fahrzeug.dbc"))
         Dim meldungen As List(Of String) = Nothing
@@ -274,14 +276,14 @@ Public Class JobTests
                     .J_CmbDevice.Text = "150"
                     .J_drsADBasicDirectory.pathname = Testordner
                     .J_drsBtlDirectory.pathname = Testordner
-                    .J_nmbProzessnummer.IntegerWert = 2
+                    .J_nmbProzessnummer.IntegerWert = intProzess
                 End With
             End Sub)
         Try
             meldungen = MitAntwort(Sub() frm.mnuOnline.PerformClick())
             Assert.Single(meldungen)
             Assert.Equal("Stop bus monitor", frm.mnuOnline.Text)
-            Assert.True(File.Exists(Path.Combine(Application.StartupPath, "Intern_msgadmin.TB2")))
+            Assert.True(File.Exists(Path.Combine(Application.StartupPath, strBinaer)))
             ' The monitor process would fill the Long array DATA_2 with (signal id, value) pairs; the
             ' device stand-in runs no process code, so the test declares and fills it (4 elements).
             Dim drehzahl As Integer = CInt(Signal(frm, "Drehzahl")("SignalId"))
