@@ -272,7 +272,7 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub Einstellungen_TabweiteOhneZahl_OKLaesstDenDialogOffen()
+    Public Sub Einstellungen_TabweiteOhneZahl_OKLaesstOffenSchliessenVerwirft()
         Dim Offen As Boolean
         Dim Boxen As Integer = Programm.Boxen.Count
         Assert.True(B.MitDialog(Programm, "Settings",
@@ -285,5 +285,16 @@ Public Class ToolsTests
                                 Sub() B.Klicken(Haupt, "SettingsToolStripMenuItem")))
         Assert.True(Offen)
         Assert.Contains(Programm.Boxen.Skip(Boxen), Function(m) m.Contains("Please enter an integer!"))
+        ' Closed by its close box the dialog drops the text too: a file opened afterwards gets the
+        ' stored tab size.
+        Assert.True(B.MitDialog(Programm, "Settings",
+                                Sub(F)
+                                    CType(B.Feld(F, "cobTabSize"), ComboBox).Text = "vier"
+                                    F.Close()
+                                End Sub,
+                                Sub() B.Klicken(Haupt, "SettingsToolStripMenuItem")))
+        Dim Fenster As ADbasic6.FEditorFenster = B.Oeffnen(Haupt, B.Quelltext)
+        Assert.Equal(2, B.Editor(Fenster).Lines.TabStops(0))
+        B.Schliessen(Fenster)
     End Sub
 End Class

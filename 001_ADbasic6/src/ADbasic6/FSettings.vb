@@ -165,6 +165,12 @@ down:
         LoadRegistrySettings()
     End Sub
 
+    ' Closed by its close box the dialog drops its edits as Cancel does, so a tab size that is no
+    ' number does not reach the editors opened later.
+    Private Sub FSettings_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        If DialogResult <> DialogResult.OK Then LoadRegistrySettings()
+    End Sub
+
     Sub New()
         InitializeComponent()
         LoadRegistrySettings()

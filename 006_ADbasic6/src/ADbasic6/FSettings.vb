@@ -191,6 +191,14 @@ Public Class FSettings
         Me.LoadRegistrySettings()
     End Sub
 
+    ''' <summary>
+    ''' Closed by its close box the dialog drops its edits as Cancel does, so a tab size that is no
+    ''' number does not reach the editors opened later.
+    ''' </summary>
+    Private Sub FSettings_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        If Me.DialogResult <> DialogResult.OK Then Me.LoadRegistrySettings()
+    End Sub
+
 #End Region
 
 #Region " General "
