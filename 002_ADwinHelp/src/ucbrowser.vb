@@ -197,8 +197,10 @@ Public Class ucBrowser
         Me.Letzte_URL = UrlString
 
         'ist der Browser leer, dann löschen
+        ' Url is still Nothing until the page has loaded. The new tab is closed when URL_Schon_Offen
+        ' has selected the tab that already shows the URL instead.
         If NewWindow AndAlso zugemacht Then
-            If TSB.Webbrowser.Url Is Nothing Then
+            If Not TSB.Checked Then
                 Me.doClose(TSB)
             End If
         End If

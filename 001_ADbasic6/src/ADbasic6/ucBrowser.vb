@@ -179,8 +179,10 @@ Public Class ucBrowser
         End If
         TSB = neuer_oder_aktueller_Button()
         TSB.Webbrowser.Navigate(UrlString)
+        ' Url is still Nothing until the page has loaded. The new tab is closed when URL_Schon_Offen
+        ' has selected the tab that already shows the URL instead.
         If NewWindow Then
-            If Erzeugt AndAlso TSB.Webbrowser.Url Is Nothing Then
+            If Erzeugt AndAlso Not TSB.Checked Then
                 doClose(TSB)
             End If
         End If
