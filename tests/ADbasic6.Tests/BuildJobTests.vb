@@ -165,6 +165,41 @@ Public Class BuildJobTests
     End Sub
 
     <Fact>
+    Public Sub ProcessOptions_AVersionOrStackSizeThatIsNoNumber_OrANegativeStackSize_KeepsOKBack()
+        ' The stack size box is shown on a T12.
+        Dim Prozessor As Integer = B.Optionen.intProcessor
+        B.Oeffnen("Falsch.bas", 1, 1000, Bedienung.Quelle)
+        Dim Gueltig As New List(Of Boolean), Offen As Boolean = False
+        B.Antwort = Function(F As Form)
+                        ' The boxes are filled after this answer, so that the watch answers each error message.
+                        If Not TypeOf F Is ADbasic6.FProcessOptions Then Return False
+                        If Offen Then Return True
+                        Offen = True
+                        F.BeginInvoke(New MethodInvoker(
+                            Sub()
+                                For Each Eingabe As String() In {({"TBVersion", "abc"}), ({"TBStacksize", "abc"}), ({"TBStacksize", "-5"})}
+                                    Dim Feld As TextBox = CType(Bedienung.Wert(F, Eingabe(0)), TextBox)
+                                    Feld.Text = Eingabe(1)
+                                    Gueltig.Add(F.ValidateChildren())
+                                    Feld.Text = "1000"
+                                Next
+                                F.DialogResult = DialogResult.Cancel
+                            End Sub))
+                        Return True
+                    End Function
+        B.Optionen.intProcessor = 12
+        Try
+            B.Haupt.OptionsAktionen(ADbasic6.FHauptform.eOptionsAction.Process)
+        Finally
+            B.Optionen.intProcessor = Prozessor
+        End Try
+
+        ' Validation fails, so OK does not take the text (each box shows its error message).
+        Assert.Equal({False, False, False}, Gueltig)
+        Assert.Equal(3, B.Boxen.Count)
+    End Sub
+
+    <Fact>
     Public Sub MakeAllBinFiles_BuildsTheProject_AndLoadSelectedPutsItOnTheDevice()
         B.Lizenziert()
         B.Booten()

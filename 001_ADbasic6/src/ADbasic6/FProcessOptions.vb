@@ -340,10 +340,11 @@ Public Class FProcessOptions
             Dim I As Integer = Integer.Parse(tb.Text)
 
         Catch ex As Exception
-            ' Unlike the initial delay handler, this one does not set e.Cancel; it only reports
-            ' the error and refocuses the box.
+            ' As in the initial delay handler, e.Cancel keeps OK from saving text that is no
+            ' number.
             tb.Focus()
             Fehlermeldung(eFehlermeldung.Ungueltiger_Integerwert, "")
+            e.Cancel = True
         End Try
         tb = Nothing
     End Sub
@@ -356,10 +357,12 @@ Public Class FProcessOptions
             If I < 0 Then
                 tb.Focus()
                 Fehlermeldung(eFehlermeldung.Ungueltiger_Integerwert, "")
+                e.Cancel = True
             End If
         Catch ex As Exception
             tb.Focus()
             Fehlermeldung(eFehlermeldung.Ungueltiger_Integerwert, "")
+            e.Cancel = True
         End Try
         tb = Nothing
     End Sub
