@@ -223,6 +223,34 @@ Public Class HilfeTests
     End Sub
 
     ''' <summary>
+    ''' /MAKEHELP replaces the loaded index with the one it builds: loading the help file again reads
+    ''' it anew, also after a build that stopped (here at once: no sources beside the .chm).
+    ''' </summary>
+    <Fact>
+    Public Sub MakeHelp_AfterABuild_LoadingReadsTheHelpFileAgain()
+        Dim H As classHilfeInfo = Infos_Laden()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "hilfe-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Ordner)
+        File.WriteAllText(Path.Combine(Ordner, "Leer.chm"), "")
+        ' The build's error messages are answered with OK.
+        Dim Wache As New Timer With {.Interval = 200}
+        AddHandler Wache.Tick, Sub()
+                                   For Each B As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       B.DialogResult = DialogResult.OK
+                                   Next
+                               End Sub
+        Wache.Start()
+        Try
+            H.InfoDatei_erzeugen(Path.Combine(Ordner, "Leer.chm"))
+        Finally
+            Wache.Dispose()
+            Directory.Delete(Ordner, True)
+        End Try
+        Assert.True(H.Infodatei_Laden(Path.Combine(HilfeOrdner(), "ADbasic_eng.chm")))
+        Assert.Equal("find_results.htm", H.Suche_Einsprung(131289))
+    End Sub
+
+    ''' <summary>
     ''' /MAKEHELP: the readers of the help sources (m2rhids.h with the .hha aliases, the .hhk index,
     ''' the .hhc contents) give the entries that the shipped index holds.
     ''' </summary>

@@ -13,7 +13,8 @@ Public Class classHilfeInfo
     Private Abbruch As Boolean
 
     ''' <summary>
-    ''' Cache key for Infodatei_Laden. It is empty until a file has been loaded.
+    ''' Cache key for Infodatei_Laden. It is empty until a file has been loaded, and again after a
+    ''' build.
     ''' </summary>
     Public Hilfedatei As String = ""
 
@@ -94,8 +95,10 @@ Public Class classHilfeInfo
         Dim Pfad As String = IO.Path.GetDirectoryName(Datei)
 
         ' Assigning the WithEvents field connects the handlers to the new instance. The generators
-        ' do all their work in their constructors.
+        ' do all their work in their constructors. The loaded file's data is gone, so its cache key
+        ' goes too.
         Infos = New cInfos
+        Hilfedatei = ""
 
         Dim EinsprungInfo As New cEinsprungErzeugung(Datei, Infos)
         If Infos.EinsprungInfo.Count = 0 Then
@@ -220,8 +223,8 @@ Public Class classHilfeInfo
 
 
     ''' <summary>
-    ''' Returns True without reading when this help file is already loaded. Hilfedatei changes only
-    ''' after a successful load. Without a .chmi, Infos stays unchanged.
+    ''' Returns True without reading when this help file is already loaded. Hilfedatei is set only
+    ''' by a successful load, and a build clears it. Without a .chmi, Infos stays unchanged.
     ''' </summary>
     Public Function Infodatei_Laden(ByVal Hilfedatei As String) As Boolean
         If Hilfedatei = Me.Hilfedatei Then
