@@ -114,7 +114,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub CANdbAktualisieren_FehlendeDatei_WirdGemeldetUndBehaeltDieAuswahl()
+    Public Sub CANdbAktualisieren_FehlendeOderUnlesbareDatei_WirdGemeldetUndBehaeltDieAuswahl()
         Dim frm As J_frmMain = Haupt()
         Dim dbc As String = Kopie("Fahrzeug.dbc")
         Lade(frm, dbc)
@@ -122,16 +122,8 @@ Public Class JobTests
         File.Delete(dbc)
         Assert.Contains(MitAntwort(Sub() frm.mnuCANdbUpdaten.PerformClick()), Function(t) t.Contains("does not exist"))
         Assert.Equal(7, Ausgewaehlt(frm).Count)
-    End Sub
-
-    <Fact>
-    Public Sub CANdbAktualisieren_UnlesbareDatei_WirdGemeldetUndBehaeltDieAuswahl()
-        Dim frm As J_frmMain = Haupt()
-        Dim dbc As String = Kopie("Fahrzeug.dbc")
-        Lade(frm, dbc)
-        Run(Sub() frm.mnuAlleAktivieren.PerformClick())
-        ' Another program holds the file open for itself.
-        Using sperre As New FileStream(dbc, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+        ' The file is there again, but another program holds it open for itself.
+        Using sperre As New FileStream(dbc, FileMode.CreateNew, FileAccess.ReadWrite, FileShare.None)
             Assert.Contains(MitAntwort(Sub() frm.mnuCANdbUpdaten.PerformClick()), Function(t) t.Contains("could not be read"))
         End Using
         Assert.Equal(7, Ausgewaehlt(frm).Count)
